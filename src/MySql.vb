@@ -1,0 +1,482 @@
+Imports System.Data.OleDb
+Imports iTextSharp.text
+Imports iTextSharp.text.pdf
+Imports MySql.Data.MySqlClient
+
+Public Class MySql
+    Private Porcen As Integer
+    Public Sub SaveData(ByVal Cadena As String)
+        Using connection As New MySqlConnection(Conexion.ConexionCadena)
+            Dim command As New MySqlCommand(Cadena, connection)
+            command.Connection.Open()
+            command.ExecuteNonQuery()
+        End Using
+
+    End Sub
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Try
+            Dim ds1 As New DataSet
+            Dim odata1 As New Data.OleDb.OleDbDataAdapter("Select * from Actproductos", Conn)
+            ds1.Tables.Add("Tabla")
+            odata1.Fill(ds1.Tables("Tabla"))
+
+            Dim NumPend As Integer = 0
+            If ds1.Tables("Tabla").Rows.Count > 0 Then
+                For i = 0 To ds1.Tables("Tabla").Rows.Count - 1
+                    If NumPend = 0 Then
+                        SQL = "Insert into productos (codigo,codigobarras,descripcion,preciopublico,precioprofesional) "
+                        SQL &= "values ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        NumPend += 1
+                        If i = ds1.Tables("Tabla").Rows.Count - 1 Then
+                            SaveData(SQL)
+                        End If
+                    Else
+                        SQL &= ", ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        If NumPend = 50 Or i = ds1.Tables("Tabla").Rows.Count - 1 Then
+                            SaveData(SQL)
+                            NumPend = 0
+                        End If
+                    End If
+                Next
+            End If
+        Catch ex As Exception
+            MessageBox.Show(Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End Try
+    End Sub
+
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+
+    End Sub
+
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        Try
+            Dim dBases As New DataSet
+            Dim oData As New Data.OleDb.OleDbDataAdapter("Select * from productos", Conn)
+            dBases.Tables.Add("Tabla")
+            oData.Fill(dBases.Tables("Tabla"))
+            Dim precio As Double
+            If dBases.Tables("Tabla").Rows.Count > 0 Then
+                For i = 0 To dBases.Tables("Tabla").Rows.Count - 1
+
+
+
+
+                    Dim dBasest As New DataSet
+                    Dim odatat As New Data.OleDb.OleDbDataAdapter("Select * from productos where idproducto like '" & dBases.Tables("Tabla").Rows(i)("idproducto").ToString & "'", Conn)
+                    dBasest.Tables.Add("Tabla")
+                    odatat.Fill(dBasest.Tables("Tabla"))
+                    precio = dBases.Tables("Tabla").Rows(i)("PrecioProfesional").ToString * Porcen / 100
+                    precio = dBases.Tables("Tabla").Rows(i)("PrecioProfesional").ToString - precio
+                    precio = FormatNumber(precio, 2)
+                    If dBasest.Tables("Tabla").Rows.Count > 0 Then
+                        'si ese codigo tiene precio publico = 0 , es un importado no hay que tocarlo
+                        If Not dBasest.Tables("Tabla").Rows(0)("PrecioPublico").ToString = "0" Then
+                            SQL = "UPDATE Productos SET "
+                            SQL &= "PrecioRalvaTix = '" & precio & "' "
+                            SQL &= "WHERE IdProducto = '" & dBases.Tables("Tabla").Rows(i)("idproducto").ToString & "'"
+                            Conn.Open()
+                            cmd.CommandType = CommandType.Text
+                            cmd.Connection = Conn
+                            cmd.CommandText = SQL
+                            cmd.ExecuteNonQuery()
+                            Conn.Close()
+                        End If
+                    End If
+
+
+                Next
+                MsgBox("Se actualizó correctamente", MsgBoxStyle.OkOnly, "Actualización")
+            End If
+        Catch ex As Exception
+            MessageBox.Show(Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.Close()
+            Exit Sub
+        End Try
+
+
+    End Sub
+
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
+        Using connection As New MySqlConnection(Conexion.ConexionCadena)
+            Dim command As New MySqlCommand("Delete from productos", connection)
+            command.Connection.Open()
+            command.ExecuteNonQuery()
+        End Using
+
+    End Sub
+
+    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
+        Dim ds1 As New DataSet
+        Dim odata1 As New Data.OleDb.OleDbDataAdapter("Select * from ZProfesional", Conn)
+        ds1.Tables.Add("Tabla")
+        odata1.Fill(ds1.Tables("Tabla"))
+        For i = 0 To ds1.Tables("Tabla").Rows.Count - 1
+            Dim ds12 As New DataSet
+            Dim odata12 As New Data.OleDb.OleDbDataAdapter("Select * from ActProductos where codigo = '" & ds1.Tables("Tabla").Rows(i)("codigo").ToString & "'", Conn)
+            ds12.Tables.Add("Tabla")
+            odata12.Fill(ds12.Tables("Tabla"))
+            If ds12.Tables("Tabla").Rows.Count > 0 Then
+                SQL = "UPDATE ActProductos SET "
+                SQL &= "CodigoBarras = '" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "', "
+                SQL &= "PrecioPublico = '" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "', "
+                SQL &= "PrecioProfesional = '" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "' "
+                SQL &= "WHERE codigo = '" & ds1.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+                Conn.Open()
+                cmd.CommandType = CommandType.Text
+                cmd.Connection = Conn
+                cmd.CommandText = SQL
+                cmd.ExecuteNonQuery()
+                Conn.Close()
+            Else
+                SQL = "Insert into ActProductos (Codigo, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional) "
+                SQL &= "values ('" & ds1.Tables("Tabla").Rows(i)("codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("codigobarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                Conn.Open()
+                cmd.CommandType = CommandType.Text
+                cmd.Connection = Conn
+                cmd.CommandText = SQL
+                cmd.ExecuteNonQuery()
+                Conn.Close()
+            End If
+        Next
+    End Sub
+
+    Private Sub MySql_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim ds As New DataSet
+        Dim odata9 As New Data.OleDb.OleDbDataAdapter("Select porcentaje from Parametros", Conn)
+        ds.Tables.Add("Tabla")
+        odata9.Fill(ds.Tables("Tabla"))
+        Porcen = ds.Tables("Tabla").Rows(0)("Porcentaje").ToString
+    End Sub
+
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
+        Dim ds11 As New DataSet
+        Dim odata11 As New Data.OleDb.OleDbDataAdapter("Select * from Zstock", Conn)
+        ds11.Tables.Add("Tabla")
+        odata11.Fill(ds11.Tables("Tabla"))
+        For i = 0 To ds11.Tables("Tabla").Rows.Count - 1
+            Dim ds12 As New DataSet
+            Dim odata12 As New Data.OleDb.OleDbDataAdapter("Select * from Productos where IdProducto = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'", Conn)
+            ds12.Tables.Add("Tabla")
+            odata12.Fill(ds12.Tables("Tabla"))
+            If ds12.Tables("Tabla").Rows.Count > 0 Then
+                SQL = "UPDATE productos SET "
+                SQL &= "CantStock = '" & ds11.Tables("Tabla").Rows(i)("cantidad").ToString & "' "
+                SQL &= "WHERE IdProducto = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+                Conn.Open()
+                cmd.CommandType = CommandType.Text
+                cmd.Connection = Conn
+                cmd.CommandText = SQL
+                cmd.ExecuteNonQuery()
+                Conn.Close()
+
+                SQL = "Delete * from zstock where codigo = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+                Conn.Open()
+                cmd.CommandType = CommandType.Text
+                cmd.Connection = Conn
+                cmd.CommandText = SQL
+                cmd.ExecuteNonQuery()
+                Conn.Close()
+            End If
+
+        Next
+        MsgBox("Se actualizó correctamente")
+    End Sub
+
+    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
+        Dim ds11 As New DataSet
+        Dim odata11 As New Data.OleDb.OleDbDataAdapter("Select * from PagoVentas where TipoFact = 'Fiscal' order by idventa", Conn)
+        ds11.Tables.Add("Tabla")
+        odata11.Fill(ds11.Tables("Tabla"))
+
+        Dim ds As New DataSet
+        Dim odata As New Data.OleDb.OleDbDataAdapter("Select * from Parametros", Conn)
+        ds.Tables.Add("Tabla")
+        odata.Fill(ds.Tables("Tabla"))
+        Dim ParteneISNA, ParteIva As String
+        For i = 0 To ds11.Tables("Tabla").Rows.Count - 1
+            ParteneISNA = FormatNumber(ds11.Tables("Tabla").Rows(i)("TotalFinal").ToString / 1.21, 2)
+            ParteIva = FormatNumber(ds11.Tables("Tabla").Rows(i)("TotalFinal").ToString - ParteneISNA, 2)
+            SQL = "Insert into CompAfip (IdVenta, fecha, TipoComp, Neto, Iva, Total, CAE, VencCae, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc, ApellidoyNombre) "
+            SQL &= "values ('" & ds11.Tables("Tabla").Rows(i)("IdVenta").ToString & "','" & ds11.Tables("Tabla").Rows(i)("Fecha").ToString & "','083','" & ParteneISNA & "','" & ParteIva & "','" & FormatNumber(ds11.Tables("Tabla").Rows(i)("TotalFinal").ToString, 2) & "','-','-','" & ds.Tables("Tabla").Rows(0)("PuntoVta").ToString & "','" & ds11.Tables("Tabla").Rows(i)("NumeroFact").ToString & "','-','096','1','')"
+            Conectarse()
+        Next
+    End Sub
+
+    Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
+        Dim ds11 As New DataSet
+        Dim odata11 As New Data.OleDb.OleDbDataAdapter("Select * from Zstock", Conn)
+        ds11.Tables.Add("Tabla")
+        odata11.Fill(ds11.Tables("Tabla"))
+        For i = 0 To ds11.Tables("Tabla").Rows.Count - 1
+            Dim ds12 As New DataSet
+            Dim odata12 As New Data.OleDb.OleDbDataAdapter("Select * from Productos where IdProducto = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'", Conn)
+            ds12.Tables.Add("Tabla")
+            odata12.Fill(ds12.Tables("Tabla"))
+            If ds12.Tables("Tabla").Rows.Count > 0 Then
+                SQL = "UPDATE productos SET "
+                SQL &= "PrecioPublico = '0' "
+                SQL &= "WHERE IdProducto = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+                Conn.Open()
+                cmd.CommandType = CommandType.Text
+                cmd.Connection = Conn
+                cmd.CommandText = SQL
+                cmd.ExecuteNonQuery()
+                Conn.Close()
+
+                SQL = "Delete * from zstock where codigo = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+                Conn.Open()
+                cmd.CommandType = CommandType.Text
+                cmd.Connection = Conn
+                cmd.CommandText = SQL
+                cmd.ExecuteNonQuery()
+                Conn.Close()
+            End If
+        Next
+        MsgBox("Se actualizó correctamente")
+    End Sub
+
+    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
+        Dim ds11 As New DataSet
+        Dim odata11 As New Data.OleDb.OleDbDataAdapter("Select * from Zstock", Conn)
+        ds11.Tables.Add("Tabla")
+        odata11.Fill(ds11.Tables("Tabla"))
+        For i = 0 To ds11.Tables("Tabla").Rows.Count - 1
+            Dim ds12 As New DataSet
+            Dim odata12 As New Data.OleDb.OleDbDataAdapter("Select * from Productos where IdProducto = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'", Conn)
+            ds12.Tables.Add("Tabla")
+            odata12.Fill(ds12.Tables("Tabla"))
+            If ds12.Tables("Tabla").Rows.Count > 0 Then
+                Dim ds14 As New DataSet
+                Dim odata14 As New Data.OleDb.OleDbDataAdapter("Select * from Ventas where IdProducto = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'", Conn)
+                ds14.Tables.Add("Tabla")
+                odata14.Fill(ds14.Tables("Tabla"))
+                If ds14.Tables("Tabla").Rows.Count = 0 Then
+                    SQL = "Delete * from Productos where IdProducto = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+                    Conn.Open()
+                    cmd.CommandType = CommandType.Text
+                    cmd.Connection = Conn
+                    cmd.CommandText = SQL
+                    cmd.ExecuteNonQuery()
+                    Conn.Close()
+
+                    SQL = "Delete * from zstock where codigo = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+                    Conn.Open()
+                    cmd.CommandType = CommandType.Text
+                    cmd.Connection = Conn
+                    cmd.CommandText = SQL
+                    cmd.ExecuteNonQuery()
+                    Conn.Close()
+                End If
+
+            End If
+        Next
+        MsgBox("Se actualizó correctamente")
+    End Sub
+
+    Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
+        Try
+            Dim ds1 As New DataSet
+            Dim odata1 As New Data.OleDb.OleDbDataAdapter("Select * from Actproductos", Conn)
+            ds1.Tables.Add("Tabla")
+            odata1.Fill(ds1.Tables("Tabla"))
+
+            Dim NumPend As Integer = 0
+            If ds1.Tables("Tabla").Rows.Count > 0 Then
+                For i = 0 To ds1.Tables("Tabla").Rows.Count - 1
+                    If NumPend = 0 Then
+                        SQL = "Insert into productosmixto (codigo,codigobarras,descripcion,preciopublico,precioprofesional) "
+                        SQL &= "values ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        NumPend += 1
+                        If i = ds1.Tables("Tabla").Rows.Count - 1 Then
+                            SaveData(SQL)
+                        End If
+                    Else
+                        SQL &= ", ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        If NumPend = 50 Or i = ds1.Tables("Tabla").Rows.Count - 1 Then
+                            SaveData(SQL)
+                            NumPend = 0
+                        End If
+                    End If
+                Next
+            End If
+        Catch ex As Exception
+            MessageBox.Show(Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End Try
+    End Sub
+
+    Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
+        SQL = "UPDATE productos SET "
+        SQL &= "IdProducto = 'LIMP-0027' "
+        SQL &= "WHERE IdProducto = 'LIMP-0022B'"
+        Conn.Open()
+        cmd.CommandType = CommandType.Text
+        cmd.Connection = Conn
+        cmd.CommandText = SQL
+        cmd.ExecuteNonQuery()
+        Conn.Close()
+
+        SQL = "UPDATE Ventas SET "
+        SQL &= "IdProducto = 'LIMP-0027' "
+        SQL &= "WHERE IdProducto = 'LIMP-0022B'"
+        Conn.Open()
+        cmd.CommandType = CommandType.Text
+        cmd.Connection = Conn
+        cmd.CommandText = SQL
+        cmd.ExecuteNonQuery()
+        Conn.Close()
+
+        SQL = "UPDATE VentasEliminadas SET "
+        SQL &= "IdProducto = 'LIMP-0027' "
+        SQL &= "WHERE IdProducto = 'LIMP-0022B'"
+        Conn.Open()
+        cmd.CommandType = CommandType.Text
+        cmd.Connection = Conn
+        cmd.CommandText = SQL
+        cmd.ExecuteNonQuery()
+        Conn.Close()
+
+        SQL = "UPDATE VentasPend SET "
+        SQL &= "IdProducto = 'LIMP-0027' "
+        SQL &= "WHERE IdProducto = 'LIMP-0022B'"
+        Conn.Open()
+        cmd.CommandType = CommandType.Text
+        cmd.Connection = Conn
+        cmd.CommandText = SQL
+        cmd.ExecuteNonQuery()
+        Conn.Close()
+
+        MsgBox("Se actualizó correctamente")
+    End Sub
+
+    Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
+        Try
+            Dim ds1 As New DataSet
+            Dim odata1 As New Data.OleDb.OleDbDataAdapter("Select * from Actproductos", Conn)
+            ds1.Tables.Add("Tabla")
+            odata1.Fill(ds1.Tables("Tabla"))
+
+            Dim NumPend As Integer = 0
+            If ds1.Tables("Tabla").Rows.Count > 0 Then
+                For i = 0 To ds1.Tables("Tabla").Rows.Count - 1
+                    If NumPend = 0 Then
+                        SQL = "Insert into productosmulti (codigo,codigobarras,descripcion,preciopublico,precioprofesional) "
+                        SQL &= "values ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        NumPend += 1
+                        If i = ds1.Tables("Tabla").Rows.Count - 1 Then
+                            SaveData(SQL)
+                        End If
+                    Else
+                        SQL &= ", ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        If NumPend = 50 Or i = ds1.Tables("Tabla").Rows.Count - 1 Then
+                            SaveData(SQL)
+                            NumPend = 0
+                        End If
+                    End If
+                Next
+            End If
+        Catch ex As Exception
+            MessageBox.Show(Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End Try
+    End Sub
+
+    Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
+        Dim ds11 As New DataSet
+        Dim odata11 As New Data.OleDb.OleDbDataAdapter("Select * from ZProfesional", Conn)
+        ds11.Tables.Add("Tabla")
+        odata11.Fill(ds11.Tables("Tabla"))
+        For i = 0 To ds11.Tables("Tabla").Rows.Count - 1
+            Dim ds12 As New DataSet
+            Dim odata12 As New Data.OleDb.OleDbDataAdapter("Select * from ActProductos where Codigo = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'", Conn)
+            ds12.Tables.Add("Tabla")
+            odata12.Fill(ds12.Tables("Tabla"))
+            If ds12.Tables("Tabla").Rows.Count > 0 Then
+                SQL = "UPDATE ActProductos SET "
+                SQL &= "CodigoBarras = '" & ds11.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "', "
+                SQL &= "PrecioProfesional = '" & ds11.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "' "
+                SQL &= "WHERE Codigo = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+                Conn.Open()
+                cmd.CommandType = CommandType.Text
+                cmd.Connection = Conn
+                cmd.CommandText = SQL
+                cmd.ExecuteNonQuery()
+                Conn.Close()
+
+                SQL = "Delete * from ZProfesional where codigo = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+                Conn.Open()
+                cmd.CommandType = CommandType.Text
+                cmd.Connection = Conn
+                cmd.CommandText = SQL
+                cmd.ExecuteNonQuery()
+                Conn.Close()
+            End If
+
+        Next
+        MsgBox("Se actualizó correctamente")
+    End Sub
+
+    Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
+        Dim ds11 As New DataSet
+        Dim odata11 As New Data.OleDb.OleDbDataAdapter("Select * from ZProfesional", Conn)
+        ds11.Tables.Add("Tabla")
+        odata11.Fill(ds11.Tables("Tabla"))
+        For i = 0 To ds11.Tables("Tabla").Rows.Count - 1
+            SQL = "Insert into ActProductos (codigo,codigobarras,descripcion,preciopublico,precioprofesional) "
+            SQL &= "values ('" & ds11.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds11.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds11.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds11.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds11.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+            Conn.Open()
+            cmd.CommandType = CommandType.Text
+            cmd.Connection = Conn
+            cmd.CommandText = SQL
+            cmd.ExecuteNonQuery()
+            Conn.Close()
+
+            SQL = "Delete * from ZProfesional where codigo = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+            Conn.Open()
+            cmd.CommandType = CommandType.Text
+            cmd.Connection = Conn
+            cmd.CommandText = SQL
+            cmd.ExecuteNonQuery()
+            Conn.Close()
+        Next
+        MsgBox("Se actualizó correctamente")
+    End Sub
+
+    Private Sub Button15_Click(sender As Object, e As EventArgs) Handles Button15.Click
+        Dim ds11 As New DataSet
+        Dim odata11 As New Data.OleDb.OleDbDataAdapter("Select * from ZPublico", Conn)
+        ds11.Tables.Add("Tabla")
+        odata11.Fill(ds11.Tables("Tabla"))
+        For i = 0 To ds11.Tables("Tabla").Rows.Count - 1
+            Dim ds12 As New DataSet
+            Dim odata12 As New Data.OleDb.OleDbDataAdapter("Select * from ActProductos where Codigo = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'", Conn)
+            ds12.Tables.Add("Tabla")
+            odata12.Fill(ds12.Tables("Tabla"))
+            If ds12.Tables("Tabla").Rows.Count > 0 Then
+                SQL = "UPDATE ActProductos SET "
+                SQL &= "CodigoBarras = '" & ds11.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "', "
+                SQL &= "PrecioPublico = '" & ds11.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "' "
+
+                SQL &= "WHERE Codigo = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+                Conn.Open()
+                cmd.CommandType = CommandType.Text
+                cmd.Connection = Conn
+                cmd.CommandText = SQL
+                cmd.ExecuteNonQuery()
+                Conn.Close()
+
+                SQL = "Delete * from ZPublico where codigo = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"
+                Conn.Open()
+                cmd.CommandType = CommandType.Text
+                cmd.Connection = Conn
+                cmd.CommandText = SQL
+                cmd.ExecuteNonQuery()
+                Conn.Close()
+            End If
+
+        Next
+        MsgBox("Se actualizó correctamente")
+    End Sub
+End Class

@@ -1,0 +1,417 @@
+Imports System.Data.OleDb
+Imports iTextSharp.text
+Imports iTextSharp.text.pdf
+Imports System.IO
+
+Public Class NotaDebito
+    Dim pos As Long = 1
+    Dim Impresora As String
+    Dim IP As String
+    Dim Puerto As String
+    Dim Velocidad As String
+    Dim Web As String
+    Dim DatosFiscales(9) As String
+    Dim FF(3) As String
+    Dim Fcontrol As Boolean
+    Dim Fdatos(7) As String
+    Dim F As New Factura
+    Dim NotaCredito As Boolean
+    Dim url As String = "https://wsaa.afip.gov.ar/ws/services/LoginCms?wsdl"
+
+
+    Private Sub NotaDebito_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim T As DataSet
+        Dim CmdT As OleDbDataAdapter
+
+        T = New DataSet
+        CmdT = New OleDbDataAdapter("Select * from Parametros", Conn)
+        T.Tables.Add("Tabla")
+        CmdT.Fill(T.Tables("Tabla"))
+
+        Web = T.Tables("Tabla").Rows(0).Item("Web").ToString
+        Impresora = T.Tables("Tabla").Rows(0).Item("Impresora").ToString
+        IP = T.Tables("Tabla").Rows(0).Item("IP").ToString
+        Puerto = T.Tables("Tabla").Rows(0).Item("Puerto").ToString
+        Velocidad = T.Tables("Tabla").Rows(0).Item("Velocidad").ToString
+
+        F.PuntoVentas = T.Tables("Tabla").Rows(0).Item("PuntoVta").ToString
+        DatosFiscales(1) = T.Tables("Tabla").Rows(0).Item("Cuit").ToString ''''CUIT'''
+        DatosFiscales(2) = T.Tables("Tabla").Rows(0).Item("Ralvatix").ToString '''Razón Social'''
+        DatosFiscales(3) = T.Tables("Tabla").Rows(0).Item("Nombre").ToString '''Nombre de Fantasia'''
+        DatosFiscales(4) = T.Tables("Tabla").Rows(0).Item("Dir1").ToString  '''Dir/Domicilio''''
+        DatosFiscales(5) = T.Tables("Tabla").Rows(0).Item("Dir2").ToString
+        DatosFiscales(6) = T.Tables("Tabla").Rows(0).Item("IIBB").ToString '''Ing/ BRutos'''
+        DatosFiscales(7) = T.Tables("Tabla").Rows(0).Item("InicioAct").ToString
+        DatosFiscales(8) = T.Tables("Tabla").Rows(0).Item("Puerto").ToString
+        DatosFiscales(9) = T.Tables("Tabla").Rows(0).Item("QR").ToString
+    End Sub
+
+    '------------------------ FACTURACION ELECTRONICA---------------------------------------''
+
+
+    Public Property authRequest As WSFE.FEAuthRequest
+
+    Private Sub FactAfip(PVta As String)
+        Dim cde As String
+        Dim Cpt As String
+        Dim cT As String
+        Dim cN As String
+        Dim CondIva As Integer
+
+        If Vencimiento < DateTime.Now.AddMinutes(0).ToString("s") Then
+            l = New LoginClass("wsfe", url, "C:\certificado.pfx", "CERT_PASSWORD")
+            l.hacerLogin()
+            If l.Token = Nothing Then
+                Dim T As New DataSet
+                Dim CmdT As New OleDbDataAdapter("Select * from factelectronica", Conn)
+                T.Tables.Add("Tabla")
+                CmdT.Fill(T.Tables("Tabla"))
+                Conn.Close()
+                Tok = T.Tables("Tabla").Rows(0).Item("Token").ToString
+                Sig = T.Tables("Tabla").Rows(0).Item("Sign").ToString
+                Vencimiento = T.Tables("Tabla").Rows(0).Item("Vencimiento").ToString
+            Else
+                Tok = l.Token
+                Sig = l.Sign
+            End If
+            SQL = "UPDATE FactElectronica SET "
+            SQL = SQL + "Token = '" & Tok & "', "
+            SQL = SQL + "Sign = '" & Sig & "', "
+            SQL = SQL + "Vencimiento = '" & Vencimiento & "'"
+            Conectarse()
+        End If
+        cde = DatosFiscales(1)     '''Numero de CUIT'''
+        cde = cde.Replace("-", "") '''Quito los guiones( sino me tomar mal el nro)'
+        CondIva = CondicionIVAReceptorInt("Consumidor Final")
+        Cpt = "007" '''Nota de Débito'''
+        cT = "96"
+        cN = 1  '''Numero de documento para solicitar el CAE'''
+
+        FF(2) = 1
+
+        Try
+
+
+            '-------------- Establecer Llave  de Acceso a Factura ELectronica (CAE)---------------------'
+
+            Dim serv As WSFE.Service
+            Dim CodBarras As String
+            Dim C As Integer
+            Dim J As Integer
+            Dim DigitoVerificador As Integer
+
+            authRequest = New WSFE.FEAuthRequest
+            authRequest.Cuit = CLng(cde)
+            authRequest.Sign = l.Sign
+            authRequest.Token = l.Token
+            serv = New WSFE.Service
+            serv.Url = "https://servicios1.afip.gov.ar/wsfev1/service.asmx?WSDL"
+            serv.ClientCertificates.Add(l.certificado)
+            Dim eCabReq As New WSFE.FECAERequest
+            Dim cabReq As New WSFE.FECAECabRequest
+            Dim detReq As New WSFE.FECAEDetRequest
+            Dim CompAsoc As New WSFE.CbteAsoc
+            cabReq.CantReg = 1
+            cabReq.PtoVta = Int(PVta)
+            cabReq.CbteTipo = Int(Cpt)
+            eCabReq.FeCabReq = cabReq
+            With detReq
+                .Concepto = 1
+                .DocTipo = CInt(cT)
+                .DocNro = Long.Parse(cN)
+                .CondicionIVAReceptorId = CondIva
+                CompAsoc.Cuit = cde
+                CompAsoc.Nro = txtNumNotaCred.Text
+                CompAsoc.PtoVta = PVta
+                CompAsoc.Tipo = CInt("008")
+                .CbtesAsoc = New WSFE.CbteAsoc() {CompAsoc}
+
+                '--Obtengo el ultimo comprobante---------'
+                Dim UltComp As WSFE.FERecuperaLastCbteResponse = serv.FECompUltimoAutorizado(authRequest, Int(PVta), Int(Cpt))
+                '--Aumento el numero del ultimo comprobante en uno---------'
+                .CbteDesde = UltComp.CbteNro + 1
+                .CbteHasta = UltComp.CbteNro + 1
+                .CbteFch = DateTime.Now.ToString("yyyyMMdd")
+                If Velocidad = "Monotributo" Then
+                    .ImpNeto = CDbl(txtImporteTotal.Text) '''Signo pesos'''
+                    .ImpTotal = CDbl(txtImporteTotal.Text) '''Signo pesos'''
+                    .ImpTotConc = 0 '''No Gravado'''
+                    .ImpOpEx = 0 '''Exento'''
+                    .ImpTrib = 0 '''Tributos'''
+                Else
+                    Dim v1 As String = FormatNumber(CDbl(txtImporteTotal.Text) / 1.21, 2)
+                    Dim v2 As String = FormatNumber(CDbl(txtImporteTotal.Text) - CDbl(v1), 2)
+                    .ImpNeto = CDbl(v1)
+                    .ImpIVA = CDbl(v2)
+                    .ImpTotal = CDbl(txtImporteTotal.Text) '''Signo pesos'''
+                    .ImpTotConc = 0 '''No Gravado'''
+                    .ImpOpEx = 0 '''Exento'''
+                    .ImpTrib = 0 '''Tributos'''
+                    Dim Iva As New WSFE.AlicIva With {.Id = 5, .BaseImp = CDbl(v1), .Importe = CDbl(v2)}
+                    .Iva = New WSFE.AlicIva() {Iva} '''Iva = 6 => 13% Arma el Array del IVA / 5=> 21 10.5=>4 27=>6'''
+                End If
+                .MonId = "PES" '''Pesos Argtntinos'''
+                .MonCotiz = 1
+                .MonCotizSpecified = True
+            End With
+            eCabReq.FeDetReq = New WSFE.FECAEDetRequest() {detReq}
+            Dim FEResponse As WSFE.FECAEResponse = serv.FECAESolicitar(authRequest, eCabReq)
+            Fdatos(1) = FEResponse.FeDetResp(0).CAE
+            Fdatos(2) = FEResponse.FeDetResp(0).CAEFchVto
+            Fdatos(3) = FEResponse.FeDetResp(0).CbteDesde
+            Fdatos(5) = Cpt
+            Fdatos(6) = cT
+            Fdatos(7) = cN
+            Fcontrol = True
+            If FEResponse.FeCabResp.Resultado = "A" Then
+                Try
+
+                    Dim d As Single = 0
+                    d = System.Convert.ToSingle("30")
+                    Dim bitmap As System.Drawing.Bitmap = Nothing
+
+
+                    PVta = PVta.PadLeft(5, "0")
+                    CodBarras = cde & Cpt & PVta & FEResponse.FeDetResp(0).CAE & FEResponse.FeDetResp(0).CAEFchVto
+
+                    For i = 1 To CodBarras.Length
+                        If i Mod 2 <> 0 Then
+                            C = C + Mid(CodBarras, i, 1)
+                        Else
+                            J = J + Mid(CodBarras, i, 1)
+                        End If
+                    Next
+                    C = C * 3
+                    C = C + J
+                    DigitoVerificador = 0
+                    While Int(C / 10) * 10 <> C
+                        C = C + 1
+                        DigitoVerificador = DigitoVerificador + 1
+                    End While
+                    CodBarras = "*" & CodBarras & DigitoVerificador & "*"
+                    Fdatos(4) = CodBarras
+                Catch ex As Exception
+                    MsgBox(ex.ToString)
+                End Try
+            Else
+                Fcontrol = False
+                Dim mensajeError As String = ""
+                If FEResponse.FeDetResp(0).Observaciones IsNot Nothing Then
+                    For Each obs As WSFE.Obs In FEResponse.FeDetResp(0).Observaciones
+                        mensajeError = mensajeError + String.Format("Obs: {0} ({1})", obs.Msg, obs.Code) + ControlChars.NewLine
+                    Next
+                End If
+                If FEResponse.Errors IsNot Nothing Then
+                    For Each err As WSFE.Err In FEResponse.Errors
+                        mensajeError = mensajeError + String.Format("Er: {0}: {1}", err.Code, err.Msg) + ControlChars.NewLine
+                    Next
+                End If
+                If FEResponse.Events IsNot Nothing Then
+                    For Each evt As WSFE.Evt In FEResponse.Events
+                        mensajeError += String.Format("Ev: {0}: {1}", evt.Code, evt.Msg) + ControlChars.NewLine
+                    Next
+                End If
+
+                MsgBox("Error para realizar comprobante: " & mensajeError, , "AFIP")
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            Fcontrol = False
+        End Try
+    End Sub
+    Public Shared Function CondicionIVAReceptorInt(Facturacion As String) As Integer
+        Select Case Facturacion
+            Case "Consumidor Final"
+                Return 5
+            Case "Resp Inscripto"
+                Return 1
+            Case "Monotributista"
+                Return 6
+            Case "Monotributista Social"
+                Return 13
+            Case "Monotributo Trabajador Ind. Promovido"
+                Return 16
+            Case "Exento"
+                Return 4
+            Case "Sujeto No Categorizado"
+                Return 7
+            Case "Proveedor del Exterior"
+                Return 8
+            Case "Cliente del Exterior"
+                Return 9
+            Case "IVA Liberado – Ley N° 19.640"
+                Return 10
+            Case "IVA No Alcanzado"
+                Return 15
+            Case Else
+                Return Nothing
+        End Select
+    End Function
+
+
+    Private Sub btnGenerar_Click(sender As Object, e As EventArgs) Handles btnGenerar.Click
+        FactAfip(Puerto)
+        If Fcontrol = True Then
+            PrintFactAfip(Puerto)
+            Dim ImporteNeto As String = FormatNumber(CDbl(txtImporteTotal.Text) / 1.21, 2)
+            Dim ImporteIva As String = FormatNumber(CDbl(txtImporteTotal.Text) - CDbl(ImporteNeto), 2)
+            Fdatos(4) = Fdatos(4).Replace("*", "")
+            Dim cb = Fdatos(4)
+            If cb.Length > 255 Then
+                cb = cb.Substring(0, 255)
+            End If
+            SQL = "Insert into CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc) "
+            SQL = SQL + "values ('" & 0 & "','" & Date.Now.Date & "','" & Fdatos(5) & "','" & ImporteNeto & "','" & ImporteIva & "','" & txtImporteTotal.Text & "','" & Fdatos(1) & "','" & Fdatos(2) & "','" & Puerto & "','" & Fdatos(3) & "','" & cb & "','" & Fdatos(6) & "','" & Fdatos(7) & "')"
+            Conectarse()
+
+        End If
+    End Sub
+    Private Sub PrintFactAfip(PVta As String)
+        Dim Ln As Integer
+        Dim Totales As Double
+        Dim tmpid As Integer
+        Dim N As String
+        Dim Neto As String
+        Dim Iva As String
+
+        tmpid = 0
+        Ln = 1
+        Totales = 0
+
+        N = Fdatos(3)
+        N = N.PadLeft(8, "0")
+        PVta = PVta.PadLeft(3, "0")
+        ''''Tipo Factura'''
+        FF(0) = "Consumidor Final"
+        Dim filename As String = DatosFiscales(1) & "007" & PVta & N & ".pdf"
+        Dim archivo As String = Application.StartupPath & "\Facturas\" & filename
+        Dim doc As Document = New Document(PageSize.A4, 72, 72, 72, 72)
+        ImpFactura.Pdfw = PdfWriter.GetInstance(doc, New FileStream(archivo, FileMode.Create, FileAccess.Write, FileShare.None))
+
+        doc.Open()
+        ImpFactura.Cb = ImpFactura.Pdfw.DirectContent
+        For k As Integer = 1 To Ln
+
+            doc.NewPage()
+            ImpFactura.ImpresionLineas()
+            ImpFactura.ImpresionTabla(k)
+            ''''Imprime Items Factura'''
+            Dim ii As Integer = 1
+            Dim jj As Integer = k * 22
+            Dim ww As Integer = (k - 1) * 22
+            Dim pr As String
+            Dim imp As String
+            pr = FormatNumber(txtImporteTotal.Text, 2)
+            imp = FormatNumber(txtImporteTotal.Text, 2)
+            ImpFactura.ImpresionTablaItem("Item", "Item", 1, pr, imp, "Unidades") '''Cantidad''''
+            Totales = Totales + (txtImporteTotal.Text)
+            '''Fin Impresion de Items en el detalle '''
+            ImpFactura.FinTabla()
+            ''''Imprimir Encabezado y Cliente'''
+            ImpFactura.Cb.BeginText()
+            ImpFactura.Cb.SetColorFill(BaseColor.BLACK)
+            Dim NroDocRec As Integer '''TIPO DOC CLIENTE'''
+            If FF(2) <> "1" Then
+                If FF(0) = "Resp Inscripto" Then
+                    ImpFactura.ImpresionCliente("CUIT", FF(1), "", "Responsable Inscripto", FF(2), "", "", "")
+                    NroDocRec = 80
+                Else
+                    ImpFactura.ImpresionCliente("DNI", FF(1), "", "Consumidor Final", FF(2), "", "", "")
+                    NroDocRec = 96
+                End If
+            Else
+                ImpFactura.ImpresionCliente("DNI", "", "", "Consumidor Final", "", "", "", "")
+                NroDocRec = 96
+            End If
+            N = Fdatos(3)
+            N = N.PadLeft(8, "0")
+
+            Neto = FormatNumber(CDbl(txtImporteTotal.Text) / 1.21, 2)
+            Iva = FormatNumber(CDbl(txtImporteTotal.Text) - CDbl(Neto), 2)
+            ImpFactura.ImpresionEncabezado("Nota de Debito B", "007", N, Date.Now.ToShortDateString.ToString)
+            Dim Tipocbt As Integer = 8
+            ImpFactura.ImpresionTotales("Factura B", Neto, Iva, txtImporteTotal.Text, "NO", "", "NO")
+            N = Fdatos(4)
+            N = N.Replace("*", "")
+
+            ImpFactura.ImpresionBaja(k, Ln, "")
+            ImpFactura.ImpresionFiscal(N, Fdatos(1), Fdatos(2))
+
+            ImpFactura.Cb.EndText()
+
+            Dim v As New Dictionary(Of String, Object)
+            Dim cuitCadena As String = DatosFiscales(1)
+
+            If cuitCadena = "" Then cuitCadena = 1
+
+            cuitCadena = cuitCadena.Replace("-", "") ' Elimina los guiones
+            Dim cuit As New Int64
+            cuit = cuitCadena
+
+            Dim NetoL As Double
+            Try
+                NetoL = CDbl(txtImporteTotal.Text)
+
+            Catch ex As Exception
+                NetoL = 0
+            End Try
+
+
+            v.Add("ver", 1) ' Versión del formato de los datos (1 por el momento)
+            v.Add("fecha", Date.Now.ToString("yyyy/MM/dd"))
+            v.Add("cuit", cuit) ' cuit (sin guiones)
+            cuit = DatosFiscales(8)
+            v.Add("ptoVta", cuit)
+
+            v.Add("tipoCmp", Tipocbt)
+            cuit = Fdatos(3)
+            v.Add("nroCmp", cuit)
+            v.Add("importe", NetoL)
+            v.Add("moneda", "PES")
+            v.Add("ctz", 1)
+            v.Add("tipoDocRec", NroDocRec)
+
+            cuit = 1
+            If FF(2) <> "1" Then
+                cuitCadena = FF(2)
+                If cuitCadena = "" Then cuitCadena = 1
+
+                cuitCadena = cuitCadena.Replace("-", "") ' Elimina los guiones
+                cuit = cuitCadena
+            End If
+
+            v.Add("nroDocRec", cuit) ' Nro de documento del receptor
+            v.Add("tipoCodAut", "E")
+            v.Add("codAut", Fdatos(1))
+
+
+            Dim j = Newtonsoft.Json.JsonConvert.SerializeObject(v)
+            Dim byt As Byte() = System.Text.Encoding.ASCII.GetBytes(j)
+            Dim mybase64 = Convert.ToBase64String(byt)
+            Dim s As String = "https://www.afip.gob.ar/fe/qr/?p="
+            Dim strCadena As String = s & mybase64
+            QrCodeImgControl1.Text = strCadena
+
+            PictureBox1.Image = QrCodeImgControl1.Image.Clone
+
+            Dim mstream As New System.IO.MemoryStream()
+            PictureBox1.Image.Save(mstream, System.Drawing.Imaging.ImageFormat.Jpeg)
+            Dim arrImage As Byte() = mstream.GetBuffer()
+            Dim jpeg As iTextSharp.text.Image = iTextSharp.text.Image.GetInstance(arrImage)
+            jpeg.ScalePercent(70.0F)
+            jpeg.SetAbsolutePosition(20, 20)
+            doc.Add(jpeg)
+            ImpFactura.Pdfw.Flush()
+
+        Next
+        doc.Close()
+        ImpFactura.Pdfw = Nothing
+        doc = Nothing
+
+        Process.Start(archivo)
+    End Sub
+
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
+        Close()
+    End Sub
+End Class
