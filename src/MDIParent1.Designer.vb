@@ -1,0 +1,96 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class MDIParent1
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.MenuStrip = New System.Windows.Forms.MenuStrip()
+        Me.StatusStrip = New System.Windows.Forms.StatusStrip()
+        Me.ToolStripStatusLabel1 = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.Usuario = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.NivelAcceso = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.Licencia = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.StatusStrip.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'MenuStrip
+        '
+        Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
+        Me.MenuStrip.Name = "MenuStrip"
+        Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
+        Me.MenuStrip.TabIndex = 5
+        '
+        'StatusStrip
+        '
+        Me.StatusStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripStatusLabel1, Me.Usuario, Me.NivelAcceso, Me.Licencia})
+        Me.StatusStrip.Location = New System.Drawing.Point(0, 746)
+        Me.StatusStrip.Name = "StatusStrip"
+        Me.StatusStrip.Size = New System.Drawing.Size(1024, 22)
+        Me.StatusStrip.TabIndex = 7
+        '
+        'ToolStripStatusLabel1
+        '
+        Me.ToolStripStatusLabel1.Name = "ToolStripStatusLabel1"
+        Me.ToolStripStatusLabel1.Size = New System.Drawing.Size(50, 17)
+        Me.ToolStripStatusLabel1.Text = "Usuario:"
+        '
+        'Usuario
+        '
+        Me.Usuario.Name = "Usuario"
+        Me.Usuario.Size = New System.Drawing.Size(121, 17)
+        Me.Usuario.Text = "ToolStripStatusLabel2"
+        '
+        'NivelAcceso
+        '
+        Me.NivelAcceso.Name = "NivelAcceso"
+        Me.NivelAcceso.Size = New System.Drawing.Size(0, 17)
+        '
+        'Licencia
+        '
+        Me.Licencia.Name = "Licencia"
+        Me.Licencia.Size = New System.Drawing.Size(0, 17)
+        '
+        'MDIParent1
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(1024, 768)
+        Me.Controls.Add(Me.MenuStrip)
+        Me.Controls.Add(Me.StatusStrip)
+        Me.IsMdiContainer = True
+        Me.MainMenuStrip = Me.MenuStrip
+        Me.Name = "MDIParent1"
+        Me.Text = "DrateZo"
+        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
+        Me.StatusStrip.ResumeLayout(False)
+        Me.StatusStrip.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents MenuStrip As System.Windows.Forms.MenuStrip
+    Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Usuario As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents NivelAcceso As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Licencia As System.Windows.Forms.ToolStripStatusLabel
+
+End Class

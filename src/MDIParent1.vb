@@ -1,0 +1,8 @@
+''' <summary>
+''' Main window: holds the logged-in user, access level and licence, and opens the forms from its menu.
+''' </summary>
+Public Class MDIParent1
+    Public Web As String
+    Public Paralelo As Boolean
+
+End Class

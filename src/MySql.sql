@@ -1,0 +1,1 @@
+-- MySQL tables of the shop's web database; @WEB@ is replaced by the Web suffix in use (stubs/mariadb).

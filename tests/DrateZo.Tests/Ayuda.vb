@@ -1,0 +1,136 @@
+Imports System.Collections.Concurrent
+Imports System.Runtime.ExceptionServices
+Imports System.Threading
+Imports Mono.Data.Sqlite
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs every test on one long-lived UI thread, as the program runs its forms, and pumps its messages.
+''' </summary>
+Public Module Ui
+    Private ReadOnly Cola As New BlockingCollection(Of Action)
+    Private Hilo As Thread
+
+    Public Sub Ejecutar(Trabajo As Action)
+        If Hilo Is Nothing Then
+            Hilo = New Thread(Sub()
+                                  Dialogos.Iniciar()
+                                  For Each T In Cola.GetConsumingEnumerable()
+                                      T()
+                                  Next
+                              End Sub)
+            Hilo.IsBackground = True
+            Hilo.SetApartmentState(ApartmentState.STA)
+            Hilo.Start()
+        End If
+        Dim Fallo As Exception = Nothing
+        Dim Listo As New ManualResetEventSlim
+        Cola.Add(Sub()
+                     Try
+                         Dialogos.Vistos.Clear()
+                         Trabajo()
+                     Catch ex As Exception
+                         Fallo = ex
+                     Finally
+                         For Each F In Application.OpenForms.Cast(Of Form).ToList()
+                             F.Dispose()
+                         Next
+                         Application.DoEvents()
+                         Listo.Set()
+                     End Try
+                 End Sub)
+        Listo.Wait()
+        If Fallo IsNot Nothing Then ExceptionDispatchInfo.Capture(Fallo).Throw()
+    End Sub
+
+    ''' <summary>Pumps messages until the condition holds; fails after the given seconds.</summary>
+    Public Sub Esperar(Condicion As Func(Of Boolean), Optional Segundos As Integer = 15)
+        Dim Limite = Date.Now.AddSeconds(Segundos)
+        Do Until Condicion()
+            If Date.Now > Limite Then Throw New TimeoutException("La condición no se cumplió a tiempo")
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ''' <summary>Calls a form's event handler as its control would.</summary>
+    Public Sub Pulsar(Formulario As Object, Manejador As String, Optional Argumentos As EventArgs = Nothing)
+        Formulario.GetType().GetMethod(Manejador, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public) _
+            .Invoke(Formulario, {Formulario, If(Argumentos, EventArgs.Empty)})
+    End Sub
+
+    Public Sub Campo(Formulario As Object, Nombre As String, Valor As Object)
+        Formulario.GetType().GetField(Nombre, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(Formulario, Valor)
+    End Sub
+End Module
+
+''' <summary>
+''' Answers the modal message boxes that the forms show, and records their texts.
+''' Answers are taken in order from Respuestas; with none queued, OK (or Yes) is given.
+''' </summary>
+Public Module Dialogos
+    Public ReadOnly Vistos As New List(Of String)
+    Public ReadOnly Respuestas As New Queue(Of DialogResult)
+    Private Reloj As System.Windows.Forms.Timer
+
+    Friend Sub Iniciar()
+        Reloj = New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler Reloj.Tick, AddressOf Revisar
+        Reloj.Start()
+    End Sub
+
+    Private Sub Revisar(sender As Object, e As EventArgs)
+        For Each F In Application.OpenForms.Cast(Of Form).ToList()
+            If F.GetType().Name = "MessageBoxForm" AndAlso F.Visible Then
+                Dim Texto = F.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(F)
+                Vistos.Add(CStr(Texto))
+                Dim Botones = CType(F.GetType().GetField("msgbox_buttons", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(F), MessageBoxButtons)
+                F.DialogResult = If(Respuestas.Count > 0, Respuestas.Dequeue(),
+                                    If(Botones = MessageBoxButtons.YesNo OrElse Botones = MessageBoxButtons.YesNoCancel, DialogResult.Yes, DialogResult.OK))
+            End If
+        Next
+    End Sub
+End Module
+
+''' <summary>A database file made from src/Datos.sql, and the connections a login would prepare on it.</summary>
+Public Module Base
+    Public Function Nueva(Optional Extra As String = "") As String
+        Dim Archivo = Path.Combine(Path.GetTempPath(), "dratezo-" & Guid.NewGuid().ToString("N") & ".accdb")
+        Using Cn As New SqliteConnection("Data Source=" & Archivo)
+            Cn.Open()
+            Using Cmd As New SqliteCommand(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Datos.sql")) & ";" & Extra, Cn)
+                Cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Return Archivo
+    End Function
+
+    Public Function Conexion(Archivo As String) As Object
+        Return Activator.CreateInstance(GetType(Funcionesbd).Assembly.GetType("System.Data.OleDb.OleDbConnection"),
+                                        "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Archivo & ";Jet OLEDB:Database Password=<DB_PASSWORD>")
+    End Function
+
+    ''' <summary>Points Conn and Conn2 at the file, as LoginForm1's Load does.</summary>
+    Public Function Preparar(Optional Extra As String = "") As String
+        Dim Archivo = Nueva(Extra)
+        Funcionesbd.Conn = Conexion(Archivo)
+        Funcionesbd.Conn2 = Conexion(Archivo)
+        Return Archivo
+    End Function
+
+    Public Function Consultar(Archivo As String, Sql As String) As DataTable
+        Using Cn As New SqliteConnection("Data Source=" & Archivo)
+            Dim Tabla As New DataTable
+            Using Da As New SqliteDataAdapter(Sql, Cn)
+                Da.Fill(Tabla)
+            End Using
+            Return Tabla
+        End Using
+    End Function
+
+    Public Function Valor(Archivo As String, Sql As String) As Object
+        Dim Tabla = Consultar(Archivo, Sql)
+        Return If(Tabla.Rows.Count = 0, Nothing, Tabla.Rows(0)(0))
+    End Function
+End Module
