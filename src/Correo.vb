@@ -9,14 +9,19 @@ Public Module Correo
     ''' <summary>
     ''' Sends asunto/cuerpo from the account mailn (password mailc) to mailm, with the file adjunto when
     ''' adjuntar is True. Nothing is sent when envioInfo is "NO". The SMTP server comes from the settings;
-    ''' a pickup folder set in the .config (system.net/mailSettings) delivers on this machine instead.
+    ''' the setting CorreoCarpeta, when set, delivers into that folder on this machine instead.
     ''' </summary>
     Public Sub EnviarCorreo2(mailn As String, mailc As String, asunto As String, cuerpo As String, envioInfo As String, adjunto As String, adjuntar As Boolean, mailm As String)
         If envioInfo = "NO" Then Exit Sub
         Using Mensaje As New MailMessage(mailn, mailm, asunto, cuerpo)
             If adjuntar And adjunto <> "" Then Mensaje.Attachments.Add(New Attachment(adjunto))
             Using Cliente As New SmtpClient(My.Settings.SmtpServidor, My.Settings.SmtpPuerto)
-                Cliente.EnableSsl = Cliente.DeliveryMethod = SmtpDeliveryMethod.Network
+                If My.Settings.CorreoCarpeta <> "" Then
+                    Cliente.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory
+                    Cliente.PickupDirectoryLocation = My.Settings.CorreoCarpeta
+                Else
+                    Cliente.EnableSsl = True
+                End If
                 Cliente.Credentials = New NetworkCredential(mailn, mailc)
                 Cliente.Send(Mensaje)
             End Using

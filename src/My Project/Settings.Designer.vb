@@ -49,6 +49,15 @@ Namespace My
                 Return CType(Me("ConexionMySql"), String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("")> _
+        Public ReadOnly Property CorreoCarpeta() As String
+            Get
+                Return CType(Me("CorreoCarpeta"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 

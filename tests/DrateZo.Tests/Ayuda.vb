@@ -29,6 +29,8 @@ Public Module Ui
         Cola.Add(Sub()
                      Try
                          Dialogos.Vistos.Clear()
+                         Dialogos.Respuestas.Clear()
+                         Dialogos.Entradas.Clear()
                          Trabajo()
                      Catch ex As Exception
                          Fallo = ex
@@ -66,13 +68,16 @@ Public Module Ui
 End Module
 
 ''' <summary>
-''' Answers the modal message boxes that the forms show, and records their texts.
-''' Answers are taken in order from Respuestas; with none queued, OK (or Yes) is given.
+''' Answers the modal dialogs that the forms show, and records their texts: message boxes take their answers in order
+''' from Respuestas (with none queued, OK or Yes); InputBox and SaveFileDialog take theirs from Entradas (a text, or
+''' a file name to save as; Nothing, or none queued, cancels).
 ''' </summary>
 Public Module Dialogos
     Public ReadOnly Vistos As New List(Of String)
     Public ReadOnly Respuestas As New Queue(Of DialogResult)
+    Public ReadOnly Entradas As New Queue(Of String)
     Private Reloj As System.Windows.Forms.Timer
+    Private Const Privado = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
 
     Friend Sub Iniciar()
         Reloj = New System.Windows.Forms.Timer With {.Interval = 50}
@@ -80,15 +85,35 @@ Public Module Dialogos
         Reloj.Start()
     End Sub
 
+    Private Function Leer(Objeto As Object, Nombre As String) As Object
+        Return Objeto.GetType().GetField(Nombre, Privado).GetValue(Objeto)
+    End Function
+
     Private Sub Revisar(sender As Object, e As EventArgs)
         For Each F In Application.OpenForms.Cast(Of Form).ToList()
-            If F.GetType().Name = "MessageBoxForm" AndAlso F.Visible Then
-                Dim Texto = F.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(F)
-                Vistos.Add(CStr(Texto))
-                Dim Botones = CType(F.GetType().GetField("msgbox_buttons", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(F), MessageBoxButtons)
-                F.DialogResult = If(Respuestas.Count > 0, Respuestas.Dequeue(),
-                                    If(Botones = MessageBoxButtons.YesNo OrElse Botones = MessageBoxButtons.YesNoCancel, DialogResult.Yes, DialogResult.OK))
-            End If
+            If Not F.Visible OrElse Not F.Modal Then Continue For
+            Select Case F.GetType().Name
+                Case "MessageBoxForm"
+                    Vistos.Add(CStr(Leer(F, "msgbox_text")))
+                    Dim Botones = CType(Leer(F, "msgbox_buttons"), MessageBoxButtons)
+                    F.DialogResult = If(Respuestas.Count > 0, Respuestas.Dequeue(),
+                                        If(Botones = MessageBoxButtons.YesNo OrElse Botones = MessageBoxButtons.YesNoCancel, DialogResult.Yes, DialogResult.OK))
+                Case "DialogForm"
+                    Dim Entrada = If(Entradas.Count > 0, Entradas.Dequeue(), Nothing)
+                    Dim Dialogo = Leer(F, "owner")
+                    Vistos.Add(F.Text)
+                    If Entrada Is Nothing Then
+                        CType(Leer(Dialogo, "cancelButton"), Button).PerformClick()
+                    Else
+                        CType(Leer(Dialogo, "fileNameComboBox"), ComboBox).Text = Entrada
+                        CType(Leer(Dialogo, "openSaveButton"), Button).PerformClick()
+                    End If
+                Case "Form"
+                    Dim Entrada = If(Entradas.Count > 0, Entradas.Dequeue(), Nothing)
+                    Vistos.Add(F.Controls.OfType(Of Label)().First().Text)
+                    F.Controls.OfType(Of TextBox)().First().Text = Entrada
+                    F.Controls.OfType(Of Button)().First(Function(b) b.Text = If(Entrada Is Nothing, "Cancel", "OK")).PerformClick()
+            End Select
         Next
     End Sub
 End Module
