@@ -13,8 +13,6 @@ Imports System.Net.Http.Headers
 Partial Public Class BuscarVentas
     Inherits System.Windows.Forms.Form
 
-    Property authRequest As WSFE.FEAuthRequest
-
 
     Private Sub FactAfip2(ByVal PVta As String)
         Dim im As String = Funcionesbd.Vencimiento
@@ -108,10 +106,8 @@ Partial Public Class BuscarVentas
             ' Identifico la entidad representada
             authRequest.Cuit = CLng(CUIT)
 
-            ' Sign and Token come from Funcionesbd.l, not from Tok and Sig, so l must already hold
-            ' a ticket when the stored one has not expired.
-            authRequest.Sign = Funcionesbd.l.Sign
-            authRequest.Token = Funcionesbd.l.Token
+            authRequest.Sign = Funcionesbd.Sig
+            authRequest.Token = Funcionesbd.Tok
 
             ' Inicio de un proceso de facturación
             Dim service = New WSFE.Service()

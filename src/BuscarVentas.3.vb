@@ -6,7 +6,7 @@ Imports System.Data.OleDb
 Partial Public Class BuscarVentas
     Inherits System.Windows.Forms.Form
 
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
         If CheckBox1.Checked = True Then
             ' Level 3 users cannot open the date range, so the pickers keep today's date set on
             ' load.
@@ -84,7 +84,7 @@ Partial Public Class BuscarVentas
         DataGridView2.AutoResizeColumns()
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' With no filter ticked there would be nothing after "where", so the search does not run.
         If CheckBox1.Checked = False And CheckBox2.Checked = False And CheckBox3.Checked = False Then Exit Sub
         SQL = "Select * from CVentas where "
@@ -170,7 +170,7 @@ Partial Public Class BuscarVentas
         TxtPromVen.Text = "$" + FormatNumber(Totales(0) / Cant, 2)
     End Sub
 
-    Private Sub CheckBox3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox3.CheckedChanged
         If CheckBox3.Checked = True Then
             Campo2.Enabled = True
             Dato2.Enabled = True
@@ -180,7 +180,7 @@ Partial Public Class BuscarVentas
         End If
     End Sub
 
-    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Me.Close()
     End Sub
 

@@ -3,7 +3,7 @@ Imports System.Data.OleDb
 Partial Public Class BuscarVentas
     Inherits System.Windows.Forms.Form
 
-    Private Sub Button8_Click(sender As Object, e As EventArgs)
+    Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         Try
             Dim saveFileDialog As New SaveFileDialog With {
                 .Filter = "Excel Workbook (*.xlsx)|*.xlsx",
@@ -45,20 +45,20 @@ Partial Public Class BuscarVentas
         End Try
     End Sub
 
-    Private Sub Dato1_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub Dato1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Dato1.KeyPress
         ' Chr(13) is Enter. The sender passed on is the text box, not a button.
         If e.KeyChar = Chr(13) Then
             Button1_Click(sender, e)
         End If
     End Sub
 
-    Private Sub Dato2_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub Dato2_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Dato2.KeyPress
         If e.KeyChar = Chr(13) Then
             Button1_Click(sender, e)
         End If
     End Sub
 
-    Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
         ' A double-click on the column header gives RowIndex -1.
         If e.RowIndex = -1 Then
             Exit Sub
@@ -129,12 +129,12 @@ Partial Public Class BuscarVentas
         TxtObservaciones.Text = Ds.Tables("Tabla").Rows(0)("Observaciones").ToString
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs)
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         ' Hiding the panel keeps its values until the next double-click overwrites them.
         GroupBox4.Visible = False
     End Sub
 
-    Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
 
     End Sub
 End Class

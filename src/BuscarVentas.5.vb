@@ -14,7 +14,7 @@ Partial Public Class BuscarVentas
     ''' and log of each line, then the local deletes and the customer balance. Every early exit
     ''' happens before the local deletes, so local sale data stays as it was.
     ''' </summary>
-    Private Sub Button2_Click(sender As Object, e As EventArgs)
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
 
         Dim Pregunta As String
         Dim Entrada As Integer
@@ -511,8 +511,8 @@ Partial Public Class BuscarVentas
                                         Articulo = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, 20)
                                         PrecioCodigo = DataGridView2.Item(4, I1).Value.ToString
                                         PrecioItem = DataGridView2.Item(8, I1).Value.ToString
-                                        PrecioItem.Replace(".", "")
-                                        PrecioItem.Replace(",", ".")
+                                        PrecioItem = PrecioItem.Replace(".", "")
+                                        PrecioItem = PrecioItem.Replace(",", ".")
                                         prn.ImprimirItem(Articulo, PrecioCodigo, PrecioItem, 21)
 
                                         Total = Total + (CDbl(DataGridView2.Item(4, I1).Value) * CDbl(DataGridView2.Item(8, I1).Value))
@@ -527,8 +527,8 @@ Partial Public Class BuscarVentas
                                 Total = Total - importedesc
                                 Dim importedesccod As String
                                 importedesccod = importedesc
-                                importedesccod.Replace(".", "")
-                                importedesccod.Replace(",", ".")
+                                importedesccod = importedesccod.Replace(".", "")
+                                importedesccod = importedesccod.Replace(",", ".")
                                 prn.DevolucionDescuento("Descuento", importedesccod, 21, 0, True, TiposDeDescuentos.DESCUENTO_RECARGO)
 
                             End If
@@ -539,8 +539,8 @@ Partial Public Class BuscarVentas
                                 Total = Total + importerec
                                 Dim importereccod As String
                                 importereccod = importerec
-                                importereccod.Replace(".", "")
-                                importereccod.Replace(",", ".")
+                                importereccod = importereccod.Replace(".", "")
+                                importereccod = importereccod.Replace(",", ".")
                                 prn.DevolucionDescuento("Recargo", importereccod, 21, 0, False, TiposDeDescuentos.DESCUENTO_RECARGO)
 
                             End If
@@ -551,8 +551,8 @@ Partial Public Class BuscarVentas
                                 Total = Total - importedesc
                                 Dim importedescod As String
                                 importedescod = importedesc
-                                importedescod.Replace(".", "")
-                                importedescod.Replace(",", ".")
+                                importedescod = importedescod.Replace(".", "")
+                                importedescod = importedescod.Replace(",", ".")
                                 prn.DevolucionDescuento("Descuento", importedescod, 21, 0, True, TiposDeDescuentos.DESCUENTO_RECARGO)
 
                             End If
@@ -564,8 +564,8 @@ Partial Public Class BuscarVentas
                                 Total = Total + importerec
                                 Dim importereccod As String
                                 importereccod = importerec
-                                importereccod.Replace(".", "")
-                                importereccod.Replace(",", ".")
+                                importereccod = importereccod.Replace(".", "")
+                                importereccod = importereccod.Replace(",", ".")
                                 prn.DevolucionDescuento("Recargo", importereccod, 21, 0, False, TiposDeDescuentos.DESCUENTO_RECARGO)
 
                             End If
@@ -573,8 +573,8 @@ Partial Public Class BuscarVentas
 
                             Dim importereccod1 As String
                             importereccod1 = TotFinal.Text
-                            importereccod1.Replace(".", "")
-                            importereccod1.Replace(",", ".")
+                            importereccod1 = importereccod1.Replace(".", "")
+                            importereccod1 = importereccod1.Replace(",", ".")
 
                             Dim Pagodev As Integer
 
@@ -654,7 +654,7 @@ Partial Public Class BuscarVentas
 
                             If DataGridView2.Rows.Count > 0 Then
                                 For I1 = 0 To DataGridView2.Rows.Count - 1
-                                    Dim item30mls As HasarImpresoraFiscalRG3561.RespuestaImprimirItem = hasar.ImprimirItem(DataGridView2.Item(3, I1).Value.ToString(), DataGridView2.Item(4, I1).Value.ToString(), DataGridView2.Item(8, I1).Value.ToString(), HasarImpresoraFiscalRG3561.CondicionesIVA.RESPONSABLE_INSCRIPTO, 21, HasarImpresoraFiscalRG3561.ModosDeMonto.SIN_AJUSTE, HasarImpresoraFiscalRG3561.ModosDeImpuestosInternos.PRECIO_CON_INCLUIDOS, 0, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, HasarImpresoraFiscalRG3561.ModosDePrecio.BASE, 1, DataGridView2.Item(1, I1).Value.ToString(), "01", HasarImpresoraFiscalRG3561.UnidadesMedida.U)
+                                    Dim item30mls As HasarImpresoraFiscalRG3561.RespuestaImprimirItem = hasar.ImprimirItem(DataGridView2.Item(3, I1).Value.ToString(), DataGridView2.Item(4, I1).Value.ToString(), DataGridView2.Item(8, I1).Value.ToString(), HasarImpresoraFiscalRG3561.CondicionesIVA.RESPONSABLE_INSCRIPTO, 21, HasarImpresoraFiscalRG3561.ModosDeMonto.SIN_AJUSTE, HasarImpresoraFiscalRG3561.ModosDeImpuestosInternos.PRECIO_CON_INCLUIDOS, 0, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, HasarImpresoraFiscalRG3561.ModosDePrecio.BASE, 1, DataGridView2.Item(2, I1).Value.ToString(), "01", HasarImpresoraFiscalRG3561.UnidadesMedida.U)
                                     Total = Total + (CDbl(DataGridView2.Item(4, I1).Value) * CDbl(DataGridView2.Item(8, I1).Value))
                                 Next
                             End If

@@ -99,8 +99,8 @@ Partial Public Class BuscarVentas
         Try
             authRequest = New FEAuthRequest
             authRequest.Cuit = cuit
-            authRequest.Sign = Funcionesbd.l.Sign
-            authRequest.Token = Funcionesbd.l.Token
+            authRequest.Sign = Funcionesbd.Sig
+            authRequest.Token = Funcionesbd.Tok
 
             ' Instanciacion de WS AFIP
             Service = New WSFE.Service

@@ -286,7 +286,7 @@ Partial Public Class BuscarVentas
     End Sub
 
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs)
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         IdVenta.Text = IdVenta.Text + 1
         Llenar2("Select * from ventas where IdVenta like '" & IdVenta.Text & "'")
         Dim DSs As DataSet
@@ -366,7 +366,7 @@ Partial Public Class BuscarVentas
 
     End Sub
 
-    Private Sub Button5_Click(sender As Object, e As EventArgs)
+    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
         IdVenta.Text = IdVenta.Text - 1
         Llenar2("Select * from ventas where IdVenta like '" & IdVenta.Text & "'")
         Dim DSs As DataSet

@@ -306,17 +306,20 @@ Partial Public Class BuscarVentas
 
 
     Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
+        If Me.CheckBox1.Checked = False And Me.CheckBox2.Checked = False And Me.CheckBox3.Checked = False Then Exit Sub
         SQL = "Select * from CVentas where "
 
         If Me.CheckBox1.Checked = True Then
             SQL = SQL & "ventas.Fecha >= #" & Format(Me.DateTimePicker1.Value, "MM\/dd\/yyyy") & "# and "
-            SQL = SQL & "ventas.Fecha <= #" & Format(Me.DateTimePicker2.Value, "MM\/dd\/yyyy") & "# and "
+            SQL = SQL & "ventas.Fecha <= #" & Format(Me.DateTimePicker2.Value, "MM\/dd\/yyyy") & "#"
         End If
         If Me.CheckBox2.Checked = True Then
+            If Me.CheckBox1.Checked = True Then SQL = SQL & " and "
             SQL = SQL & Me.Campo1.Text & " like ? "
         End If
         If Me.CheckBox3.Checked = True Then
-            SQL = SQL & "and " & Me.Campo2.Text & " like ? "
+            If Me.CheckBox1.Checked = True Or Me.CheckBox2.Checked = True Then SQL = SQL & " and "
+            SQL = SQL & Me.Campo2.Text & " like ? "
         End If
 
         SQL = SQL & " Order by IdVenta"

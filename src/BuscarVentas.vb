@@ -136,11 +136,6 @@ Partial Class BuscarVentas
     ''' driver entry point declared below.
     ''' </summary>
     Public g_lngPort As Long
-    ''' <summary>
-    ''' Being WithEvents, assigning a new printer object moves its Handles-bound handlers to that
-    ''' instance; while this is Nothing, no handler runs.
-    ''' </summary>
-    Private WithEvents hasar As hfl.argentina.HasarImpresoraFiscalRG3561
     Dim resp As hfl.argentina.HasarImpresoraFiscalRG3561.RespuestaConsultarVersion
     ''' <summary>
     ''' Printer type, address, port and speed are kept as text. Velocidad must be converted to
