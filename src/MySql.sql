@@ -1,1 +1,43 @@
 -- MySQL tables of the shop's web database; @WEB@ is replaced by the Web suffix in use (stubs/mariadb).
+
+-- Web copies of the sale lines and payments (Access Ventas and PagoVentas), one row a line / a sale. BuscarVentas
+-- deletes a cancelled sale from both and rewrites the payment when it is changed.
+CREATE TABLE IF NOT EXISTS ventas@WEB@ (
+    IdVenta INT,
+    Fecha VARCHAR(30),
+    IdProducto VARCHAR(50),
+    Descripcion VARCHAR(255),
+    Cantidad INT,
+    Precio DECIMAL(14,2),
+    Descuento DECIMAL(14,2),
+    Recargo DECIMAL(14,2),
+    PrecioVta DECIMAL(14,2),
+    TipoVenta VARCHAR(50),
+    Usuario VARCHAR(50),
+    Cliente VARCHAR(50)
+);
+CREATE TABLE IF NOT EXISTS pagoventas@WEB@ (
+    IdVenta INT,
+    Fecha VARCHAR(30),
+    Hora VARCHAR(20),
+    TotalVta DECIMAL(14,2),
+    TotalDescuento DECIMAL(14,2),
+    TotalRecargo DECIMAL(14,2),
+    ImporteDescuento DECIMAL(14,2),
+    ImporteRecargo DECIMAL(14,2),
+    TotalFinal DECIMAL(14,2),
+    PagoEfectivo DECIMAL(14,2),
+    PagoTarjeta DECIMAL(14,2),
+    PagoMercadoPago DECIMAL(14,2),
+    TipoTarjeta VARCHAR(50),
+    TipoFact VARCHAR(20),
+    NumeroFact VARCHAR(30),
+    EntidadTarjeta VARCHAR(255),
+    CuponTarjeta VARCHAR(255),
+    CuotasTarjeta VARCHAR(255),
+    ComentariosMP VARCHAR(255),
+    Observaciones VARCHAR(255)
+);
+-- The shop's server takes table names in any case; MariaDB here tells them apart, so the spelling "PagoVentas" that
+-- "Aplicar" writes reaches the same rows through this view.
+CREATE OR REPLACE VIEW PagoVentas@WEB@ AS SELECT * FROM pagoventas@WEB@;
