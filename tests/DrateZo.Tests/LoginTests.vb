@@ -56,10 +56,13 @@ Public Class LoginTests
         IniciarApi()
         Ui.Ejecutar(Sub()
                         Dim Archivo = Base.Nueva()
+                        Dim Modelo = Base.Nueva()
                         File.WriteAllText(Config, Archivo)
+                        File.WriteAllText(ArchivoParalelo, Modelo)
                         Global.DrateZo.My.MyProject.Forms.LoginForm1.Show()
                         Esperar(Function() Vistos.Contains("Error de licencia. Consultar Administrador"))
                         Assert.Equal("NO", Base.Valor(Archivo, "SELECT Activo FROM Parametros"))
+                        Assert.Equal("SI", Base.Valor(Modelo, "SELECT Activo FROM Parametros"))
                     End Sub)
     End Sub
 
