@@ -8,6 +8,7 @@ Public Module Funcionesbd
     Public Conn2 As OleDbConnection
     Public SQL As String
     Public PasswordStock As String
+    Public cmd As New OleDbCommand
 
     ''' <summary>Runs SQL as a non-query on Conn.</summary>
     Public Sub Conectarse()

@@ -28,15 +28,37 @@ Partial Class MDIParent1
         Me.Usuario = New System.Windows.Forms.ToolStripStatusLabel()
         Me.NivelAcceso = New System.Windows.Forms.ToolStripStatusLabel()
         Me.Licencia = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.MySqlToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.GoogleDriveToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReporteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuStrip
         '
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MySqlToolStripMenuItem, Me.GoogleDriveToolStripMenuItem, Me.ReporteToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
         Me.MenuStrip.TabIndex = 5
+        '
+        'MySqlToolStripMenuItem
+        '
+        Me.MySqlToolStripMenuItem.Name = "MySqlToolStripMenuItem"
+        Me.MySqlToolStripMenuItem.Size = New System.Drawing.Size(84, 20)
+        Me.MySqlToolStripMenuItem.Text = "MySql Datos"
+        '
+        'GoogleDriveToolStripMenuItem
+        '
+        Me.GoogleDriveToolStripMenuItem.Name = "GoogleDriveToolStripMenuItem"
+        Me.GoogleDriveToolStripMenuItem.Size = New System.Drawing.Size(107, 20)
+        Me.GoogleDriveToolStripMenuItem.Text = "Generar BackUp"
+        '
+        'ReporteToolStripMenuItem
+        '
+        Me.ReporteToolStripMenuItem.Name = "ReporteToolStripMenuItem"
+        Me.ReporteToolStripMenuItem.Size = New System.Drawing.Size(60, 20)
+        Me.ReporteToolStripMenuItem.Text = "Reporte"
         '
         'StatusStrip
         '
@@ -92,5 +114,8 @@ Partial Class MDIParent1
     Friend WithEvents Usuario As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents NivelAcceso As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents Licencia As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents MySqlToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GoogleDriveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReporteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

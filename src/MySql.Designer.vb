@@ -69,7 +69,7 @@ Partial Class MySql
         '
         'Button4
         '
-        Me.Button4.Location = New System.Drawing.Point(657, 248)
+        Me.Button4.Location = New System.Drawing.Point(12, 372)
         Me.Button4.Name = "Button4"
         Me.Button4.Size = New System.Drawing.Size(169, 105)
         Me.Button4.TabIndex = 3
@@ -78,7 +78,7 @@ Partial Class MySql
         '
         'Button5
         '
-        Me.Button5.Location = New System.Drawing.Point(657, 249)
+        Me.Button5.Location = New System.Drawing.Point(187, 372)
         Me.Button5.Name = "Button5"
         Me.Button5.Size = New System.Drawing.Size(169, 105)
         Me.Button5.TabIndex = 4
@@ -114,7 +114,7 @@ Partial Class MySql
         '
         'Button9
         '
-        Me.Button9.Location = New System.Drawing.Point(657, 249)
+        Me.Button9.Location = New System.Drawing.Point(657, 359)
         Me.Button9.Name = "Button9"
         Me.Button9.Size = New System.Drawing.Size(165, 104)
         Me.Button9.TabIndex = 8

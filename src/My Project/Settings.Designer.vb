@@ -58,6 +58,15 @@ Namespace My
                 Return CType(Me("CorreoCarpeta"), String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("GoogleDrive")> _
+        Public ReadOnly Property GoogleDriveCarpeta() As String
+            Get
+                Return CType(Me("GoogleDriveCarpeta"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
