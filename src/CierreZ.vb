@@ -327,10 +327,6 @@ Public Class CierreZ
 
                 Dim lngCerrar As Long
                 lngCerrar = g_objIFiscal.IF_CLOSE()
-                ' Close does not return from this handler. Execution carries on into the mail
-                ' export below, so the export runs after an EPSON 1GEN, HASAR 1GEN or HASAR 2GEN
-                ' close as well.
-                Me.Close()
             End If
 
             If Impresora = "HASAR 1GEN" Then
@@ -349,7 +345,6 @@ Public Class CierreZ
                     Else
                         HasarDD.ReporteX()
                     End If
-                    Me.Close()
 
                 Catch ex As Exception
                     MsgBox("Error en Impresión Fiscal", MsgBoxStyle.Critical, "ERROR conexión...")
@@ -397,8 +392,6 @@ Public Class CierreZ
                     Dim res As hfl.argentina.HasarImpresoraFiscalRG3561.RespuestaCerrarJornadaFiscal = hasar.CerrarJornadaFiscal(hfl.argentina.HasarImpresoraFiscalRG3561.TipoReporte.REPORTE_X)
                     Dim cerrarX As hfl.argentina.HasarImpresoraFiscalRG3561.CerrarJornadaFiscalX = res.X
                 End If
-
-                Me.Close()
 
             End If
 

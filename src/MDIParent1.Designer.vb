@@ -28,15 +28,23 @@ Partial Class MDIParent1
         Me.Usuario = New System.Windows.Forms.ToolStripStatusLabel()
         Me.NivelAcceso = New System.Windows.Forms.ToolStripStatusLabel()
         Me.Licencia = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.CierreZToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuStrip
         '
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CierreZToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
         Me.MenuStrip.TabIndex = 5
+        '
+        'CierreZToolStripMenuItem
+        '
+        Me.CierreZToolStripMenuItem.Name = "CierreZToolStripMenuItem"
+        Me.CierreZToolStripMenuItem.Size = New System.Drawing.Size(64, 20)
+        Me.CierreZToolStripMenuItem.Text = "Cierre Z"
         '
         'StatusStrip
         '
@@ -92,5 +100,6 @@ Partial Class MDIParent1
     Friend WithEvents Usuario As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents NivelAcceso As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents Licencia As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents CierreZToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

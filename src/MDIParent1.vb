@@ -5,4 +5,8 @@ Public Class MDIParent1
     Public Web As String
     Public Paralelo As Boolean
 
+    Private Sub CierreZToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CierreZToolStripMenuItem.Click
+        CierreZ.Show()
+    End Sub
+
 End Class
