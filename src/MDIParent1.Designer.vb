@@ -31,12 +31,13 @@ Partial Class MDIParent1
         Me.MySqlToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.GoogleDriveToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReporteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CierreZToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuStrip
         '
-        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MySqlToolStripMenuItem, Me.GoogleDriveToolStripMenuItem, Me.ReporteToolStripMenuItem})
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MySqlToolStripMenuItem, Me.GoogleDriveToolStripMenuItem, Me.ReporteToolStripMenuItem, Me.CierreZToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
@@ -59,6 +60,11 @@ Partial Class MDIParent1
         Me.ReporteToolStripMenuItem.Name = "ReporteToolStripMenuItem"
         Me.ReporteToolStripMenuItem.Size = New System.Drawing.Size(60, 20)
         Me.ReporteToolStripMenuItem.Text = "Reporte"
+        'CierreZToolStripMenuItem
+        '
+        Me.CierreZToolStripMenuItem.Name = "CierreZToolStripMenuItem"
+        Me.CierreZToolStripMenuItem.Size = New System.Drawing.Size(64, 20)
+        Me.CierreZToolStripMenuItem.Text = "Cierre Z"
         '
         'StatusStrip
         '
@@ -117,5 +123,6 @@ Partial Class MDIParent1
     Friend WithEvents MySqlToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents GoogleDriveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReporteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CierreZToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

@@ -19,4 +19,9 @@ Public Class MDIParent1
         Reporte.MdiParent = Me
         Reporte.Show()
     End Sub
+
+    Private Sub CierreZToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CierreZToolStripMenuItem.Click
+        CierreZ.Show()
+    End Sub
+
 End Class
