@@ -8,6 +8,7 @@ Public Module Funcionesbd
     Public Conn2 As OleDbConnection
     Public SQL As String
     Public PasswordStock As String
+    Public Cli As String
 
     ''' <summary>Runs SQL as a non-query on Conn.</summary>
     Public Sub Conectarse()

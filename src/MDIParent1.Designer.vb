@@ -28,15 +28,51 @@ Partial Class MDIParent1
         Me.Usuario = New System.Windows.Forms.ToolStripStatusLabel()
         Me.NivelAcceso = New System.Windows.Forms.ToolStripStatusLabel()
         Me.Licencia = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.ModStockToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerStockToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.StockDepositoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.IngProductoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ClienteLogActToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuStrip
         '
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ModStockToolStripMenuItem, Me.VerStockToolStripMenuItem, Me.StockDepositoToolStripMenuItem, Me.IngProductoToolStripMenuItem, Me.ClienteLogActToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
         Me.MenuStrip.TabIndex = 5
+        '
+        'ModStockToolStripMenuItem
+        '
+        Me.ModStockToolStripMenuItem.Name = "ModStockToolStripMenuItem"
+        Me.ModStockToolStripMenuItem.Size = New System.Drawing.Size(117, 20)
+        Me.ModStockToolStripMenuItem.Text = "Modificar Stock"
+        '
+        'VerStockToolStripMenuItem
+        '
+        Me.VerStockToolStripMenuItem.Name = "VerStockToolStripMenuItem"
+        Me.VerStockToolStripMenuItem.Size = New System.Drawing.Size(75, 20)
+        Me.VerStockToolStripMenuItem.Text = "Ver Stock"
+        '
+        'StockDepositoToolStripMenuItem
+        '
+        Me.StockDepositoToolStripMenuItem.Name = "StockDepositoToolStripMenuItem"
+        Me.StockDepositoToolStripMenuItem.Size = New System.Drawing.Size(110, 20)
+        Me.StockDepositoToolStripMenuItem.Text = "Stock Deposito"
+        '
+        'IngProductoToolStripMenuItem
+        '
+        Me.IngProductoToolStripMenuItem.Name = "IngProductoToolStripMenuItem"
+        Me.IngProductoToolStripMenuItem.Size = New System.Drawing.Size(166, 20)
+        Me.IngProductoToolStripMenuItem.Text = "Ingreso Nuevo Producto"
+        '
+        'ClienteLogActToolStripMenuItem
+        '
+        Me.ClienteLogActToolStripMenuItem.Name = "ClienteLogActToolStripMenuItem"
+        Me.ClienteLogActToolStripMenuItem.Size = New System.Drawing.Size(89, 20)
+        Me.ClienteLogActToolStripMenuItem.Text = "Cliente Log"
         '
         'StatusStrip
         '
@@ -92,5 +128,10 @@ Partial Class MDIParent1
     Friend WithEvents Usuario As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents NivelAcceso As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents Licencia As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ModStockToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerStockToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StockDepositoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents IngProductoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClienteLogActToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class
