@@ -2,7 +2,7 @@ Imports System.Data.OleDb
 
 ''' <summary>
 ''' Picks a customer: lists the Clientes rows, and a double-click sets the global Cli to its CodCliente.
-''' Closed without a choice, Cli stays "".
+''' Closed without a choice (Cancelar, Esc), Cli stays "".
 ''' </summary>
 Public Class Clientes
 

@@ -6,19 +6,19 @@ Imports ClosedXML.Excel
 ''' culture, and MDIParent1 shown with its user and access level. Also answers the program's own dialogs
 ''' (Password, Clientes), which Dialogos does not know.
 ''' </summary>
-Public Module Sesion
-    Public Const Productos = "INSERT INTO Productos (IdProducto, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional, PrecioRalvaTix, CantStock, ControlaStock) VALUES " &
+Public MustInherit Class DesdeElMenu
+    Protected Const Productos = "INSERT INTO Productos (IdProducto, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional, PrecioRalvaTix, CantStock, ControlaStock) VALUES " &
         "('A1', '7790001', 'Tornillo', '100', '80', '50', '10', 'SI'), ('B2', '7790002', 'Tuerca', '40', '30', '20', '5', 'SI'), " &
         "('C3', '7790003', 'Arandela', '10', '8', '4', '3', 'NO'), ('D4', '7790004', 'Clavo', '0', '0', '1', '7', 'SI');" &
         "INSERT INTO Usuarios (Usuario, Contraseña, Perfil) VALUES ('ana', 'clave1', '1'), ('Stock', 'st0ck', '3');"
 
-    Public ReadOnly Property Principal As MDIParent1
+    Protected Shared ReadOnly Property Principal As MDIParent1
         Get
             Return Global.DrateZo.My.MyProject.Forms.MDIParent1
         End Get
     End Property
 
-    Public Function Ingresar(Nivel As String, Optional Extra As String = "") As String
+    Protected Shared Function Ingresar(Nivel As String, Optional Extra As String = "") As String
         Dim ci As New CultureInfo("es-ES")
         ci.DateTimeFormat.ShortDatePattern = "dd/MM/yyyy"
         Threading.Thread.CurrentThread.CurrentCulture = ci
@@ -30,7 +30,7 @@ Public Module Sesion
     End Function
 
     ''' <summary>Runs Accion on the first visible T once it opens (a modal dialog shown by the next call).</summary>
-    Public Sub Responder(Of T As Form)(Accion As Action(Of T))
+    Protected Shared Sub Responder(Of T As Form)(Accion As Action(Of T))
         Dim Reloj As New System.Windows.Forms.Timer With {.Interval = 50}
         AddHandler Reloj.Tick, Sub()
                                    Dim F = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
@@ -41,39 +41,40 @@ Public Module Sesion
         Reloj.Start()
     End Sub
 
-    Public Function Abierto(Of T As Form)() As T
+    Protected Shared Function Abierto(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().FirstOrDefault()
     End Function
 
-    Public Function Enter() As KeyPressEventArgs
+    Protected Shared Function Enter() As KeyPressEventArgs
         Return New KeyPressEventArgs(ChrW(13))
     End Function
 
-    Public Function Celda(Columna As Integer, Fila As Integer) As DataGridViewCellEventArgs
+    Protected Shared Function Celda(Columna As Integer, Fila As Integer) As DataGridViewCellEventArgs
         Return New DataGridViewCellEventArgs(Columna, Fila)
     End Function
 
-    Public Function Grilla(G As DataGridView, Columna As Integer) As String()
+    Protected Shared Function Grilla(G As DataGridView, Columna As Integer) As String()
         Return G.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(Columna).Value)).ToArray()
     End Function
 
-    Public Function Hoja(Archivo As String) As String()
+    Protected Shared Function Hoja(Archivo As String) As String()
         Using Libro As New XLWorkbook(Archivo)
             Return Libro.Worksheet(1).RowsUsed().Select(Function(r) String.Join("|", r.Cells(1, r.LastCellUsed().Address.ColumnNumber).Select(Function(c) c.GetString()))).ToArray()
         End Using
     End Function
-End Module
+End Class
 
 ''' <summary>ModStock (stock intake) behind the Password dialog, VerStock, StockDeposito and IngProducto.</summary>
 Public Class StockTests
+    Inherits DesdeElMenu
     Implements IDisposable
 
     Private ReadOnly Carpeta As String = Path.Combine(Path.GetTempPath(), "dratezo-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Anterior As String = Environment.CurrentDirectory
 
     Public Sub New()
-        ' Under Mono 6.8, MONO_IOMAP turns C:\descargas\x into C:/descargas/x under the current folder: the
-        ' program runs here in a folder of its own that holds it. Mail lands in Carpeta\correo.
+        ' MONO_IOMAP (Mono 6.8) maps no drive: the code's C:\descargas\x is C:/descargas/x under the current
+        ' folder. Each test runs in a folder of its own that has it; mail lands in its folder correo.
         Directory.CreateDirectory(Path.Combine(Carpeta, "C:", "descargas"))
         Directory.CreateDirectory(Path.Combine(Carpeta, "correo"))
         Environment.CurrentDirectory = Carpeta
@@ -82,7 +83,7 @@ Public Class StockTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.CurrentDirectory = Anterior
-        ' rm: Mono maps the folder named C:\descargas, that the program makes there, to another name.
+        ' rm: Directory.Delete cannot remove the folder literally named C:\descargas that the program makes here.
         Diagnostics.Process.Start("rm", "-rf """ & Carpeta & """").WaitForExit()
     End Sub
 
@@ -131,6 +132,7 @@ Public Class StockTests
                         Dim Correo = File.ReadAllText(Directory.GetFiles(Path.Combine(Carpeta, "correo")).Single())
                         Assert.Contains("To: duenio@ejemplo.com", Correo)
                         Assert.Contains("Subject: Envio Automatico DrateZo", Correo)
+                        Assert.Contains("Ingreso de Stock - " & Date.Today.ToString("dd/MM/yyyy") & " Tienda Uno", Correo)
                         Assert.Contains("StockIngreso.xlsx", Correo)
                     End Sub)
     End Sub
@@ -237,6 +239,8 @@ Public Class StockTests
                         Assert.Equal({"A1", "B2", "C3", "D4"}, Grilla(F.DataGridView2, 0))
                         F.TextBox3.Text = "tuer"
                         Assert.Equal({"B2"}, Grilla(F.DataGridView2, 0))
+                        Pulsar(F, "DataGridView2_CellDoubleClick", Celda(2, -1))
+                        Assert.True(F.GroupBox1.Visible)
                         Pulsar(F, "DataGridView2_CellDoubleClick", Celda(2, 0))
                         Assert.False(F.GroupBox1.Visible)
                         Assert.Equal({"B2"}, Grilla(F.DataGridView1, 0))
