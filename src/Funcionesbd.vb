@@ -8,6 +8,12 @@ Public Module Funcionesbd
     Public Conn2 As OleDbConnection
     Public SQL As String
     Public PasswordStock As String
+    ' The WSAA login for the electronic invoices and its ticket; Vencimiento is the ticket's expiry in sortable "s"
+    ' text, compared as text with Now.ToString("s").
+    Public l As LoginClass
+    Public Tok As String
+    Public Sig As String
+    Public Vencimiento As String
 
     ''' <summary>Runs SQL as a non-query on Conn.</summary>
     Public Sub Conectarse()

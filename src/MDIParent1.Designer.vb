@@ -28,15 +28,23 @@ Partial Class MDIParent1
         Me.Usuario = New System.Windows.Forms.ToolStripStatusLabel()
         Me.NivelAcceso = New System.Windows.Forms.ToolStripStatusLabel()
         Me.Licencia = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.NotaDebitoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuStrip
         '
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NotaDebitoToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
         Me.MenuStrip.TabIndex = 5
+        '
+        'NotaDebitoToolStripMenuItem
+        '
+        Me.NotaDebitoToolStripMenuItem.Name = "NotaDebitoToolStripMenuItem"
+        Me.NotaDebitoToolStripMenuItem.Size = New System.Drawing.Size(104, 20)
+        Me.NotaDebitoToolStripMenuItem.Text = "Nota de Débito"
         '
         'StatusStrip
         '
@@ -92,5 +100,6 @@ Partial Class MDIParent1
     Friend WithEvents Usuario As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents NivelAcceso As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents Licencia As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents NotaDebitoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

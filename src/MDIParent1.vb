@@ -5,4 +5,9 @@ Public Class MDIParent1
     Public Web As String
     Public Paralelo As Boolean
 
+    Private Sub NotaDebitoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NotaDebitoToolStripMenuItem.Click
+        NotaDebito.MdiParent = Me
+        NotaDebito.Show()
+    End Sub
+
 End Class

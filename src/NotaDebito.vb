@@ -16,7 +16,7 @@ Public Class NotaDebito
     Dim Fdatos(7) As String
     Dim F As New Factura
     Dim NotaCredito As Boolean
-    Dim url As String = "https://wsaa.afip.gov.ar/ws/services/LoginCms?wsdl"
+    Dim url As String = My.Settings.RalvaTix_ar_gov_afip_wsaa_LoginCMSService
 
 
     Private Sub NotaDebito_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -102,10 +102,10 @@ Public Class NotaDebito
 
             authRequest = New WSFE.FEAuthRequest
             authRequest.Cuit = CLng(cde)
-            authRequest.Sign = l.Sign
-            authRequest.Token = l.Token
+            authRequest.Sign = Sig
+            authRequest.Token = Tok
             serv = New WSFE.Service
-            serv.Url = "https://servicios1.afip.gov.ar/wsfev1/service.asmx?WSDL"
+            serv.Url = My.Settings.DrateZo_WSFE_Service
             serv.ClientCertificates.Add(l.certificado)
             Dim eCabReq As New WSFE.FECAERequest
             Dim cabReq As New WSFE.FECAECabRequest
@@ -120,6 +120,7 @@ Public Class NotaDebito
                 .DocTipo = CInt(cT)
                 .DocNro = Long.Parse(cN)
                 .CondicionIVAReceptorId = CondIva
+                .CondicionIVAReceptorIdSpecified = True
                 CompAsoc.Cuit = cde
                 CompAsoc.Nro = txtNumNotaCred.Text
                 CompAsoc.PtoVta = PVta
@@ -286,7 +287,8 @@ Public Class NotaDebito
         Dim filename As String = DatosFiscales(1) & "007" & PVta & N & ".pdf"
         Dim archivo As String = Application.StartupPath & "\Facturas\" & filename
         Dim doc As Document = New Document(PageSize.A4, 72, 72, 72, 72)
-        ImpFactura.Pdfw = PdfWriter.GetInstance(doc, New FileStream(archivo, FileMode.Create, FileAccess.Write, FileShare.None))
+        Dim salida As New FileStream(archivo, FileMode.Create, FileAccess.Write, FileShare.None)
+        ImpFactura.Pdfw = PdfWriter.GetInstance(doc, salida)
 
         doc.Open()
         ImpFactura.Cb = ImpFactura.Pdfw.DirectContent
@@ -329,7 +331,7 @@ Public Class NotaDebito
             Neto = FormatNumber(CDbl(txtImporteTotal.Text) / 1.21, 2)
             Iva = FormatNumber(CDbl(txtImporteTotal.Text) - CDbl(Neto), 2)
             ImpFactura.ImpresionEncabezado("Nota de Debito B", "007", N, Date.Now.ToShortDateString.ToString)
-            Dim Tipocbt As Integer = 8
+            Dim Tipocbt As Integer = 7
             ImpFactura.ImpresionTotales("Factura B", Neto, Iva, txtImporteTotal.Text, "NO", "", "NO")
             N = Fdatos(4)
             N = N.Replace("*", "")
@@ -405,10 +407,16 @@ Public Class NotaDebito
 
         Next
         doc.Close()
+        ' iTextSharp.LGPLv2.Core leaves the stream open when the document closes.
+        salida.Close()
         ImpFactura.Pdfw = Nothing
         doc = Nothing
 
-        Process.Start(archivo)
+        Try
+            Process.Start(archivo)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click

@@ -58,6 +58,24 @@ Namespace My
                 Return CType(Me("CorreoCarpeta"), String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://wsaa.afip.gov.ar/ws/services/LoginCms")> _
+        Public ReadOnly Property RalvaTix_ar_gov_afip_wsaa_LoginCMSService() As String
+            Get
+                Return CType(Me("RalvaTix_ar_gov_afip_wsaa_LoginCMSService"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://servicios1.afip.gov.ar/wsfev1/service.asmx")> _
+        Public ReadOnly Property DrateZo_WSFE_Service() As String
+            Get
+                Return CType(Me("DrateZo_WSFE_Service"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
