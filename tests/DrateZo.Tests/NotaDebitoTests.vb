@@ -40,6 +40,9 @@ Public Class NotaDebitoTests
         For Each Archivo In Pdfs
             File.Delete(Archivo)
         Next
+        For Each Carpeta In {Path.GetDirectoryName(Certificado), Path.Combine(Application.StartupPath, "Facturas")}
+            If Directory.Exists(Carpeta) AndAlso Not Directory.EnumerateFileSystemEntries(Carpeta).Any() Then Directory.Delete(Carpeta)
+        Next
     End Sub
 
     ''' <summary>A self-signed certificate for the CUIT, as a .pfx in the legacy encryption that Mono reads.</summary>
@@ -75,6 +78,8 @@ Public Class NotaDebitoTests
         Principal.Usuario.Text = "ana"
         Principal.NivelAcceso.Text = "1"
         Principal.Show()
+        ' The program's folder holds Facturas.
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Facturas"))
         Return Archivo
     End Function
 
@@ -97,7 +102,6 @@ Public Class NotaDebitoTests
     <Fact>
     Public Sub Generar_AutorizaLaNotaDeDebitoBEscribeElPdfYRegistraCompAfip()
         Ui.Ejecutar(Sub()
-                        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Facturas"))
                         Dim Archivo = Preparar()
                         Dim F = Generar("2", "1210")
 
@@ -128,7 +132,6 @@ Public Class NotaDebitoTests
     <Fact>
     Public Sub Ticket_SeReusaEnLaSesionYTrasReiniciarSeTomaDeFactElectronica()
         Ui.Ejecutar(Sub()
-                        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Facturas"))
                         Dim Archivo = Preparar()
                         Generar("1", "100").Close()
                         Generar("2", "200").Close()
@@ -150,7 +153,6 @@ Public Class NotaDebitoTests
     <Fact>
     Public Sub Monotributo_EnviaElTotalComoNetoSinIva()
         Ui.Ejecutar(Sub()
-                        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Facturas"))
                         Dim Archivo = Preparar("Monotributo")
                         Generar("3", "1210")
                         Dim C = Afip.Autorizados.Single()
