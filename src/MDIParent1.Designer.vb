@@ -32,12 +32,13 @@ Partial Class MDIParent1
         Me.GoogleDriveToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReporteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CierreZToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.NotaDebitoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuStrip
         '
-        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MySqlToolStripMenuItem, Me.GoogleDriveToolStripMenuItem, Me.ReporteToolStripMenuItem, Me.CierreZToolStripMenuItem})
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MySqlToolStripMenuItem, Me.GoogleDriveToolStripMenuItem, Me.ReporteToolStripMenuItem, Me.CierreZToolStripMenuItem, Me.NotaDebitoToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
@@ -65,6 +66,12 @@ Partial Class MDIParent1
         Me.CierreZToolStripMenuItem.Name = "CierreZToolStripMenuItem"
         Me.CierreZToolStripMenuItem.Size = New System.Drawing.Size(64, 20)
         Me.CierreZToolStripMenuItem.Text = "Cierre Z"
+        '
+        'NotaDebitoToolStripMenuItem
+        '
+        Me.NotaDebitoToolStripMenuItem.Name = "NotaDebitoToolStripMenuItem"
+        Me.NotaDebitoToolStripMenuItem.Size = New System.Drawing.Size(104, 20)
+        Me.NotaDebitoToolStripMenuItem.Text = "Nota de Débito"
         '
         'StatusStrip
         '
@@ -124,5 +131,6 @@ Partial Class MDIParent1
     Friend WithEvents GoogleDriveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReporteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CierreZToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NotaDebitoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

@@ -24,4 +24,9 @@ Public Class MDIParent1
         CierreZ.Show()
     End Sub
 
+    Private Sub NotaDebitoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NotaDebitoToolStripMenuItem.Click
+        NotaDebito.MdiParent = Me
+        NotaDebito.Show()
+    End Sub
+
 End Class
