@@ -28,6 +28,11 @@ Partial Class MDIParent1
         Me.Usuario = New System.Windows.Forms.ToolStripStatusLabel()
         Me.NivelAcceso = New System.Windows.Forms.ToolStripStatusLabel()
         Me.Licencia = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.MySqlToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.GoogleDriveToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReporteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CierreZToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.NotaDebitoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ModStockToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.VerStockToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.StockDepositoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -38,12 +43,40 @@ Partial Class MDIParent1
         '
         'MenuStrip
         '
-        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ModStockToolStripMenuItem, Me.VerStockToolStripMenuItem, Me.StockDepositoToolStripMenuItem, Me.IngProductoToolStripMenuItem, Me.ClienteLogActToolStripMenuItem})
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MySqlToolStripMenuItem, Me.GoogleDriveToolStripMenuItem, Me.ReporteToolStripMenuItem, Me.CierreZToolStripMenuItem, Me.NotaDebitoToolStripMenuItem, Me.ModStockToolStripMenuItem, Me.VerStockToolStripMenuItem, Me.StockDepositoToolStripMenuItem, Me.IngProductoToolStripMenuItem, Me.ClienteLogActToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
         Me.MenuStrip.TabIndex = 5
         '
+        'MySqlToolStripMenuItem
+        '
+        Me.MySqlToolStripMenuItem.Name = "MySqlToolStripMenuItem"
+        Me.MySqlToolStripMenuItem.Size = New System.Drawing.Size(84, 20)
+        Me.MySqlToolStripMenuItem.Text = "MySql Datos"
+        '
+        'GoogleDriveToolStripMenuItem
+        '
+        Me.GoogleDriveToolStripMenuItem.Name = "GoogleDriveToolStripMenuItem"
+        Me.GoogleDriveToolStripMenuItem.Size = New System.Drawing.Size(107, 20)
+        Me.GoogleDriveToolStripMenuItem.Text = "Generar BackUp"
+        '
+        'ReporteToolStripMenuItem
+        '
+        Me.ReporteToolStripMenuItem.Name = "ReporteToolStripMenuItem"
+        Me.ReporteToolStripMenuItem.Size = New System.Drawing.Size(60, 20)
+        Me.ReporteToolStripMenuItem.Text = "Reporte"
+        'CierreZToolStripMenuItem
+        '
+        Me.CierreZToolStripMenuItem.Name = "CierreZToolStripMenuItem"
+        Me.CierreZToolStripMenuItem.Size = New System.Drawing.Size(64, 20)
+        Me.CierreZToolStripMenuItem.Text = "Cierre Z"
+        '
+        'NotaDebitoToolStripMenuItem
+        '
+        Me.NotaDebitoToolStripMenuItem.Name = "NotaDebitoToolStripMenuItem"
+        Me.NotaDebitoToolStripMenuItem.Size = New System.Drawing.Size(104, 20)
+        Me.NotaDebitoToolStripMenuItem.Text = "Nota de Débito"
         'ModStockToolStripMenuItem
         '
         Me.ModStockToolStripMenuItem.Name = "ModStockToolStripMenuItem"
@@ -128,6 +161,11 @@ Partial Class MDIParent1
     Friend WithEvents Usuario As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents NivelAcceso As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents Licencia As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents MySqlToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GoogleDriveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReporteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CierreZToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NotaDebitoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ModStockToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents VerStockToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents StockDepositoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
