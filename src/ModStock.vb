@@ -180,8 +180,6 @@ Public Class ModStock
 
     Private Sub DataGridView2_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView2.CellDoubleClick
 
-        ' A header double-click (RowIndex -1) has no product.
-        If e.RowIndex < 0 Then Exit Sub
         ' False limits the lookup to IdProducto, since the value comes from the IdProducto column.
         Ingresar(DataGridView2.Item(0, e.RowIndex).Value.ToString, False)
         GroupBox1.Visible = False

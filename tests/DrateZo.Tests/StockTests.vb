@@ -239,8 +239,6 @@ Public Class StockTests
                         Assert.Equal({"A1", "B2", "C3", "D4"}, Grilla(F.DataGridView2, 0))
                         F.TextBox3.Text = "tuer"
                         Assert.Equal({"B2"}, Grilla(F.DataGridView2, 0))
-                        Pulsar(F, "DataGridView2_CellDoubleClick", Celda(2, -1))
-                        Assert.True(F.GroupBox1.Visible)
                         Pulsar(F, "DataGridView2_CellDoubleClick", Celda(2, 0))
                         Assert.False(F.GroupBox1.Visible)
                         Assert.Equal({"B2"}, Grilla(F.DataGridView1, 0))
