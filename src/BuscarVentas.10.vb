@@ -111,7 +111,7 @@ Partial Public Class BuscarVentas
 
             ' Inicio de un proceso de facturación
             Dim service = New WSFE.Service()
-            service.Url = "https://servicios1.afip.gov.ar/wsfev1/service.asmx?WSDL"
+            service.Url = My.Settings.DrateZo_WSFE_Service
             service.ClientCertificates.Add(Funcionesbd.l.certificado)
 
             Dim request = New WSFE.FECAERequest()

@@ -88,7 +88,8 @@ Partial Public Class BuscarVentas
         Dim Miden As New iTextSharp.text.Document(iTextSharp.text.PageSize.A4, 72, 72, 72, 72)
         ' FileMode.Create overwrites an earlier PDF with the same name, so reprinting an invoice
         ' replaces its file.
-        ImpFactura.Pdfw = iTextSharp.text.pdf.PdfWriter.GetInstance(Miden, New FileStream(NombreFactura, FileMode.Create, FileAccess.Write, FileShare.None))
+        Dim salida As New FileStream(NombreFactura, FileMode.Create, FileAccess.Write, FileShare.None)
+        ImpFactura.Pdfw = iTextSharp.text.pdf.PdfWriter.GetInstance(Miden, salida)
         Miden.Open()
         ImpFactura.Cb = ImpFactura.Pdfw.DirectContent
 
@@ -371,10 +372,16 @@ Partial Public Class BuscarVentas
         ' The document must be closed before Process.Start, because the stream was opened with
         ' FileShare.None and the PDF is incomplete until closed.
         Miden.Close()
+        ' iTextSharp.LGPLv2.Core leaves the stream open when the document closes.
+        salida.Close()
         ImpFactura.Pdfw = Nothing
         Miden = Nothing
         ' This opens the PDF with the program Windows associates with .pdf files.
-        Process.Start(NombreFactura)
+        Try
+            Process.Start(NombreFactura)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
 
     End Sub
 

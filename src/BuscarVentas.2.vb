@@ -16,7 +16,7 @@ Partial Public Class BuscarVentas
     Dim DatosFiscales(9), FF(3), Fdatos(7) As String
     Dim F As New Factura
     Dim retorno As Integer = 0
-    Dim url As String = "https://wsaa.afip.gov.ar/ws/services/LoginCms?wsdl"
+    Dim url As String = My.Settings.RalvaTix_ar_gov_afip_wsaa_LoginCMSService
 
     Public Sub New()
         InitializeComponent()

@@ -104,7 +104,7 @@ Partial Public Class BuscarVentas
 
             ' Instanciacion de WS AFIP
             Service = New WSFE.Service
-            Service.Url = "https://servicios1.afip.gov.ar/wsfev1/service.asmx?WSDL"
+            Service.Url = My.Settings.DrateZo_WSFE_Service
             Service.ClientCertificates.Add(Funcionesbd.l.certificado)
 
             FERequest = New WSFE.FECAERequest

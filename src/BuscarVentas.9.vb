@@ -56,7 +56,8 @@ Partial Public Class BuscarVentas
         Dim pdfDoc As New iTextSharp.text.Document(iTextSharp.text.PageSize.A4, 72, 72, 72, 72)
         ' FileMode.Create overwrites an earlier PDF with the same name. FileShare.None makes this
         ' throw if that file is still open elsewhere.
-        Pdfw = iTextSharp.text.pdf.PdfWriter.GetInstance(pdfDoc, New System.IO.FileStream(path, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None))
+        Dim salida As New System.IO.FileStream(path, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None)
+        Pdfw = iTextSharp.text.pdf.PdfWriter.GetInstance(pdfDoc, salida)
         pdfDoc.Open()
         Cb = Pdfw.DirectContent
 
@@ -304,10 +305,16 @@ Partial Public Class BuscarVentas
         Next
 
         pdfDoc.Close()
+        ' iTextSharp.LGPLv2.Core leaves the stream open when the document closes.
+        salida.Close()
         Pdfw = Nothing
         pdfDoc = Nothing
         ' The finished PDF is opened with the system's default viewer.
-        System.Diagnostics.Process.Start(path)
+        Try
+            System.Diagnostics.Process.Start(path)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
 
     End Sub
 

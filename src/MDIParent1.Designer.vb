@@ -38,12 +38,13 @@ Partial Class MDIParent1
         Me.StockDepositoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.IngProductoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ClienteLogActToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.BuscarVentasToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuStrip
         '
-        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MySqlToolStripMenuItem, Me.GoogleDriveToolStripMenuItem, Me.ReporteToolStripMenuItem, Me.CierreZToolStripMenuItem, Me.NotaDebitoToolStripMenuItem, Me.ModStockToolStripMenuItem, Me.VerStockToolStripMenuItem, Me.StockDepositoToolStripMenuItem, Me.IngProductoToolStripMenuItem, Me.ClienteLogActToolStripMenuItem})
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MySqlToolStripMenuItem, Me.GoogleDriveToolStripMenuItem, Me.ReporteToolStripMenuItem, Me.CierreZToolStripMenuItem, Me.NotaDebitoToolStripMenuItem, Me.ModStockToolStripMenuItem, Me.VerStockToolStripMenuItem, Me.StockDepositoToolStripMenuItem, Me.IngProductoToolStripMenuItem, Me.ClienteLogActToolStripMenuItem, Me.BuscarVentasToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
@@ -106,6 +107,12 @@ Partial Class MDIParent1
         Me.ClienteLogActToolStripMenuItem.Name = "ClienteLogActToolStripMenuItem"
         Me.ClienteLogActToolStripMenuItem.Size = New System.Drawing.Size(89, 20)
         Me.ClienteLogActToolStripMenuItem.Text = "Cliente Log"
+        '
+        'BuscarVentasToolStripMenuItem
+        '
+        Me.BuscarVentasToolStripMenuItem.Name = "BuscarVentasToolStripMenuItem"
+        Me.BuscarVentasToolStripMenuItem.Size = New System.Drawing.Size(95, 20)
+        Me.BuscarVentasToolStripMenuItem.Text = "Buscar Ventas"
         '
         'StatusStrip
         '
@@ -171,5 +178,6 @@ Partial Class MDIParent1
     Friend WithEvents StockDepositoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents IngProductoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ClienteLogActToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BuscarVentasToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

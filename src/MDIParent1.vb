@@ -73,4 +73,9 @@ Public Class MDIParent1
         End If
     End Sub
 
+    Private Sub BuscarVentasToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BuscarVentasToolStripMenuItem.Click
+        BuscarVentas.MdiParent = Me
+        BuscarVentas.Show()
+    End Sub
+
 End Class
