@@ -389,11 +389,11 @@ Partial Class BuscarVentas
     Private Declare Ansi Function ConfigurarVelocidad Lib "EpsonFiscalInterface.dll" (ByVal velocidad As Integer) As Integer
 
     ''' <summary>
-    ''' In a Declare statement, a ByRef String reaches native code as a plain character pointer, and
-    ''' whatever the driver writes there is copied back into the variable. Making it ByVal changes
-    ''' that marshaling.
+    ''' The strings that the credit note sends go ByVal, as CierreZ declares ConfigurarPuerto: they reach
+    ''' native code as the same plain character pointer, and Mono cannot marshal a ByRef String in a
+    ''' Declare.
     ''' </summary>
-    Private Declare Ansi Function ConfigurarPuerto Lib "EpsonFiscalInterface.dll" (ByRef puerto As String) As Integer
+    Private Declare Ansi Function ConfigurarPuerto Lib "EpsonFiscalInterface.dll" (ByVal puerto As String) As Integer
 
     ''' <summary>
     ''' All these functions return an Integer status that is separate from any value they hand back
@@ -547,15 +547,15 @@ Partial Class BuscarVentas
     ''' above.
     ''' </summary>
     Private Declare Ansi Function ImprimirItem Lib "EpsonFiscalInterface.dll" (ByVal id_modificador As Integer,
-                                         ByRef descripcion As String,
-                                         ByRef cantidad As String,
-                                         ByRef precio As String,
+                                         ByVal descripcion As String,
+                                         ByVal cantidad As String,
+                                         ByVal precio As String,
                                          ByVal id_tasa_iva As Integer,
                                          ByVal ii_id As Integer,
-                                         ByRef ii_valor As String,
+                                         ByVal ii_valor As String,
                                          ByVal id_codigo As Integer,
-                                         ByRef codigo As String,
-                                         ByRef codigo_unidad_matrix As String,
+                                         ByVal codigo As String,
+                                         ByVal codigo_unidad_matrix As String,
                                          ByVal codigo_unidad_medida As Integer) As Integer
 
     Private Declare Ansi Function ImprimirTextoLibre Lib "EpsonFiscalInterface.dll" (ByRef descripcion As String) As Integer
@@ -564,10 +564,10 @@ Partial Class BuscarVentas
     ''' The adjustment amount is text too, paired with a numeric rate code.
     ''' </summary>
     Private Declare Ansi Function CargarAjuste Lib "EpsonFiscalInterface.dll" (ByVal id_modificador As Integer,
-                                         ByRef descripcion As String,
-                                         ByRef monto As String,
+                                         ByVal descripcion As String,
+                                         ByVal monto As String,
                                          ByVal id_tasa_iva As Integer,
-                                         ByRef codigo_interno As String) As Integer
+                                         ByVal codigo_interno As String) As Integer
 
     ''' <summary>
     ''' The tributo code is one of the AFIP_CODIGO_OTROS_TRIBUTOS values, and the amount is again
@@ -585,11 +585,11 @@ Partial Class BuscarVentas
     Private Declare Ansi Function CargarPago Lib "EpsonFiscalInterface.dll" (ByVal id_modificador As Integer,
                                         ByVal codigo_forma_pago As Integer,
                                         ByVal cantidad_cuotas As Integer,
-                                        ByRef monto As String,
-                                        ByRef descripción_cupones As String,
-                                        ByRef descripcion As String,
-                                        ByRef descripcion_extra1 As String,
-                                        ByRef descripcion_extra2 As String) As Integer
+                                        ByVal monto As String,
+                                        ByVal descripción_cupones As String,
+                                        ByVal descripcion As String,
+                                        ByVal descripcion_extra1 As String,
+                                        ByVal descripcion_extra2 As String) As Integer
 
     Private Declare Ansi Function ImprimirSubtotal Lib "EpsonFiscalInterface.dll" () As Integer
 

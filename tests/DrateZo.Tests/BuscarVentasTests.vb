@@ -5,6 +5,7 @@ Imports MySql.Data.MySqlClient
 ''' <summary>BuscarVentas: search, X Producto, export and copy, view a sale, cancel, change payment and customer, fiscalize, reprint.</summary>
 Public Class BuscarVentasTests
     Inherits DesdeElMenu
+    Implements IDisposable
 
     Private Shared ReadOnly Hoy As String = Date.Today.ToString("yyyy-MM-dd 00:00:00")
     Private Shared ReadOnly Antes As String = Date.Today.AddDays(-3).ToString("yyyy-MM-dd 00:00:00")
@@ -32,7 +33,123 @@ Public Class BuscarVentasTests
         "INSERT INTO TarjetasCredito VALUES ('VISA', 'SI'), ('AMEX', 'NO');" &
         "UPDATE Parametros SET Web = 'NO', Impresora = 'MANUAL', Cuit = '20-11111111-2', Ralvatix = 'Peluqueria Uno', Nombre = 'Uno SRL', PuntoVta = '3', Puerto = '3', QR = 'SI';"
 
+    ' Sale 4 (today, ana), fiscal: invoice 45, 2 Tintura and a Corte less 10%, paid in cash and by credit card.
+    Private Shared ReadOnly Fiscal As String =
+        "INSERT INTO Ventas VALUES (4, '" & Hoy & "', 'P2', 'Tintura', 2, 650.25, 0, 0, 650.25, 'Publico', 'ana', '-')," &
+        "(4, '" & Hoy & "', 'P3', 'Corte', 1, 300, 0, 0, 300, 'Publico', 'ana', '-');" &
+        "INSERT INTO PagoVentas VALUES (4, '" & Hoy & "', '12:00:00', 1600.5, 10, 0, 0, 0, 1440.45, 440.45, 1000, 0, 'CREDITO', 'Fiscal', '45', 'VISA', '555', '3', '-', '');" &
+        "INSERT INTO Caja (IdVenta, Fecha, Hora, Descripcion, TipoCaja, Ingreso, Egreso, Cierre, Usuario) VALUES " &
+        "(4, '" & Hoy & "', '12:00:00', 'Venta de Productos o Servicios', 'Efectivo', 440.45, 0, 'NO', 'ana')," &
+        "(4, '" & Hoy & "', '12:00:00', 'Tipo: CREDITO - VISA', 'Tarjeta', 1000, 0, 'NO', 'ana');"
+    ' Its invoice B, as "Fiscalizar Vta" records it.
+    Private Shared ReadOnly FacturaB As String =
+        "INSERT INTO CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc, ApellidoyNombre) " &
+        "VALUES (4, '" & Hoy & "', '006', 1190.45, 250, 1440.45, '71000000000045', '20991231', '3', '45', 'https://www.afip.gob.ar/fe/qr/?p=e30=', '96', '1', '');"
+    Private Const Web = "ventas8"
+    Private Const MySqlLocal = "Server=127.0.0.1;Database=dratezo;Uid=dratezo;Pwd=dratezo"
+
     Private Archivo As String
+    Private ReadOnly Carpeta As String = Path.Combine(Path.GetTempPath(), "dratezo-bv-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly Diario As String
+    Private ReadOnly Anterior As String = Environment.CurrentDirectory
+    Private Afip As Afip.Servidor
+    Private ReadOnly Vistas As New List(Of String)(PdfsImpresos())
+
+    Public Sub New()
+        ' The program runs in a folder of its own, where the fiscal printers keep their journal and C:\certificado.pfx is.
+        Diario = Path.Combine(Carpeta, "fiscal.txt")
+        Directory.CreateDirectory(Path.Combine(Carpeta, "C:"))
+        Environment.CurrentDirectory = Carpeta
+        Environment.SetEnvironmentVariable("DRATEZO_FISCAL", Diario)
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Facturas"))
+        Global.DrateZo.My.MySettings.Default("ConexionMySql") = MySqlLocal
+        Funcionesbd.l = Nothing
+        Funcionesbd.Tok = Nothing
+        Funcionesbd.Sig = Nothing
+        Funcionesbd.Vencimiento = Nothing
+        EnMySql("DELETE FROM ventas" & Web & "; DELETE FROM pagoventas" & Web)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Afip IsNot Nothing Then Afip.Detener()
+        Environment.CurrentDirectory = Anterior
+        Environment.SetEnvironmentVariable("DRATEZO_FISCAL", Nothing)
+        Directory.Delete(Carpeta, True)
+        For Each Pdf In Directory.GetFiles(Path.Combine(Application.StartupPath, "Facturas"), "20-11111111-2*.pdf")
+            File.Delete(Pdf)
+        Next
+    End Sub
+
+    Private Shared Sub EnMySql(Sql As String)
+        Using Cn As New MySqlConnection(MySqlLocal)
+            Cn.Open()
+            Using Cmd As New MySqlCommand(Sql, Cn)
+                Cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Private Shared Function DeMySql(Sql As String) As List(Of String)
+        Dim Filas As New List(Of String)
+        Using Cn As New MySqlConnection(MySqlLocal)
+            Cn.Open()
+            Using Cmd As New MySqlCommand(Sql, Cn), L = Cmd.ExecuteReader()
+                While L.Read()
+                    Filas.Add(String.Join("|", Enumerable.Range(0, L.FieldCount).Select(Function(i) Convert.ToString(L(i), CultureInfo.InvariantCulture))))
+                End While
+            End Using
+        End Using
+        Return Filas
+    End Function
+
+    ''' <summary>The AFIP stand-in, the settings pointed at it and the shop's certificate in C:\certificado.pfx.</summary>
+    Private Sub IniciarAfip()
+        Dim Puerto = New Random().Next(20000, 40000)
+        Afip = New Afip.Servidor("http://127.0.0.1:" & Puerto & "/")
+        Afip.Iniciar()
+        Global.DrateZo.My.MySettings.Default("RalvaTix_ar_gov_afip_wsaa_LoginCMSService") = "http://127.0.0.1:" & Puerto & "/ws/services/LoginCms"
+        Global.DrateZo.My.MySettings.Default("DrateZo_WSFE_Service") = "http://127.0.0.1:" & Puerto & "/wsfev1/service.asmx"
+        Dim Dir = Path.Combine(Carpeta, "cert")
+        Directory.CreateDirectory(Dir)
+        For Each Args In {"req -x509 -newkey rsa:2048 -nodes -keyout k.pem -out c.pem -days 30 -subj ""/C=AR/O=Prueba/CN=dratezo/serialNumber=CUIT 20111111112""",
+                          "pkcs12 -export -in c.pem -inkey k.pem -out c.pfx -passout pass:CERTIFICATE_PASSWORD -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1"}
+            Using P = Process.Start(New ProcessStartInfo("openssl", Args) With {.WorkingDirectory = Dir, .UseShellExecute = False, .RedirectStandardError = True})
+                P.StandardError.ReadToEnd()
+                P.WaitForExit()
+            End Using
+        Next
+        File.Copy(Path.Combine(Dir, "c.pfx"), Path.Combine(Carpeta, "C:", "certificado.pfx"))
+    End Sub
+
+    ' The ticket printer: CUPS-PDF writes each job into ~/PDF (stubs/impresora).
+    Private Shared ReadOnly CarpetaPdf As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+
+    Private Shared Function PdfsImpresos() As String()
+        Return If(Directory.Exists(CarpetaPdf), Directory.GetFiles(CarpetaPdf, "*.pdf"), {})
+    End Function
+
+    Private Shared Function Texto(Pdf As String) As List(Of String)
+        Using P = Process.Start(New ProcessStartInfo("pdftotext", "-layout -q """ & Pdf & """ -") With {.RedirectStandardOutput = True, .UseShellExecute = False})
+            Return P.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).
+                Select(Function(l) Text.RegularExpressions.Regex.Replace(l.Trim(), "\s+", " ")).ToList()
+        End Using
+    End Function
+
+    ''' <summary>The lines of the next ticket printed in this test that holds the text.</summary>
+    Private Function Ticket(Marca As String) As List(Of String)
+        Dim Lineas As List(Of String) = Nothing
+        Esperar(Function()
+                    For Each Pdf In PdfsImpresos().Except(Vistas)
+                        Dim T = Texto(Pdf)
+                        If T.Any(Function(l) l.Contains(Marca)) Then
+                            Lineas = T
+                            Vistas.Add(Pdf)
+                        End If
+                    Next
+                    Return Lineas IsNot Nothing
+                End Function, 60)
+        Return Lineas
+    End Function
 
     ''' <summary>Prepares the database and the main window as a login would, and opens BuscarVentas from its menu.</summary>
     Private Function Abrir(Optional Nivel As String = "1", Optional Extra As String = "") As BuscarVentas
@@ -50,6 +167,18 @@ Public Class BuscarVentasTests
     Private Function Valor(Sql As String) As Object
         Return Base.Valor(Archivo, Sql)
     End Function
+
+    Private Function Filas(Sql As String) As List(Of String)
+        Return Base.Consultar(Archivo, Sql).Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray.Select(Function(v) If(TypeOf v Is Date, CDate(v).ToString("yyyy-MM-dd HH:mm:ss"), Convert.ToString(v, CultureInfo.InvariantCulture))))).ToList()
+    End Function
+
+    ''' <summary>Searches the last five days and double-clicks the sale's first line, as the user views a sale.</summary>
+    Private Shared Sub Ver(F As BuscarVentas, IdVenta As String)
+        F.CheckBox2.Checked = False
+        F.DateTimePicker1.Value = Date.Today.AddDays(-5)
+        F.Button1.PerformClick()
+        Pulsar(F, "DataGridView1_CellDoubleClick", Celda(0, Array.IndexOf(Grilla(F.DataGridView1, 0), IdVenta)))
+    End Sub
 
     <Fact>
     Public Sub Buscar_PorFechasYUsuario_DaLineasUnidadesImporteYPromedio()
@@ -164,6 +293,294 @@ Public Class BuscarVentasTests
                         Assert.Equal("", F.TotFinal.Text)
                         F.Button4.PerformClick()
                         Assert.False(F.GroupBox4.Visible)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnularVenta_DelDia_LaBorraEnMySqlYAccess_DevuelveStock_YAjustaElSaldoDelCliente()
+        Ui.Ejecutar(Sub()
+                        EnMySql("INSERT INTO ventas" & Web & " (IdVenta, IdProducto, Cantidad) VALUES (1, 'P1', 2), (2, 'P2', 1);" &
+                                "INSERT INTO pagoventas" & Web & " (IdVenta, TotalFinal) VALUES (1, 500), (2, 250)")
+                        Dim F = Abrir("2", "UPDATE Parametros SET Web = '" & Web & "';")
+                        Ver(F, "2")
+                        F.Button2.PerformClick()
+                        Assert.Equal({"Realmente desea anular esta venta, se borraran todos los datos y registro de caja, etc.",
+                                      "Esta operación no se puede deshacer continuar de todos modos?", "La Venta fue eliminida correctamente"}, Vistos)
+                        Assert.Equal({"1"}, DeMySql("SELECT IdVenta FROM ventas" & Web))
+                        Assert.Equal({"1"}, DeMySql("SELECT IdVenta FROM pagoventas" & Web))
+                        For Each Tabla In {"Ventas", "PagoVentas", "Caja", "ClientesCC"}
+                            Assert.Equal(0L, Valor("SELECT COUNT(*) FROM " & Tabla & " WHERE IdVenta = 2"))
+                        Next
+                        Assert.Equal(6L, Valor("SELECT CantStock FROM Productos WHERE IdProducto = 'P2'"))
+                        Assert.Equal({"2|" & Hoy & "|P2|Tintura|1|250|0|0|250|Publico|beto|C7|" & Hoy & "|ana"}, Filas("SELECT * FROM VentasEliminadas"))
+                        Assert.Equal(650.0, Valor("SELECT Saldo FROM Clientes WHERE CodCliente = 'C7'"))
+                        Assert.False(F.GroupBox4.Visible)
+                        Assert.Equal({"1", "1", "3"}, Grilla(F.DataGridView1, 0))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnularVenta_DeOtroDiaSoloNivel1_ConDosSi_YConElServidorOnlineCaidoPregunta()
+        Ui.Ejecutar(Sub()
+                        Dim F = Abrir("2", "UPDATE Parametros SET Web = '" & Web & "';")
+                        Global.DrateZo.My.MySettings.Default("ConexionMySql") = "Server=127.0.0.1;Port=1;Database=dratezo;Uid=dratezo;Pwd=dratezo"
+                        Ver(F, "3")
+                        ' Another day's sale, at level 2: nothing asked, nothing done.
+                        F.Button2.PerformClick()
+                        Assert.Empty(Vistos)
+                        Principal.NivelAcceso.Text = "1"
+                        ' No at the second question.
+                        Respuestas.Enqueue(DialogResult.Yes)
+                        Respuestas.Enqueue(DialogResult.No)
+                        F.Button2.PerformClick()
+                        ' The online server down, and no to going on.
+                        Respuestas.Enqueue(DialogResult.Yes)
+                        Respuestas.Enqueue(DialogResult.Yes)
+                        Respuestas.Enqueue(DialogResult.OK)
+                        Respuestas.Enqueue(DialogResult.No)
+                        F.Button2.PerformClick()
+                        Assert.Equal("Desea continuar de todos modos?", Vistos.Last())
+                        Assert.Equal(1L, Valor("SELECT COUNT(*) FROM Ventas WHERE IdVenta = 3"))
+                        Assert.Equal(10L, Valor("SELECT CantStock FROM Productos WHERE IdProducto = 'P1'"))
+                        ' Going on without the online copy.
+                        F.Button2.PerformClick()
+                        Assert.Equal("La Venta fue eliminida correctamente", Vistos.Last())
+                        Assert.Equal(0L, Valor("SELECT COUNT(*) FROM Ventas WHERE IdVenta = 3"))
+                        Assert.Equal(0L, Valor("SELECT COUNT(*) FROM Caja WHERE IdVenta = 3"))
+                        Assert.Equal(11L, Valor("SELECT CantStock FROM Productos WHERE IdProducto = 'P1'"))
+                    End Sub)
+    End Sub
+
+    <Theory>
+    <InlineData("EPSON 1GEN", "EpsonTicket FACT 1 puerto=1", "  item Tintura|2|650,25|21|M|1;  pago DESCUENTO|160,05|D;  pago Su Pago...|1.440,45|T")>
+    <InlineData("EPSON 2GEN", "EpsonFiscalInterface comprobante3 1 puerto=1", "  item 200|Tintura|2|650.2500|5|0||1|1234567890||7;  ajuste 402|Descuento|160.0500|0|DescuentoPorc;  pago 200|8|1|440.4500||||;  pago 200|20|3|1000.0000||||")>
+    <InlineData("HASAR 1GEN", "HASAR TICKET_NOTA_CREDITO_B 1 puerto=1", "  texto 1 45;  item Tintura|2|650.25|21;  descuento Descuento|160.05|21|0|True|DESCUENTO_RECARGO;  pago Pago...|1440.45||")>
+    <InlineData("HASAR 2GEN", "HasarImpresoraFiscalRG3561 TICKET_NC 1 ip=10.0.0.5:300", "|P2|01|U;  ajuste Descuento|160,05|PRECIO_UNITARIO|BASE|1|COMPARATIVO_DEBE;  pago Su pago...|440,45|PRECIO_BASE|PRECIO_UNITARIO|Efectivo...|EFECTIVO")>
+    Public Sub AnularVentaFiscal_LaImpresoraDeParametrosEmiteLaNotaDeCredito_YSeRegistraEnCompAfip(Impresora As String, Documento As String, Lineas As String)
+        Ui.Ejecutar(Sub()
+                        Dim F = Abrir("1", Fiscal & "UPDATE Parametros SET Impresora = '" & Impresora & "', Puerto = '1', IP = '10.0.0.5', Velocidad = '9600';")
+                        Ver(F, "4")
+                        F.Button2.PerformClick()
+                        Assert.Equal("La Venta fue eliminida correctamente", Vistos.Last())
+                        Dim Escrito = File.ReadAllText(Diario)
+                        Assert.StartsWith(Documento, Escrito)
+                        For Each Linea In Lineas.Split(";"c)
+                            Assert.Contains(Linea, Escrito)
+                        Next
+                        Assert.Equal({"4|110|1190.45|250|1440.45|-|-|3|1|-|96|1|"}, Filas("SELECT IdVenta, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc, ApellidoyNombre FROM CompAfip"))
+                        Assert.Equal(7L, Valor("SELECT CantStock FROM Productos WHERE IdProducto = 'P2'"))
+                        Assert.Equal(2L, Valor("SELECT COUNT(*) FROM VentasEliminadas WHERE IdVenta = 4"))
+                        Assert.Equal(0L, Valor("SELECT COUNT(*) FROM Caja WHERE IdVenta = 4"))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnularVentaFiscal_SinImpresoraQueResponda_AvisaYNoBorraNada()
+        Ui.Ejecutar(Sub()
+                        Dim F = Abrir("1", Fiscal & "UPDATE Parametros SET Impresora = 'HASAR 2GEN', IP = '';")
+                        Ver(F, "4")
+                        F.Button2.PerformClick()
+                        Assert.StartsWith("Código: ", Vistos.Last())
+                        Assert.Equal(2L, Valor("SELECT COUNT(*) FROM Ventas WHERE IdVenta = 4"))
+                        Assert.Equal(0L, Valor("SELECT COUNT(*) FROM CompAfip"))
+                    End Sub)
+    End Sub
+
+    <Theory>
+    <InlineData("AFIP ELECTRONICA")>
+    <InlineData("AFIP ELECTRONICA FACT")>
+    Public Sub AnularVentaFiscal_Afip_PideLaNotaDeCreditoBAsociadaALaFactura_LaImprime_YLaRegistra(Impresora As String)
+        Ui.Ejecutar(Sub()
+                        IniciarAfip()
+                        Afip.FijarUltimo(3, 6, 45)
+                        Afip.FijarUltimo(3, 8, 4)
+                        Dim F = Abrir("1", Fiscal & FacturaB & "UPDATE Parametros SET Impresora = '" & Impresora & "', IP = 'DrateZo-Ticket';")
+                        Ver(F, "4")
+                        F.Button2.PerformClick()
+                        Assert.Equal("La Venta fue eliminida correctamente", Vistos.Last())
+                        Dim C = Afip.Autorizados.Single()
+                        Assert.Equal({8, 3, 5, 96, 1, 5}, {C.CbteTipo, C.PtoVta, CInt(C.Numero), C.DocTipo, CInt(C.DocNro), C.CondicionIVAReceptorId})
+                        Assert.Equal({"6-3-45"}, C.Asociados)
+                        Assert.Equal({1440.45, 1190.45, 250.0}, {C.ImpTotal, C.ImpNeto, C.ImpIVA})
+                        Dim Nota = Base.Consultar(Archivo, "SELECT * FROM CompAfip WHERE TipoComp = '008'").Rows.Cast(Of DataRow)().Single()
+                        Assert.Equal({C.CAE, C.CAEFchVto, "3", "5", "96", "1"}, {Nota("CAE"), Nota("VencCAE"), Nota("PuntoVta"), Nota("NumeroComp"), Nota("TipoDoc"), Nota("NumDoc")})
+                        Assert.Equal(0L, Valor("SELECT COUNT(*) FROM PagoVentas WHERE IdVenta = 4"))
+                        Dim Lineas As List(Of String)
+                        If Impresora = "AFIP ELECTRONICA" Then
+                            Lineas = Ticket("00003-00000005")
+                            Assert.Contains("Nota Credito B Nro. 00003-00000005", Lineas)
+                            Assert.StartsWith("https://www.afip.gob.ar/fe/qr/?p=", CStr(Nota("CodBarras")))
+                        Else
+                            Lineas = Texto(Path.Combine(Application.StartupPath, "Facturas", "20-11111111-2008003" & "00000005.pdf"))
+                            Assert.Matches("^2011111111200800003" & C.CAE & C.CAEFchVto & "\d$", CStr(Nota("CodBarras")))
+                        End If
+                        Assert.Contains(Lineas, Function(l) l.Contains(C.CAE))
+                        Assert.Contains(Lineas, Function(l) l.Contains("1.440,45"))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CambiarPago_EnEfectivoTarjetaYMercadoPago_ReescribePagoVentasEnAccessYMySql_YLaCaja()
+        Ui.Ejecutar(Sub()
+                        EnMySql("INSERT INTO pagoventas" & Web & " (IdVenta, TotalFinal, PagoEfectivo) VALUES (1, 500, 500)")
+                        Dim F = Abrir("1", "UPDATE Parametros SET Web = '" & Web & "';")
+                        Ver(F, "1")
+                        F.Button10.PerformClick()
+                        Assert.True(F.GroupBox7.Visible)
+                        Assert.False(F.Button2.Enabled)
+                        Assert.Equal({"VISA"}, F.Entidad.Items.Cast(Of String)())
+                        F.TxtEfect.Text = "200"
+                        F.Cuotas.Text = "3"
+                        F.CuponNumero.Text = "9876"
+                        F.TxtTarj.Text = "250"
+                        F.Button11.PerformClick()
+                        F.MImporte.Text = "50"
+                        Assert.Equal("0", F.TxtResto.Text)
+                        F.Button9.PerformClick()
+                        Assert.Equal("Se modificó correctamente", Vistos.Last())
+                        Assert.False(F.GroupBox7.Visible)
+                        Assert.Equal({"200|250|50|CREDITO|VISA|9876|3|250,00"},
+                                     Filas("SELECT PagoEfectivo, PagoTarjeta, PagoMercadoPago, TipoTarjeta, EntidadTarjeta, CuponTarjeta, CuotasTarjeta, ComentariosMP FROM PagoVentas WHERE IdVenta = 1"))
+                        Assert.Equal({"200.00|250.00|50.00|CREDITO|VISA|9876|3|250,00"},
+                                     DeMySql("SELECT PagoEfectivo, PagoTarjeta, PagoMercadoPago, TipoTarjeta, EntidadTarjeta, CuponTarjeta, CuotasTarjeta, ComentariosMP FROM pagoventas" & Web))
+                        Assert.Equal({"Venta de Productos o Servicios|Efectivo|200|NO|ana", "Tipo: CREDITO - VISA Cuotas: 3 Cupon: 9876|Tarjeta|250|NO|ana", "Venta de Productos o Servicios|MercadoPago|50|NO|ana"},
+                                     Filas("SELECT Descripcion, TipoCaja, Ingreso, Cierre, Usuario FROM Caja WHERE IdVenta = 1 ORDER BY Id"))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CambiarPago_ConRestoNoSeAplica_YNivel2SoloDelDiaConCajaAbiertaYLicenciaQueLoPermita()
+        Ui.Ejecutar(Sub()
+                        Dim F = Abrir("2", "UPDATE Caja SET Cierre = '5' WHERE IdVenta = 2;")
+                        Ver(F, "3")
+                        F.Button10.PerformClick()
+                        Assert.Equal("Solo se puede modificar los pagos del dia", Vistos.Last())
+                        Ver(F, "2")
+                        F.Button10.PerformClick()
+                        Assert.Equal("Solo se puede modificar los pagos de cajas no cerradas", Vistos.Last())
+                        Principal.Licencia.Text = "RalvaTix Cancilleria"
+                        Ver(F, "1")
+                        F.Button10.PerformClick()
+                        Assert.Equal("El nivel de usuario puede modificar los pagos", Vistos.Last())
+                        Assert.False(F.GroupBox7.Visible)
+
+                        Principal.Licencia.Text = "Tienda Uno"
+                        F.Button10.PerformClick()
+                        F.TxtTarj.Text = "100"
+                        F.Button11.PerformClick()
+                        F.TxtEfect.Text = "300"
+                        ' "Cancelar" on the card line takes it off.
+                        Pulsar(F, "DataGridView3_CellClick", Celda(2, 0))
+                        Assert.Equal("200", F.TxtResto.Text)
+                        F.Button9.PerformClick()
+                        Assert.Equal("El resto tiene q ser 0", Vistos.Last())
+                        Assert.Equal(500.0, Valor("SELECT PagoEfectivo FROM PagoVentas WHERE IdVenta = 1"))
+                        F.Button7.PerformClick()
+                        Assert.True(F.Button2.Enabled)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CambiarCliente_ConElDialogoClientes_YCancelarNoCambiaNada()
+        Ui.Ejecutar(Sub()
+                        Dim F = Abrir()
+                        Ver(F, "1")
+                        Responder(Of Clientes)(Sub(C) Pulsar(C, "DataGridView1_CellDoubleClick", Celda(1, 1)))
+                        F.Button13.PerformClick()
+                        Assert.Equal({"Esta seguro que quiere cambiar el cliente al C8", "Cliente modificado"}, Vistos)
+                        Assert.Equal("C8", F.Cliente.Text)
+                        Assert.Equal({"C8", "C8"}, Filas("SELECT Cliente FROM Ventas WHERE IdVenta = 1"))
+                        Responder(Of Clientes)(Sub(C) C.Cancel.PerformClick())
+                        F.Button13.PerformClick()
+                        Assert.Equal(2, Vistos.Count)
+                        Assert.Equal({"C8", "C8"}, Filas("SELECT Cliente FROM Ventas WHERE IdVenta = 1"))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FiscalizarVenta_AfipElectronica_FacturaAAlResponsableInscripto_ImprimeElTicket_YReimprime()
+        Ui.Ejecutar(Sub()
+                        IniciarAfip()
+                        Afip.FijarUltimo(3, 1, 20)
+                        Dim F = Abrir("1", "UPDATE Parametros SET Impresora = 'AFIP ELECTRONICA', IP = 'DrateZo-Ticket';")
+                        Ver(F, "2")
+                        Assert.True(F.Button14.Visible)
+                        Assert.False(F.Button15.Visible)
+                        F.Button14.PerformClick()
+                        Dim C = Afip.Autorizados.Single()
+                        Assert.Equal({1, 3, 21, 80, 1}, {C.CbteTipo, C.PtoVta, CInt(C.Numero), C.DocTipo, C.CondicionIVAReceptorId})
+                        Assert.Equal(30712345679L, C.DocNro)
+                        Assert.Equal({250.0, 206.61, 43.39}, {C.ImpTotal, C.ImpNeto, C.ImpIVA})
+                        Assert.Equal({"2|001|206.61|43.39|250|" & C.CAE & "|" & C.CAEFchVto & "|3|21|80|30712345679|Lopez SA"},
+                                     Filas("SELECT IdVenta, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, TipoDoc, NumDoc, ApellidoyNombre FROM CompAfip"))
+                        Assert.Equal({"Fiscal|21"}, Filas("SELECT TipoFact, NumeroFact FROM PagoVentas WHERE IdVenta = 2"))
+                        Assert.False(F.GroupBox4.Visible)
+                        Dim Lineas = Ticket("Comp. Nº 00000021")
+                        For Each Linea In {"FACTURA A", "Original (Cod.001)", "Descripcion: Lopez SA", "Doc./Cuit: 30712345679", "SUBTOTAL 206,61", "IVA 21% 43,39", "TOTAL 250,00"}
+                            Assert.Contains(Linea, Lineas)
+                        Next
+                        Assert.Contains(Lineas, Function(l) l.Contains("CAE: " & C.CAE))
+
+                        ' The fiscal sale now offers the reprint, from its CompAfip row.
+                        Ver(F, "2")
+                        Assert.False(F.Button14.Visible)
+                        F.Button15.PerformClick()
+                        Dim Copia = Ticket("P.V. Nº 00003 Comp. Nº 00000021")
+                        Assert.Contains("Fecha " & Date.Today.ToString("dd/MM/yyyy") & " Hora " & TimeString.Substring(0, 2), String.Join(vbLf, Copia))
+                        Assert.Contains(Copia, Function(l) l.Contains("CAE: " & C.CAE))
+                        Assert.Single(Afip.Autorizados)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FiscalizarVenta_AfipElectronicaFact_Monotributo_FacturaCAlConsumidorFinal_EnPdf()
+        Ui.Ejecutar(Sub()
+                        IniciarAfip()
+                        Dim F = Abrir("1", "UPDATE Parametros SET Impresora = 'AFIP ELECTRONICA FACT', Velocidad = 'Monotributo';")
+                        Ver(F, "1")
+                        F.Button14.PerformClick()
+                        Dim C = Afip.Autorizados.Single()
+                        Assert.Equal({11, 3, 1, 96, 1, 5}, {C.CbteTipo, C.PtoVta, CInt(C.Numero), C.DocTipo, CInt(C.DocNro), C.CondicionIVAReceptorId})
+                        Assert.Equal({500.0, 500.0, 0.0}, {C.ImpTotal, C.ImpNeto, C.ImpIVA})
+                        Assert.Equal({"011|1|96|1"}, Filas("SELECT TipoComp, NumeroComp, TipoDoc, NumDoc FROM CompAfip WHERE IdVenta = 1"))
+                        Assert.Equal({"Fiscal|1"}, Filas("SELECT TipoFact, NumeroFact FROM PagoVentas WHERE IdVenta = 1"))
+                        Dim Lineas = Texto(Path.Combine(Application.StartupPath, "Facturas", "20-11111111-2011003" & "00000001.pdf"))
+                        Assert.Contains(Lineas, Function(l) l.Contains("Shampoo"))
+                        Assert.Contains(Lineas, Function(l) l.Contains(C.CAE))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FiscalizarVenta_SinConfirmar_OSinAfipQueResponda_NoRegistraNada()
+        Ui.Ejecutar(Sub()
+                        IniciarAfip()
+                        Dim F = Abrir("1", "UPDATE Parametros SET Impresora = 'AFIP ELECTRONICA FACT';")
+                        Ver(F, "1")
+                        Respuestas.Enqueue(DialogResult.No)
+                        F.Button14.PerformClick()
+                        Assert.Equal({"Esta seguro que desea fiscalizar esta venta? No se puede deshacer"}, Vistos)
+                        Afip.Detener()
+                        F.Button14.PerformClick()
+                        Assert.Equal(3, Vistos.Count)
+                        Assert.Equal(0L, Valor("SELECT COUNT(*) FROM CompAfip"))
+                        Assert.Equal({"Manual|0"}, Filas("SELECT TipoFact, NumeroFact FROM PagoVentas WHERE IdVenta = 1"))
+                        Afip = Nothing
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnularVentaFiscal_AfipRechazaLaNota_MuestraSusObservacionesYNoBorraNada()
+        Ui.Ejecutar(Sub()
+                        IniciarAfip()
+                        ' Invoice 45 was never authorized at point of sale 3.
+                        Dim F = Abrir("1", Fiscal & FacturaB & "UPDATE Parametros SET Impresora = 'AFIP ELECTRONICA FACT';")
+                        Ver(F, "4")
+                        F.Button2.PerformClick()
+                        Assert.Equal("Error para realizar comprobante: Obs: El comprobante asociado no existe: tipo 6, punto de venta 3, numero 45. (10153)" & vbCrLf, Vistos.Last())
+                        Assert.Empty(Afip.Autorizados)
+                        Assert.Equal(1L, Valor("SELECT COUNT(*) FROM CompAfip"))
+                        Assert.Equal(2L, Valor("SELECT COUNT(*) FROM Ventas WHERE IdVenta = 4"))
+                        Assert.Equal(5L, Valor("SELECT CantStock FROM Productos WHERE IdProducto = 'P2'"))
                     End Sub)
     End Sub
 
