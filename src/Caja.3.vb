@@ -317,7 +317,7 @@ Partial Public Class Caja
                     Dim Dato(3) As String
                     Dim con As Integer = 0
                     If TablaC1.Tables("Tabla").Rows.Count > 0 Then
-                        For x = 0 To TablaC1.Tables("Tabla").Rows.Count - 1
+                        For x As Integer = 0 To TablaC1.Tables("Tabla").Rows.Count - 1
                             Dato(1) = TablaC1.Tables("Tabla").Rows(x).Item("PrecioPublico").ToString
                             ' Prices are assumed to be formatted with "." for thousands and ","
                             ' for decimals. This turns them into dot-decimal form, so "1.234,50"
@@ -335,17 +335,17 @@ Partial Public Class Caja
                             Dim cant As Integer = CInt(TablaC1.Tables("Tabla").Rows(x).Item("CantStock").ToString)
                             Dim FechaAct As String = Date.Now.Date
                             ' Each product is appended to the INSERT held in SQL as another VALUES
-                            ' tuple, and SaveData receives the accumulated statement.
+                            ' tuple, and SaveData receives the statement every 50 rows and at the last row.
                             If con = 0 Then
                                 SQL = "Insert into Stock" & webId & " (IdProducto, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional, PrecioRalvaTix, CantStock, FechaActualizacion) "
                                 SQL = SQL & "values ('" & MySqlHelper.EscapeString(TablaC1.Tables("Tabla").Rows(x).Item("IdProducto").ToString) & "','" & MySqlHelper.EscapeString(TablaC1.Tables("Tabla").Rows(x).Item("CodigoBarras").ToString) & "','" & MySqlHelper.EscapeString(TablaC1.Tables("Tabla").Rows(x).Item("Descripcion").ToString) & "','" & Dato(1) & "','" & Dato(2) & "','" & Dato(3) & "','" & cant & "','" & FechaAct & "')"
-                                con += 1
                             Else
                                 SQL = SQL & ", ('" & MySqlHelper.EscapeString(TablaC1.Tables("Tabla").Rows(x).Item("IdProducto").ToString) & "','" & MySqlHelper.EscapeString(TablaC1.Tables("Tabla").Rows(x).Item("CodigoBarras").ToString) & "','" & MySqlHelper.EscapeString(TablaC1.Tables("Tabla").Rows(x).Item("Descripcion").ToString) & "','" & Dato(1) & "','" & Dato(2) & "','" & Dato(3) & "','" & cant & "','" & FechaAct & "')"
-                                If con = 50 Or x = TablaC1.Tables("Tabla").Rows.Count - 1 Then
-                                    SaveData(SQL)
-                                    con = 0
-                                End If
+                            End If
+                            con += 1
+                            If con = 50 Or x = TablaC1.Tables("Tabla").Rows.Count - 1 Then
+                                SaveData(SQL)
+                                con = 0
                             End If
                         Next
                     End If

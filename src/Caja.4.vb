@@ -2,7 +2,6 @@ Imports System.Data.OleDb
 Imports ClosedXML
 Imports ClosedXML.Excel
 Imports iTextSharp
-Imports iTextSharp.text
 Imports iTextSharp.text.pdf
 Imports iTextSharp.text.html
 Imports iTextSharp.text.html.simpleparser

@@ -23,6 +23,7 @@ Partial Class MDIParent1
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.MenuStrip = New System.Windows.Forms.MenuStrip()
+        Me.CajaToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip = New System.Windows.Forms.StatusStrip()
         Me.ToolStripStatusLabel1 = New System.Windows.Forms.ToolStripStatusLabel()
         Me.Usuario = New System.Windows.Forms.ToolStripStatusLabel()
@@ -33,10 +34,17 @@ Partial Class MDIParent1
         '
         'MenuStrip
         '
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CajaToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
         Me.MenuStrip.TabIndex = 5
+        '
+        'CajaToolStripMenuItem
+        '
+        Me.CajaToolStripMenuItem.Name = "CajaToolStripMenuItem"
+        Me.CajaToolStripMenuItem.Size = New System.Drawing.Size(80, 20)
+        Me.CajaToolStripMenuItem.Text = "Caja Diaria"
         '
         'StatusStrip
         '
@@ -92,5 +100,6 @@ Partial Class MDIParent1
     Friend WithEvents Usuario As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents NivelAcceso As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents Licencia As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents CajaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

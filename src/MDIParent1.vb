@@ -5,4 +5,8 @@ Public Class MDIParent1
     Public Web As String
     Public Paralelo As Boolean
 
+    Private Sub CajaToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CajaToolStripMenuItem.Click
+        Caja.MdiParent = Me
+        Caja.Show()
+    End Sub
 End Class

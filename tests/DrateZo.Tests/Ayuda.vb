@@ -86,7 +86,12 @@ Public Module Dialogos
     End Sub
 
     Private Function Leer(Objeto As Object, Nombre As String) As Object
-        Return Objeto.GetType().GetField(Nombre, Privado).GetValue(Objeto)
+        ' A private field of a base class (FileDialog's, for a SaveFileDialog) is found on that class only.
+        Dim Tipo = Objeto.GetType()
+        Do While Tipo.GetField(Nombre, Privado) Is Nothing
+            Tipo = Tipo.BaseType
+        Loop
+        Return Tipo.GetField(Nombre, Privado).GetValue(Objeto)
     End Function
 
     Private Sub Revisar(sender As Object, e As EventArgs)
