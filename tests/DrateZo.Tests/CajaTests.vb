@@ -213,7 +213,7 @@ Public Class CajaTests
                         Entradas.Enqueue(Excel)
                         F.Button3.PerformClick()
                         Assert.Equal({"Esta seguro que desea realizar el cierre de caja?", "Se realizó el cierre de caja", "Desea imprimir el reporte del día?",
-                                      "Desea exportar información a un archivo de Excel?", "", "Se exportó correctamente"}, Vistos.Select(Function(v) If(v.StartsWith("Guardar") OrElse v.StartsWith("Save"), "", v)))
+                                      "Desea exportar información a un archivo de Excel?", "Save As", "Se exportó correctamente"}, Vistos)
                         Assert.Equal(42L, Base.Valor(Archivo, "SELECT CierreCaja FROM Numeradores"))
                         Assert.Equal({"42"}, Base.Consultar(Archivo, "SELECT DISTINCT Cierre FROM Caja").Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()))
                         Dim Cierre = Base.Consultar(Archivo, "SELECT Cierre, date(Fecha), Efectivo, Tarjeta, MercadoPago, Usuario FROM CierreCaja").Rows.Cast(Of DataRow)().Single()
@@ -236,14 +236,16 @@ Public Class CajaTests
     Public Sub CierreDeCaja_ConEnvioInfo_EscribeCierreCajaXlsxYLoEnviaPorCorreo()
         Dim Carpeta = Temporal("")
         Directory.CreateDirectory(Carpeta)
-        File.Delete("C:/descargas/CierreCaja.xlsx")
+        ' Mono (MONO_IOMAP=all) writes the program's C:\descargas\CierreCaja.xlsx as C:/descargas/CierreCaja.xlsx in the working folder.
+        Const Descargado = "C:/descargas/CierreCaja.xlsx"
+        File.Delete(Descargado)
         Global.DrateZo.My.MySettings.Default("CorreoCarpeta") = Carpeta
         Ui.Ejecutar(Sub()
                         Dim Archivo As String = Nothing
                         Dim F = Abrir(Archivo, Productos & "UPDATE Parametros SET Impresora = '', EnvioInfo = 'SI', Licencia = 'Tienda Uno', mailn = 'caja@tienda.com.ar', mailc = 'clave', mailm = 'duenio@tienda.com.ar';", AddressOf Dia)
                         F.Button3.PerformClick()
                         Assert.Equal("Envío de información correcto", Vistos.Last())
-                        Using Libro As New XLWorkbook(File.OpenRead("C:\descargas\CierreCaja.xlsx"))
+                        Using Libro As New XLWorkbook(File.OpenRead(Descargado))
                             Assert.Equal("Transferencias", Libro.Worksheet("Cierre de Caja").Cell("A18").GetString())
                         End Using
                         Dim Correo = File.ReadAllText(Directory.GetFiles(Carpeta, "*.eml").Single())
