@@ -317,7 +317,7 @@ Partial Public Class Caja
                     Dim Dato(3) As String
                     Dim con As Integer = 0
                     If TablaC1.Tables("Tabla").Rows.Count > 0 Then
-                        For x As Integer = 0 To TablaC1.Tables("Tabla").Rows.Count - 1
+                        For x As Long = 0 To TablaC1.Tables("Tabla").Rows.Count - 1
                             Dato(1) = TablaC1.Tables("Tabla").Rows(x).Item("PrecioPublico").ToString
                             ' Prices are assumed to be formatted with "." for thousands and ","
                             ' for decimals. This turns them into dot-decimal form, so "1.234,50"

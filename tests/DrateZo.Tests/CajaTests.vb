@@ -55,11 +55,12 @@ Public Class CajaTests
         Return F.DataGridView2.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value) & "=" & CStr(r.Cells(1).Value)).ToArray()
     End Function
 
-    ''' <summary>Sales 1 to 4 (cash, one card, a credit/debit split, MercadoPago with a transfer), a cash expense and a
-    ''' withdrawal as Caja's own buttons write them; product P1 controls stock, S1 is a service.</summary>
+    ''' <summary>P1 controls stock and goes to the web, S1 is a service, P0 has no price.</summary>
     Private Const Productos = "INSERT INTO Productos (IdProducto, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional, PrecioRalvaTix, CantStock, ControlaStock) VALUES " &
         "('P1', '779001', 'Shampoo ''Suave''', 1234.5, 1000, 800, 7, 'SI'), ('S1', '', 'Corte', 500, 0, 0, 0, 'NO'), ('P0', '779002', 'Sin precio', 0, 0, 0, 3, 'SI');"
 
+    ''' <summary>Sales 1 to 4 (cash, one card, a credit/debit split, MercadoPago with a transfer), a cash expense and a
+    ''' withdrawal as Caja's own buttons write them.</summary>
     Private Shared Sub Dia()
         Venta(1, 1000, 0, 0, "Fiscal")
         Venta(2, 0, 1500, 0, , "CREDITO", "VISA", , "S1")
