@@ -29,16 +29,84 @@ Partial Class MDIParent1
         Me.Usuario = New System.Windows.Forms.ToolStripStatusLabel()
         Me.NivelAcceso = New System.Windows.Forms.ToolStripStatusLabel()
         Me.Licencia = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.MySqlToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.GoogleDriveToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ReporteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CierreZToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.NotaDebitoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ModStockToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerStockToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.StockDepositoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.IngProductoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ClienteLogActToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuStrip
         '
-        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CajaToolStripMenuItem})
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MySqlToolStripMenuItem, Me.GoogleDriveToolStripMenuItem, Me.ReporteToolStripMenuItem, Me.CierreZToolStripMenuItem, Me.NotaDebitoToolStripMenuItem, Me.ModStockToolStripMenuItem, Me.VerStockToolStripMenuItem, Me.StockDepositoToolStripMenuItem, Me.IngProductoToolStripMenuItem, Me.ClienteLogActToolStripMenuItem, Me.CajaToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
         Me.MenuStrip.TabIndex = 5
+        '
+        'MySqlToolStripMenuItem
+        '
+        Me.MySqlToolStripMenuItem.Name = "MySqlToolStripMenuItem"
+        Me.MySqlToolStripMenuItem.Size = New System.Drawing.Size(84, 20)
+        Me.MySqlToolStripMenuItem.Text = "MySql Datos"
+        '
+        'GoogleDriveToolStripMenuItem
+        '
+        Me.GoogleDriveToolStripMenuItem.Name = "GoogleDriveToolStripMenuItem"
+        Me.GoogleDriveToolStripMenuItem.Size = New System.Drawing.Size(107, 20)
+        Me.GoogleDriveToolStripMenuItem.Text = "Generar BackUp"
+        '
+        'ReporteToolStripMenuItem
+        '
+        Me.ReporteToolStripMenuItem.Name = "ReporteToolStripMenuItem"
+        Me.ReporteToolStripMenuItem.Size = New System.Drawing.Size(60, 20)
+        Me.ReporteToolStripMenuItem.Text = "Reporte"
+        'CierreZToolStripMenuItem
+        '
+        Me.CierreZToolStripMenuItem.Name = "CierreZToolStripMenuItem"
+        Me.CierreZToolStripMenuItem.Size = New System.Drawing.Size(64, 20)
+        Me.CierreZToolStripMenuItem.Text = "Cierre Z"
+        '
+        'NotaDebitoToolStripMenuItem
+        '
+        Me.NotaDebitoToolStripMenuItem.Name = "NotaDebitoToolStripMenuItem"
+        Me.NotaDebitoToolStripMenuItem.Size = New System.Drawing.Size(104, 20)
+        Me.NotaDebitoToolStripMenuItem.Text = "Nota de Débito"
+        'ModStockToolStripMenuItem
+        '
+        Me.ModStockToolStripMenuItem.Name = "ModStockToolStripMenuItem"
+        Me.ModStockToolStripMenuItem.Size = New System.Drawing.Size(117, 20)
+        Me.ModStockToolStripMenuItem.Text = "Modificar Stock"
+        '
+        'VerStockToolStripMenuItem
+        '
+        Me.VerStockToolStripMenuItem.Name = "VerStockToolStripMenuItem"
+        Me.VerStockToolStripMenuItem.Size = New System.Drawing.Size(75, 20)
+        Me.VerStockToolStripMenuItem.Text = "Ver Stock"
+        '
+        'StockDepositoToolStripMenuItem
+        '
+        Me.StockDepositoToolStripMenuItem.Name = "StockDepositoToolStripMenuItem"
+        Me.StockDepositoToolStripMenuItem.Size = New System.Drawing.Size(110, 20)
+        Me.StockDepositoToolStripMenuItem.Text = "Stock Deposito"
+        '
+        'IngProductoToolStripMenuItem
+        '
+        Me.IngProductoToolStripMenuItem.Name = "IngProductoToolStripMenuItem"
+        Me.IngProductoToolStripMenuItem.Size = New System.Drawing.Size(166, 20)
+        Me.IngProductoToolStripMenuItem.Text = "Ingreso Nuevo Producto"
+        '
+        'ClienteLogActToolStripMenuItem
+        '
+        Me.ClienteLogActToolStripMenuItem.Name = "ClienteLogActToolStripMenuItem"
+        Me.ClienteLogActToolStripMenuItem.Size = New System.Drawing.Size(89, 20)
+        Me.ClienteLogActToolStripMenuItem.Text = "Cliente Log"
         '
         'CajaToolStripMenuItem
         '
@@ -100,6 +168,16 @@ Partial Class MDIParent1
     Friend WithEvents Usuario As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents NivelAcceso As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents Licencia As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents MySqlToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GoogleDriveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReporteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CierreZToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NotaDebitoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ModStockToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerStockToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StockDepositoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents IngProductoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClienteLogActToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CajaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class
