@@ -1,5 +1,3 @@
-Imports System.IO
-
 Namespace Global.FiscalNET
     ''' <summary>
     ''' Stand-in for FiscalNET.EpsonTicket, the driver of Epson 1st generation fiscal printers on a serial port,
@@ -98,20 +96,8 @@ Namespace Global.FiscalNET
         End Function
 
         Private Function Abrir(Tipo As String) As String
-            Dim Encabezado = "EpsonTicket " & Tipo & " "
-            Dim Numero = If(File.Exists(Diario), File.ReadLines(Diario).Count(Function(l) l.StartsWith(Encabezado)), 0) + 1
-            Anotar(Encabezado & Numero & " puerto=" & Puerto & " " & Date.Now.ToString("yyyy-MM-dd HH:mm:ss"))
-            Return CStr(Numero)
+            Return CStr(Numerar("EpsonTicket " & Tipo & " ", "puerto=" & Puerto))
         End Function
 
-        Private Shared ReadOnly Property Diario As String
-            Get
-                Return If(Environment.GetEnvironmentVariable("DRATEZO_FISCAL"), "fiscal.txt")
-            End Get
-        End Property
-
-        Private Shared Sub Anotar(Texto As String)
-            File.AppendAllText(Diario, Texto & Environment.NewLine)
-        End Sub
     End Class
 End Namespace

@@ -119,20 +119,8 @@ Namespace Global.FiscalPrinterLib
 
         Private Function Abrir(Tipo As String) As Integer
             If Abierto Then Throw New InvalidOperationException("Hay un documento abierto")
-            Dim Encabezado = "HASAR " & Tipo & " "
-            Dim N = If(File.Exists(Diario), File.ReadLines(Diario).Count(Function(l) l.StartsWith(Encabezado)), 0) + 1
-            Anotar(Encabezado & N & " puerto=" & Puerto & " " & Date.Now.ToString("yyyy-MM-dd HH:mm:ss"))
-            Return N
+            Return Numerar("HASAR " & Tipo & " ", "puerto=" & Puerto)
         End Function
 
-        Private Shared ReadOnly Property Diario As String
-            Get
-                Return If(Environment.GetEnvironmentVariable("DRATEZO_FISCAL"), "fiscal.txt")
-            End Get
-        End Property
-
-        Private Shared Sub Anotar(Texto As String)
-            File.AppendAllText(Diario, Texto & Environment.NewLine)
-        End Sub
     End Class
 End Namespace
