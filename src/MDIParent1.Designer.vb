@@ -23,6 +23,7 @@ Partial Class MDIParent1
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.MenuStrip = New System.Windows.Forms.MenuStrip()
+        Me.CajaToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip = New System.Windows.Forms.StatusStrip()
         Me.ToolStripStatusLabel1 = New System.Windows.Forms.ToolStripStatusLabel()
         Me.Usuario = New System.Windows.Forms.ToolStripStatusLabel()
@@ -44,7 +45,7 @@ Partial Class MDIParent1
         '
         'MenuStrip
         '
-        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MySqlToolStripMenuItem, Me.GoogleDriveToolStripMenuItem, Me.ReporteToolStripMenuItem, Me.CierreZToolStripMenuItem, Me.NotaDebitoToolStripMenuItem, Me.ModStockToolStripMenuItem, Me.VerStockToolStripMenuItem, Me.StockDepositoToolStripMenuItem, Me.IngProductoToolStripMenuItem, Me.ClienteLogActToolStripMenuItem, Me.BuscarVentasToolStripMenuItem})
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MySqlToolStripMenuItem, Me.GoogleDriveToolStripMenuItem, Me.ReporteToolStripMenuItem, Me.CierreZToolStripMenuItem, Me.NotaDebitoToolStripMenuItem, Me.ModStockToolStripMenuItem, Me.VerStockToolStripMenuItem, Me.StockDepositoToolStripMenuItem, Me.IngProductoToolStripMenuItem, Me.ClienteLogActToolStripMenuItem, Me.CajaToolStripMenuItem, Me.BuscarVentasToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(1024, 24)
@@ -107,6 +108,12 @@ Partial Class MDIParent1
         Me.ClienteLogActToolStripMenuItem.Name = "ClienteLogActToolStripMenuItem"
         Me.ClienteLogActToolStripMenuItem.Size = New System.Drawing.Size(89, 20)
         Me.ClienteLogActToolStripMenuItem.Text = "Cliente Log"
+        '
+        'CajaToolStripMenuItem
+        '
+        Me.CajaToolStripMenuItem.Name = "CajaToolStripMenuItem"
+        Me.CajaToolStripMenuItem.Size = New System.Drawing.Size(80, 20)
+        Me.CajaToolStripMenuItem.Text = "Caja Diaria"
         '
         'BuscarVentasToolStripMenuItem
         '
@@ -178,6 +185,7 @@ Partial Class MDIParent1
     Friend WithEvents StockDepositoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents IngProductoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ClienteLogActToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CajaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents BuscarVentasToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

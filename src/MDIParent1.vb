@@ -73,9 +73,13 @@ Public Class MDIParent1
         End If
     End Sub
 
+    Private Sub CajaToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CajaToolStripMenuItem.Click
+        Caja.MdiParent = Me
+        Caja.Show()
+    End Sub
+
     Private Sub BuscarVentasToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BuscarVentasToolStripMenuItem.Click
         BuscarVentas.MdiParent = Me
         BuscarVentas.Show()
     End Sub
-
 End Class

@@ -26,6 +26,19 @@ CREATE TABLE IF NOT EXISTS productosmulti (
     precioprofesional VARCHAR(20)
 ) DEFAULT CHARSET=utf8mb4;
 
+-- Web stock, emptied and rebuilt from Productos at each "Cierre de Caja" (Caja.3). Prices arrive as dot-decimal
+-- text, FechaActualizacion as the program's date text.
+CREATE TABLE IF NOT EXISTS Stock@WEB@ (
+    IdProducto VARCHAR(50),
+    CodigoBarras VARCHAR(50),
+    Descripcion VARCHAR(255),
+    PrecioPublico DECIMAL(14,2),
+    PrecioProfesional DECIMAL(14,2),
+    PrecioRalvaTix DECIMAL(14,2),
+    CantStock INT,
+    FechaActualizacion VARCHAR(30)
+) DEFAULT CHARSET=utf8mb4;
+
 -- Web copies of the sale lines and payments (Access Ventas and PagoVentas), one row a line / a sale. BuscarVentas
 -- deletes a cancelled sale from both and rewrites the payment when it is changed.
 CREATE TABLE IF NOT EXISTS ventas@WEB@ (
