@@ -110,6 +110,9 @@ Public Module Dialogos
                     If Entrada Is Nothing Then
                         CType(Leer(Dialogo, "cancelButton"), Button).PerformClick()
                     Else
+                        ' Mono's dialog refuses to save while the folder it shows is gone (one an earlier test deleted).
+                        Dim Vista = Leer(Dialogo, "mwfFileView")
+                        Vista.GetType().GetMethod("ChangeDirectory", {GetType(Object), GetType(String)}).Invoke(Vista, {Nothing, Path.GetDirectoryName(Entrada)})
                         CType(Leer(Dialogo, "fileNameComboBox"), ComboBox).Text = Entrada
                         CType(Leer(Dialogo, "openSaveButton"), Button).PerformClick()
                     End If

@@ -56,10 +56,9 @@ Public Class BuscarVentasTests
     Private ReadOnly Vistas As New List(Of String)(PdfsImpresos())
 
     Public Sub New()
-        ' The program runs in a folder of its own, where the fiscal printers keep their journal and C:\certificado.pfx is.
+        ' The fiscal printers keep their journal in a folder of the test's own.
         Diario = Path.Combine(Carpeta, "fiscal.txt")
         Directory.CreateDirectory(Path.Combine(Carpeta, "C:"))
-        Environment.CurrentDirectory = Carpeta
         Environment.SetEnvironmentVariable("DRATEZO_FISCAL", Diario)
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Facturas"))
         Global.DrateZo.My.MySettings.Default("ConexionMySql") = MySqlLocal
@@ -118,7 +117,9 @@ Public Class BuscarVentasTests
                 P.WaitForExit()
             End Using
         Next
+        ' The program reads C:\certificado.pfx: Mono's MONO_IOMAP makes that C:/certificado.pfx under the current folder.
         File.Copy(Path.Combine(Dir, "c.pfx"), Path.Combine(Carpeta, "C:", "certificado.pfx"))
+        Environment.CurrentDirectory = Carpeta
     End Sub
 
     ' The ticket printer: CUPS-PDF writes each job into ~/PDF (stubs/impresora).
