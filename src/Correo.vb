@@ -13,7 +13,7 @@ Public Module Correo
     ''' </summary>
     Public Sub EnviarCorreo2(mailn As String, mailc As String, asunto As String, cuerpo As String, envioInfo As String, adjunto As String, adjuntar As Boolean, mailm As String)
         If envioInfo = "NO" Then Exit Sub
-        Using Mensaje As New MailMessage(mailn, mailm, asunto, cuerpo)
+        Using Mensaje As New MailMessage(mailn, mailm, asunto, cuerpo), Adjuntos As AttachmentCollection = Mensaje.Attachments
             If adjuntar And adjunto <> "" Then Mensaje.Attachments.Add(New Attachment(adjunto))
             Using Cliente As New SmtpClient(My.Settings.SmtpServidor, My.Settings.SmtpPuerto)
                 If My.Settings.CorreoCarpeta <> "" Then

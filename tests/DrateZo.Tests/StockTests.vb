@@ -82,10 +82,34 @@ Public Class StockTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Tapon.Soltar.Set()
         Environment.CurrentDirectory = Anterior
         ' rm: Directory.Delete cannot remove the folder literally named C:\descargas that the program makes here.
         Diagnostics.Process.Start("rm", "-rf """ & Carpeta & """").WaitForExit()
     End Sub
+
+    ''' <summary>
+    ''' Holds the finalizer thread from Tapar until Soltar is set, so that no collection closes a file that the program
+    ''' leaves open (whether one has closed it by then depends on when the collector runs).
+    ''' </summary>
+    Private Class Tapon
+        Public Shared ReadOnly Tomado As New Threading.ManualResetEvent(False), Soltar As New Threading.ManualResetEvent(False)
+
+        Public Shared Sub Tapar()
+            Soltar.Reset()
+            Tomado.Reset()
+            Do
+                Dim T As New Tapon()
+                T = Nothing
+                GC.Collect()
+            Loop Until Tomado.WaitOne(100)
+        End Sub
+
+        Protected Overrides Sub Finalize()
+            Tomado.Set()
+            Soltar.WaitOne()
+        End Sub
+    End Class
 
     ''' <summary>The menu's Modificar Stock item, answering Password with Clave.</summary>
     Private Function AbrirModStock(Clave As String) As ModStock
@@ -116,6 +140,7 @@ Public Class StockTests
                         Assert.Equal("3", F.TxtCantidad.Text)
                         Assert.Equal("90,00", F.TxtTotal.Text)
                         F.TxtFact.Text = "F-0001"
+                        Tapon.Tapar()
                         F.Button7.PerformClick()
 
                         Assert.Equal({"Se Actualizaron correctamente 3 Productos"}, Vistos)
@@ -134,6 +159,20 @@ Public Class StockTests
                         Assert.Contains("Subject: Envio Automatico DrateZo", Correo)
                         Assert.Contains("Ingreso de Stock - " & Date.Today.ToString("dd/MM/yyyy") & " Tienda Uno", Correo)
                         Assert.Contains("StockIngreso.xlsx", Correo)
+                        Dim Adjunto = Function() Convert.ToBase64String(File.ReadAllBytes(Excel))
+                        Assert.Contains(Adjunto(), Correo.Replace(vbCrLf, ""))
+
+                        ' A second intake in the same session saves the workbook again under the same name.
+                        Vistos.Clear()
+                        F = AbrirModStock("st0ck")
+                        Escanear(F, "A1")
+                        F.TxtFact.Text = "F-0002"
+                        F.Button7.PerformClick()
+                        Assert.Equal({"Se Actualizaron correctamente 1 Productos"}, Vistos)
+                        Assert.Equal(12L, Base.Valor(Archivo, "SELECT CantStock FROM Productos WHERE IdProducto = 'A1'"))
+                        Assert.Equal({"Codigo|Descripcion|Cantidad|Imp Unit|Imp Total|Bonificado", "A1|Tornillo|1|50|50|False"}, Hoja(Excel))
+                        Dim Segundo = Directory.GetFiles(Path.Combine(Carpeta, "correo")).Select(Function(c) File.ReadAllText(c)).Where(Function(c) c <> Correo).Single()
+                        Assert.Contains(Adjunto(), Segundo.Replace(vbCrLf, ""))
                     End Sub)
     End Sub
 
