@@ -64,12 +64,16 @@ Public Class MDIParent1
 
     Private Sub ClienteLogActToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ClienteLogActToolStripMenuItem.Click
         ' ClienteLogAct shows the customer in Cli, which the Clientes dialog sets.
+        Dim Anterior = Cli
         Clientes.ShowDialog()
         If Cli <> "" Then
             ' A log already open belongs to the customer it was opened for.
             ClienteLogAct.Close()
             ClienteLogAct.MdiParent = Me
             ClienteLogAct.Show()
+        Else
+            ' No choice: a log still open goes on reloading its own customer's entries.
+            Cli = Anterior
         End If
     End Sub
 

@@ -54,24 +54,31 @@ Public Class ClientesTests
                         Assert.Equal("Id|CodCliente|Fecha|Hora|Detalle", Filas(0))
                         Assert.Equal("2|C2|" & New Date(2024, 1, 3).ToString() & "|11:30:00|Pidió presupuesto", Filas(1))
                         Assert.EndsWith("|Llamó", Filas(2))
+
+                        ' The picker opened again and cancelled leaves the open log on its customer.
+                        Responder(Of Global.DrateZo.Clientes)(Sub(C) C.Cancel.PerformClick())
+                        Principal.ClienteLogActToolStripMenuItem.PerformClick()
+                        F.txtDetalle.Text = "Volvió"
+                        F.btnIngresar.PerformClick()
+                        Assert.Equal({"Pidió presupuesto", "Llamó", "Volvió"}, Grilla(F.DataGridView1, 4))
                     End Sub)
     End Sub
 
     <Fact>
-    Public Sub ClientesCerradoSinElegir_DejaCliVacioYNoAbreElLog_YOtraEleccionCambiaElLogAbierto()
+    Public Sub ClientesCerradoSinElegir_NoCambiaCliNiAbreElLog_YOtraEleccionCambiaElLogAbierto()
         Ui.Ejecutar(Sub()
                         Ingresar("1", Clientes)
                         Cli = "C1"
                         Responder(Of Global.DrateZo.Clientes)(Sub(C) C.Cancel.PerformClick())
                         Principal.ClienteLogActToolStripMenuItem.PerformClick()
-                        Assert.Equal("", Cli)
+                        Assert.Equal("C1", Cli)
                         Assert.Null(Abierto(Of ClienteLogAct)())
 
                         Elegir(1)
                         Assert.Equal("C1", Abierto(Of ClienteLogAct)().CodCliente.Text)
                         Responder(Of Global.DrateZo.Clientes)(Sub(C) C.Close())
                         Principal.ClienteLogActToolStripMenuItem.PerformClick()
-                        Assert.Equal("", Cli)
+                        Assert.Equal("C1", Cli)
                         Elegir(0)
                         Assert.Equal({"C2"}, Application.OpenForms.OfType(Of ClienteLogAct)().Select(Function(f) f.CodCliente.Text))
                         Assert.Equal({"Pidió presupuesto"}, Grilla(Abierto(Of ClienteLogAct)().DataGridView1, 4))
