@@ -72,8 +72,8 @@ Public Class Servidor
             Else
                 Enviar(ctx, 200, New JObject From {{"token", Guid.NewGuid().ToString("N")}})
             End If
-        ElseIf metodo = "GET" AndAlso ruta.StartsWith("api/licencias/") Then
-            ' Nunca acepta una licencia.
+        ElseIf metodo = "GET" AndAlso (ruta & "/").StartsWith("api/licencias/") Then
+            ' Nunca acepta una licencia, tampoco una vacía (api/licencias/, que Trim deja en api/licencias).
             Enviar(ctx, 200, New JObject From {{"existe", False}, {"estaActiva", False}})
         ElseIf metodo = "POST" AndAlso ruta = "api/controlusuarios" Then
             Dim registro = JObject.Parse(cuerpo)
