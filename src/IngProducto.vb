@@ -46,6 +46,9 @@ Public Class IngProducto
             If Me.TxtStock.Text = "" Then
                 Me.TxtStock.Text = "0"
             End If
+            If Me.TxtPrecioPublico.Text = "" Then
+                Me.TxtPrecioPublico.Text = "0"
+            End If
             If Me.TxtPrecioProfesional.Text = "" Then
                 Me.TxtPrecioProfesional.Text = "0"
             End If

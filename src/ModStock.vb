@@ -150,7 +150,8 @@ Public Class ModStock
     End Sub
 
     Private Sub TextBox3_TextChanged(sender As Object, e As EventArgs) Handles TextBox3.TextChanged
-        Llenar("Select IdProducto, CodigoBarras, Descripcion, Precioralvatix from productos where descripcion like '%" & TextBox3.Text.Replace("'", "''") & "%'")
+        ' As in Button1_Click, only access level 1 sees the price column.
+        Llenar("Select IdProducto, CodigoBarras, Descripcion" & If(MDIParent1.NivelAcceso.Text <> 1, "", ", Precioralvatix") & " from productos where descripcion like '%" & TextBox3.Text.Replace("'", "''") & "%'")
         DataGridView2.AutoResizeColumns()
 
     End Sub
@@ -179,6 +180,8 @@ Public Class ModStock
     End Sub
 
     Private Sub DataGridView2_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView2.CellDoubleClick
+        ' A header double-click comes with RowIndex -1 and has no product to add.
+        If e.RowIndex < 0 Then Exit Sub
 
         ' False limits the lookup to IdProducto, since the value comes from the IdProducto column.
         Ingresar(DataGridView2.Item(0, e.RowIndex).Value.ToString, False)
@@ -249,8 +252,8 @@ Public Class ModStock
             If DatPA.Tables("Tabla").Rows(0)("EnvioInfo").ToString <> "NO" Then
                 'Envío de mail
                 Try
-                    ' A failure here is only shown to the user. The workbook is still saved to
-                    ' this folder afterwards.
+                    ' A failure here, or in saving or mailing the workbook, is only shown to the
+                    ' user; the stock is already updated, so the intake still ends below.
                     Dim folderPath As String = "C:\descargas" ' Ruta de la carpeta a crear
 
                     ' Verificar si la carpeta ya existe
@@ -258,13 +261,6 @@ Public Class ModStock
                         ' Crear la carpeta
                         Directory.CreateDirectory(folderPath)
                     End If
-                Catch ex As UnauthorizedAccessException
-                    ' No tienes permisos para acceder o crear la carpeta
-                    MessageBox.Show("No tiene permisos para crear la carpeta.")
-                Catch ex As Exception
-                    ' Ocurrió otra excepción
-                    MessageBox.Show(ex.Message)
-                End Try
 
                 Dim journal As New ClosedXML.Excel.XLWorkbook()
                 Dim ws As ClosedXML.Excel.IXLWorksheet = journal.Worksheets.Add("Stock")
@@ -306,7 +302,13 @@ Public Class ModStock
                 journal.SaveAs(path)
 
                 EnviarCorreo2(DatPA.Tables("Tabla").Rows(0)("mailn").ToString(), DatPA.Tables("Tabla").Rows(0)("mailc").ToString(), "Envio Automatico DrateZo", "Ingreso de Stock - " & Date.Now.ToShortDateString & " " & DatPA.Tables("Tabla").Rows(0)("Licencia").ToString, DatPA.Tables("Tabla").Rows(0)("EnvioInfo").ToString, path, True, DatPA.Tables("Tabla").Rows(0)("mailm").ToString())
-
+                Catch ex As UnauthorizedAccessException
+                    ' No tienes permisos para acceder o crear la carpeta
+                    MessageBox.Show("No tiene permisos para crear la carpeta.")
+                Catch ex As Exception
+                    ' Ocurrió otra excepción
+                    MessageBox.Show(ex.Message)
+                End Try
             End If
 
             MsgBox("Se Actualizaron correctamente " & itemsUpd & " Productos")

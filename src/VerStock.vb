@@ -156,7 +156,7 @@ Public Class VerStock
         For getCount = 0 To Me.DataGridView1.Rows.Count - 1
             ' This sums units across all rows, including any negative results, not the number of
             ' product rows. Cont is an Integer, so fractional quantities are rounded.
-            Cont += Me.DataGridView1.Item(6, getCount).Value
+            Cont += Val(Me.DataGridView1.Item(6, getCount).Value)
         Next
 
         Me.DataGridView1.AutoResizeColumns()
@@ -181,7 +181,7 @@ Public Class VerStock
             Me.DataGridView1.ClearSelection()
 
         Catch ex As System.Runtime.InteropServices.ExternalException
-
+            MessageBox.Show("Error al copiar: " & ex.Message)
         End Try
     End Sub
 End Class

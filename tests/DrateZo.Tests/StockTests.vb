@@ -173,6 +173,21 @@ Public Class StockTests
                         Assert.Equal({"Codigo|Descripcion|Cantidad|Imp Unit|Imp Total|Bonificado", "A1|Tornillo|1|50|50|False"}, Hoja(Excel))
                         Dim Segundo = Directory.GetFiles(Path.Combine(Carpeta, "correo")).Select(Function(c) File.ReadAllText(c)).Where(Function(c) c <> Correo).Single()
                         Assert.Contains(Adjunto(), Segundo.Replace(vbCrLf, ""))
+
+                        ' A third one, where the export folder can't be made (a file stands in its place), still ends the
+                        ' intake: the error is shown, and nothing is saved or mailed.
+                        Vistos.Clear()
+                        Directory.Delete(Path.Combine(Carpeta, "C:", "descargas"), True)
+                        File.WriteAllText(Path.Combine(Carpeta, "C:", "descargas"), "")
+                        F = AbrirModStock("st0ck")
+                        Escanear(F, "A1")
+                        F.TxtFact.Text = "F-0003"
+                        F.Button7.PerformClick()
+                        Assert.Equal(2, Vistos.Count)
+                        Assert.Equal("Se Actualizaron correctamente 1 Productos", Vistos(1))
+                        Assert.True(F.IsDisposed)
+                        Assert.Equal(13L, Base.Valor(Archivo, "SELECT CantStock FROM Productos WHERE IdProducto = 'A1'"))
+                        Assert.Equal(2, Directory.GetFiles(Path.Combine(Carpeta, "correo")).Length)
                     End Sub)
     End Sub
 
@@ -278,6 +293,9 @@ Public Class StockTests
                         Assert.Equal({"A1", "B2", "C3", "D4"}, Grilla(F.DataGridView2, 0))
                         F.TextBox3.Text = "tuer"
                         Assert.Equal({"B2"}, Grilla(F.DataGridView2, 0))
+                        ' A double-click on the column header adds nothing.
+                        Pulsar(F, "DataGridView2_CellDoubleClick", Celda(2, -1))
+                        Assert.Equal(0, F.DataGridView1.Rows.Count)
                         Pulsar(F, "DataGridView2_CellDoubleClick", Celda(2, 0))
                         Assert.False(F.GroupBox1.Visible)
                         Assert.Equal({"B2"}, Grilla(F.DataGridView1, 0))
@@ -293,6 +311,8 @@ Public Class StockTests
                         Assert.False(F.DataGridView1.Columns("ImpTotal").Visible)
                         Assert.False(F.TxtTotal.Visible)
                         F.Button1.PerformClick()
+                        Assert.Equal(3, F.DataGridView2.Columns.Count)
+                        F.TextBox3.Text = "tuer"
                         Assert.Equal(3, F.DataGridView2.Columns.Count)
                     End Sub)
     End Sub
@@ -346,13 +366,15 @@ Public Class StockTests
     End Sub
 
     <Fact>
-    Public Sub VerStock_SinNivel1_OcultaPrecioRalvaTix()
+    Public Sub VerStock_SinNivel1_OcultaPrecioRalvaTix_YUnStockVacioNoSuma()
         Ui.Ejecutar(Sub()
-                        Ingresar("2")
+                        Ingresar("2", "INSERT INTO Productos (IdProducto, Descripcion, PrecioPublico, CantStock, ControlaStock) VALUES ('E5', 'Taco', '10', NULL, 'SI');")
                         Principal.VerStockToolStripMenuItem.PerformClick()
                         Dim F = Abierto(Of VerStock)()
                         F.Button1.PerformClick()
                         Assert.False(F.DataGridView1.Columns("PrecioRalvaTix").Visible)
+                        Assert.Equal({"10", "5", ""}, Grilla(F.DataGridView1, 6))
+                        Assert.Equal("15", F.Cantidad.Text)
                     End Sub)
     End Sub
 
@@ -392,14 +414,16 @@ Public Class StockTests
                         F.TxtCodigo.Text = "N1"
                         F.TxtCodBarras.Text = "7790100"
                         F.TxtDescrip.Text = "Martillo d'acero"
-                        F.TxtPrecioPublico.Text = "1.250,50"
-                        F.TxtPrecioProfesional.Text = "900"
+                        F.TxtPrecioPublico.Text = ""
+                        F.TxtPrecioProfesional.Text = "1.250,50"
                         F.TxtPrecioSH.Text = ""
                         F.Button7.PerformClick()
                         Assert.Equal({"Se Ingreso Correctamente"}, Vistos)
                         Assert.True(F.IsDisposed)
-                        Assert.Equal({"N1", "7790100", "Martillo d'acero", 1250.5, 900.0, 0.0, 0L, "SI"},
+                        Assert.Equal({"N1", "7790100", "Martillo d'acero", 0.0, 1250.5, 0.0, 0L, "SI"},
                                      Base.Consultar(Archivo, "SELECT * FROM Productos WHERE IdProducto = 'N1'").Rows(0).ItemArray)
+                        ' The blank public price is stored as the number 0, as Access's number column needs.
+                        Assert.Equal("real", Base.Valor(Archivo, "SELECT typeof(PrecioPublico) FROM Productos WHERE IdProducto = 'N1'"))
                     End Sub)
     End Sub
 
