@@ -32,7 +32,12 @@ Public Class GoogleDrive
         array1 = System.IO.File.ReadAllBytes(FilePath)
         Dim stream As New IO.MemoryStream(array1)
         Dim updateRequest As FilesResource.InsertMediaUpload = Service.Files.Insert(NewFile, stream, NewFile.MimeType)
-        updateRequest.Upload()
+        Dim Progreso As IUploadProgress = updateRequest.Upload()
+        If Progreso.Status <> UploadStatus.Completed Then
+            Cursor = Cursors.Default
+            MsgBox("No se pudo realizar el backup: " & Progreso.Exception.Message)
+            Exit Sub
+        End If
         Dim i As Google.Apis.Drive.v2.Data.File = updateRequest.ResponseBody
         Cursor = Cursors.Default
         MsgBox("Se realizó el backup id nro: " & i.Id)
@@ -56,7 +61,7 @@ Public Class GoogleDrive
         Using fs As New FileStream(fileName, FileMode.Create, FileAccess.Write)
             Dim task = downloader.DownloadAsync(url, fs)
             System.Threading.Thread.Sleep(1000)
-            Do While task.Status = TaskStatus.Running
+            Do While Not task.IsCompleted
             Loop
             If task.Status = TaskStatus.RanToCompletion Then
                 MsgBox("Downloaded!")

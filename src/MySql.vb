@@ -5,14 +5,30 @@ Imports MySql.Data.MySqlClient
 
 Public Class MySql
     Private Porcen As Integer
+    ' The values of the rows that Fila adds to the statement in SQL, its parameters @p0, @p1...
+    Private Valores As New List(Of String)
     Public Sub SaveData(ByVal Cadena As String)
         Using connection As New MySqlConnection(Conexion.ConexionCadena)
             Dim command As New MySqlCommand(Cadena, connection)
+            For n = 0 To Valores.Count - 1
+                command.Parameters.AddWithValue("@p" & n, Valores(n))
+            Next
+            Valores.Clear()
             command.Connection.Open()
             command.ExecuteNonQuery()
         End Using
 
     End Sub
+
+    ''' <summary>The row's product values as a VALUES tuple of parameters, their values kept for SaveData.</summary>
+    Private Function Fila(Producto As DataRow) As String
+        Dim Nombres As New List(Of String)
+        For Each Campo In {"Codigo", "CodigoBarras", "Descripcion", "PrecioPublico", "PrecioProfesional"}
+            Nombres.Add("@p" & Valores.Count)
+            Valores.Add(Producto(Campo).ToString)
+        Next
+        Return "(" & String.Join(",", Nombres) & ")"
+    End Function
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Try
@@ -26,13 +42,14 @@ Public Class MySql
                 For i = 0 To ds1.Tables("Tabla").Rows.Count - 1
                     If NumPend = 0 Then
                         SQL = "Insert into productos (codigo,codigobarras,descripcion,preciopublico,precioprofesional) "
-                        SQL &= "values ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        SQL &= "values " & Fila(ds1.Tables("Tabla").Rows(i))
                         NumPend += 1
                         If i = ds1.Tables("Tabla").Rows.Count - 1 Then
                             SaveData(SQL)
                         End If
                     Else
-                        SQL &= ", ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        SQL &= ", " & Fila(ds1.Tables("Tabla").Rows(i))
+                        NumPend += 1
                         If NumPend = 50 Or i = ds1.Tables("Tabla").Rows.Count - 1 Then
                             SaveData(SQL)
                             NumPend = 0
@@ -90,6 +107,7 @@ Public Class MySql
                 MsgBox("Se actualizó correctamente", MsgBoxStyle.OkOnly, "Actualización")
             End If
         Catch ex As Exception
+            Conn.Close()
             MessageBox.Show(Err.Description, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.Close()
             Exit Sub
@@ -131,12 +149,16 @@ Public Class MySql
                 Conn.Close()
             Else
                 SQL = "Insert into ActProductos (Codigo, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional) "
-                SQL &= "values ('" & ds1.Tables("Tabla").Rows(i)("codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("codigobarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                SQL &= "values (?, ?, ?, ?, ?)"
                 Conn.Open()
                 cmd.CommandType = CommandType.Text
                 cmd.Connection = Conn
                 cmd.CommandText = SQL
+                For Each Campo In {"codigo", "codigobarras", "Descripcion", "PrecioPublico", "PrecioProfesional"}
+                    cmd.Parameters.AddWithValue("?", ds1.Tables("Tabla").Rows(i)(Campo).ToString)
+                Next
                 cmd.ExecuteNonQuery()
+                cmd.Parameters.Clear()
                 Conn.Close()
             End If
         Next
@@ -287,13 +309,14 @@ Public Class MySql
                 For i = 0 To ds1.Tables("Tabla").Rows.Count - 1
                     If NumPend = 0 Then
                         SQL = "Insert into productosmixto (codigo,codigobarras,descripcion,preciopublico,precioprofesional) "
-                        SQL &= "values ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        SQL &= "values " & Fila(ds1.Tables("Tabla").Rows(i))
                         NumPend += 1
                         If i = ds1.Tables("Tabla").Rows.Count - 1 Then
                             SaveData(SQL)
                         End If
                     Else
-                        SQL &= ", ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        SQL &= ", " & Fila(ds1.Tables("Tabla").Rows(i))
+                        NumPend += 1
                         If NumPend = 50 Or i = ds1.Tables("Tabla").Rows.Count - 1 Then
                             SaveData(SQL)
                             NumPend = 0
@@ -363,13 +386,14 @@ Public Class MySql
                 For i = 0 To ds1.Tables("Tabla").Rows.Count - 1
                     If NumPend = 0 Then
                         SQL = "Insert into productosmulti (codigo,codigobarras,descripcion,preciopublico,precioprofesional) "
-                        SQL &= "values ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        SQL &= "values " & Fila(ds1.Tables("Tabla").Rows(i))
                         NumPend += 1
                         If i = ds1.Tables("Tabla").Rows.Count - 1 Then
                             SaveData(SQL)
                         End If
                     Else
-                        SQL &= ", ('" & ds1.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds1.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds1.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds1.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+                        SQL &= ", " & Fila(ds1.Tables("Tabla").Rows(i))
+                        NumPend += 1
                         If NumPend = 50 Or i = ds1.Tables("Tabla").Rows.Count - 1 Then
                             SaveData(SQL)
                             NumPend = 0
@@ -425,12 +449,16 @@ Public Class MySql
         odata11.Fill(ds11.Tables("Tabla"))
         For i = 0 To ds11.Tables("Tabla").Rows.Count - 1
             SQL = "Insert into ActProductos (codigo,codigobarras,descripcion,preciopublico,precioprofesional) "
-            SQL &= "values ('" & ds11.Tables("Tabla").Rows(i)("Codigo").ToString & "','" & ds11.Tables("Tabla").Rows(i)("CodigoBarras").ToString & "','" & ds11.Tables("Tabla").Rows(i)("Descripcion").ToString & "','" & ds11.Tables("Tabla").Rows(i)("PrecioPublico").ToString & "','" & ds11.Tables("Tabla").Rows(i)("PrecioProfesional").ToString & "')"
+            SQL &= "values (?, ?, ?, ?, ?)"
             Conn.Open()
             cmd.CommandType = CommandType.Text
             cmd.Connection = Conn
             cmd.CommandText = SQL
+            For Each Campo In {"Codigo", "CodigoBarras", "Descripcion", "PrecioPublico", "PrecioProfesional"}
+                cmd.Parameters.AddWithValue("?", ds11.Tables("Tabla").Rows(i)(Campo).ToString)
+            Next
             cmd.ExecuteNonQuery()
+            cmd.Parameters.Clear()
             Conn.Close()
 
             SQL = "Delete * from ZProfesional where codigo = '" & ds11.Tables("Tabla").Rows(i)("codigo").ToString & "'"

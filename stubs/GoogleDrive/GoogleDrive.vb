@@ -4,7 +4,8 @@
 ' src/GoogleDrive.vb uses. Sign-in asks nothing and hands back a credential at once.
 ' The "drive" is the local folder named by the setting GoogleDriveCarpeta (relative to the program's
 ' folder unless rooted): an upload copies the stream into a new file there, named by the new id that
-' it returns; a download copies such a file (by id, or a path) into the stream.
+' it returns (a failure is reported in the upload's progress, with no ResponseBody, as Google's
+' library reports it); a download copies such a file (by id, or a path) into the stream.
 
 Imports System.Collections.Generic
 Imports System.IO
@@ -102,15 +103,49 @@ Namespace Global.Google.Apis.Drive.v2
             End Sub
 
             ''' <summary>Copies the stream into a new file of the folder; ResponseBody is the file with its new id.</summary>
-            Public Sub Upload()
-                Dim Id As String = Guid.NewGuid().ToString("N")
-                Directory.CreateDirectory(Carpeta())
-                Using Destino As New FileStream(Path.Combine(Carpeta(), Id), FileMode.CreateNew)
-                    Contenido.CopyTo(Destino)
-                End Using
-                ResponseBody = New Data.File With {.Id = Id, .Title = Cuerpo.Title, .Description = Cuerpo.Description, .MimeType = Tipo}
-            End Sub
+            Public Function Upload() As Google.Apis.Upload.IUploadProgress
+                Try
+                    Dim Id As String = Guid.NewGuid().ToString("N")
+                    Directory.CreateDirectory(Carpeta())
+                    Using Destino As New FileStream(Path.Combine(Carpeta(), Id), FileMode.CreateNew)
+                        Contenido.CopyTo(Destino)
+                    End Using
+                    ResponseBody = New Data.File With {.Id = Id, .Title = Cuerpo.Title, .Description = Cuerpo.Description, .MimeType = Tipo}
+                    Return New Google.Apis.Upload.Progreso(Google.Apis.Upload.UploadStatus.Completed, Nothing)
+                Catch ex As Exception
+                    Return New Google.Apis.Upload.Progreso(Google.Apis.Upload.UploadStatus.Failed, ex)
+                End Try
+            End Function
         End Class
+    End Class
+
+End Namespace
+
+Namespace Global.Google.Apis.Upload
+
+    Public Enum UploadStatus
+        NotStarted
+        Starting
+        Uploading
+        Completed
+        Failed
+    End Enum
+
+    Public Interface IUploadProgress
+        ReadOnly Property Status As UploadStatus
+        ReadOnly Property Exception As Exception
+    End Interface
+
+    Friend Class Progreso
+        Implements IUploadProgress
+
+        Public ReadOnly Property Status As UploadStatus Implements IUploadProgress.Status
+        Public ReadOnly Property Exception As Exception Implements IUploadProgress.Exception
+
+        Friend Sub New(Estado As UploadStatus, Fallo As Exception)
+            Status = Estado
+            Exception = Fallo
+        End Sub
     End Class
 
 End Namespace

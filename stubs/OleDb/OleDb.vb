@@ -82,6 +82,10 @@ Namespace Global.System.Data.OleDb
             Lista.Add(Parametro)
             Return Parametro
         End Function
+
+        Public Sub Clear()
+            Lista.Clear()
+        End Sub
     End Class
 
     Public Class OleDbCommand

@@ -28,6 +28,15 @@ Public Class BackUpTests
                             Principal.GoogleDriveToolStripMenuItem.PerformClick()
                             Dim F = Global.DrateZo.My.MyProject.Forms.GoogleDrive
                             Assert.Equal("Ultimo BackUp generado el: 01/05/2025", F.Label1.Text)
+                            ' A failed upload (the drive's folder can't be made: a file stands there) records nothing.
+                            File.WriteAllText(Carpeta, "")
+                            F.Button1.PerformClick()
+                            Assert.StartsWith("No se pudo realizar el backup: ", Assert.Single(Vistos))
+                            Assert.Equal("01/05/2025", Base.Valor(Archivo, "SELECT BackUp FROM Parametros"))
+                            Assert.Equal(Cursors.Default, F.Cursor)
+                            Assert.True(F.Visible)
+                            File.Delete(Carpeta)
+                            Vistos.Clear()
                             F.Button1.PerformClick()
 
                             Dim Subido = Assert.Single(Directory.GetFiles(Carpeta))

@@ -9,7 +9,7 @@ Public Class MySqlDatosTests
     Private Const Productos = "INSERT INTO Productos (IdProducto, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional, PrecioRalvaTix, CantStock, ControlaStock) VALUES " &
         "('P1', '7791', 'Shampoo', 1500, 80.5, 0, 5, 'SI'), ('P2', '7792', 'Importado', 0, 200, 150, 3, 'SI');"
     Private Const Act = "INSERT INTO ActProductos (Codigo, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional) VALUES ('A1', '111', 'Shampoo', 1000, 800);"
-    Private Const Nuevos = " (Codigo, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional) VALUES ('A1', '222', 'Shampoo nuevo', 1100, 900), ('A9', '999', 'Tinte', 500, 400);"
+    Private Const Nuevos = " (Codigo, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional) VALUES ('A1', '222', 'Shampoo nuevo', 1100, 900), ('A9', '999', 'Tinte d''oro', 500, 400);"
 
     Private Archivo As String
     Private F As Global.DrateZo.MySql
@@ -63,12 +63,12 @@ Public Class MySqlDatosTests
                             EnWeb("DELETE FROM " & T)
                         Next
                         Abrir("INSERT INTO ActProductos (Codigo, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional) VALUES " &
-                              "('A1', '111', 'Shampoo ñandú', 1500.5, 1200), ('A2', '112', 'Crema', 800, 640), ('A3', '113', 'Tinte', 0, 300);")
+                              "('A1', '111', 'Shampoo ñandú', 1500.5, 1200), ('A2', '112', 'Crema d''oro', 800, 640), ('A3', '113', 'Tinte', 0, 300);")
                         F.Button1.PerformClick()
                         F.Button10.PerformClick()
                         F.Button12.PerformClick()
                         For Each T In {"productos", "productosmixto", "productosmulti"}
-                            Assert.Equal({"A1|111|Shampoo ñandú|1500,5|1200", "A2|112|Crema|800|640", "A3|113|Tinte|0|300"},
+                            Assert.Equal({"A1|111|Shampoo ñandú|1500,5|1200", "A2|112|Crema d'oro|800|640", "A3|113|Tinte|0|300"},
                                          DeWeb("SELECT codigo, codigobarras, descripcion, preciopublico, precioprofesional FROM " & T & " ORDER BY codigo"))
                         Next
                         Assert.Empty(Vistos)
@@ -76,12 +76,21 @@ Public Class MySqlDatosTests
     End Sub
 
     <Fact>
-    Public Sub SubirProductos_UnoSoloSubeYSinServidorAvisaElError()
+    Public Sub SubirProductos_UnoSoloSubeMuchosDe50En50YSinServidorAvisaElError()
         Ui.Ejecutar(Sub()
                         EnWeb("DELETE FROM productos")
                         Abrir(Act)
                         F.Button1.PerformClick()
                         Assert.Equal({"A1|111|Shampoo|1000|800"}, DeWeb("SELECT codigo, codigobarras, descripcion, preciopublico, precioprofesional FROM productos"))
+                        ' 120 rows go up in three INSERTs of at most 50.
+                        EnWeb("DELETE FROM productos")
+                        Funcionesbd.SQL = "INSERT INTO ActProductos (Codigo, Descripcion) VALUES " & String.Join(", ", Enumerable.Range(2, 119).Select(Function(n) "('M" & n & "', 'Item')"))
+                        Funcionesbd.Conectarse()
+                        Dim Inserts = Function() CInt(DeWeb("SHOW GLOBAL STATUS LIKE 'Com_insert'")(0).Split("|"c)(1))
+                        Dim Antes = Inserts()
+                        F.Button1.PerformClick()
+                        Assert.Equal(3, Inserts() - Antes)
+                        Assert.Equal({"120"}, DeWeb("SELECT COUNT(*) FROM productos"))
                         Global.DrateZo.My.MySettings.Default("ConexionMySql") = "Server=127.0.0.1;Port=1;Database=dratezo;Uid=dratezo;Pwd=dratezo"
                         F.Button1.PerformClick()
                         Assert.Single(Vistos)
@@ -130,7 +139,7 @@ Public Class MySqlDatosTests
         Ui.Ejecutar(Sub()
                         Abrir(Act & "INSERT INTO ZProfesional" & Nuevos)
                         F.Button5.PerformClick()
-                        Assert.Equal({"A1|222|Shampoo|1100|900", "A9|999|Tinte|500|400"},
+                        Assert.Equal({"A1|222|Shampoo|1100|900", "A9|999|Tinte d'oro|500|400"},
                                      DeAccess("SELECT Codigo, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional FROM ActProductos ORDER BY Codigo"))
                         Assert.Equal({"A1", "A9"}, DeAccess("SELECT Codigo FROM ZProfesional ORDER BY Codigo"))
                     End Sub)
@@ -153,7 +162,7 @@ Public Class MySqlDatosTests
         Ui.Ejecutar(Sub()
                         Abrir("INSERT INTO ZProfesional" & Nuevos)
                         F.Button14.PerformClick()
-                        Assert.Equal({"A1|222|Shampoo nuevo|1100|900", "A9|999|Tinte|500|400"},
+                        Assert.Equal({"A1|222|Shampoo nuevo|1100|900", "A9|999|Tinte d'oro|500|400"},
                                      DeAccess("SELECT Codigo, CodigoBarras, Descripcion, PrecioPublico, PrecioProfesional FROM ActProductos ORDER BY Codigo"))
                         Assert.Empty(DeAccess("SELECT Codigo FROM ZProfesional"))
                     End Sub)
