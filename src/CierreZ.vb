@@ -327,6 +327,7 @@ Public Class CierreZ
 
                 Dim lngCerrar As Long
                 lngCerrar = g_objIFiscal.IF_CLOSE()
+                g_lngPort = -1
             End If
 
             If Impresora = "HASAR 1GEN" Then
@@ -370,6 +371,18 @@ Public Class CierreZ
                     ' fails here and closes the form, before any Z or X is requested.
                     Dim respV As hfl.argentina.HasarImpresoraFiscalRG3561.RespuestaConsultarVersion = hasar.ConsultarVersion()
                     Me.Cursor = Cursors.Arrow
+
+                    ' A printer that rejects the close (out of paper, a document open) fails here
+                    ' as well.
+                    If Button1.Text = "Z" Then
+                        ' Only the Z branch closes the fiscal day. The X branch prints the report
+                        ' without closing it.
+                        Dim res As hfl.argentina.HasarImpresoraFiscalRG3561.RespuestaCerrarJornadaFiscal = hasar.CerrarJornadaFiscal(hfl.argentina.HasarImpresoraFiscalRG3561.TipoReporte.REPORTE_Z)
+                        Dim cerrarZ As hfl.argentina.HasarImpresoraFiscalRG3561.CerrarJornadaFiscalZ = res.Z
+                    Else
+                        Dim res As hfl.argentina.HasarImpresoraFiscalRG3561.RespuestaCerrarJornadaFiscal = hasar.CerrarJornadaFiscal(hfl.argentina.HasarImpresoraFiscalRG3561.TipoReporte.REPORTE_X)
+                        Dim cerrarX As hfl.argentina.HasarImpresoraFiscalRG3561.CerrarJornadaFiscalX = res.X
+                    End If
                 Catch ex As Exception
                     Me.Cursor = Cursors.Arrow
                     ' Inside a Catch, Visual Basic fills Err from the caught exception, so
@@ -383,15 +396,6 @@ Public Class CierreZ
                     Exit Sub
                 End Try
 
-                If Button1.Text = "Z" Then
-                    ' Only the Z branch closes the fiscal day. The X branch prints the report
-                    ' without closing it.
-                    Dim res As hfl.argentina.HasarImpresoraFiscalRG3561.RespuestaCerrarJornadaFiscal = hasar.CerrarJornadaFiscal(hfl.argentina.HasarImpresoraFiscalRG3561.TipoReporte.REPORTE_Z)
-                    Dim cerrarZ As hfl.argentina.HasarImpresoraFiscalRG3561.CerrarJornadaFiscalZ = res.Z
-                Else
-                    Dim res As hfl.argentina.HasarImpresoraFiscalRG3561.RespuestaCerrarJornadaFiscal = hasar.CerrarJornadaFiscal(hfl.argentina.HasarImpresoraFiscalRG3561.TipoReporte.REPORTE_X)
-                    Dim cerrarX As hfl.argentina.HasarImpresoraFiscalRG3561.CerrarJornadaFiscalX = res.X
-                End If
 
             End If
 
@@ -416,6 +420,13 @@ Public Class CierreZ
                     retorno = ImprimirCierreZ()
                 Else
                     retorno = ImprimirCierreX()
+                End If
+
+                ' A close that the printer rejects is shown the same way, and nothing is mailed.
+                If (retorno <> 0) Then
+                    Desconectar()
+                    MsgBox(retorno)
+                    Exit Sub
                 End If
 
                 retorno = Desconectar()

@@ -90,6 +90,40 @@ Public Class CierreZTests
                     End Sub)
     End Sub
 
+    <Theory>
+    <InlineData("HASAR 2GEN", "Código: ")>
+    <InlineData("EPSON 2GEN", "3")>
+    Public Sub ImpresoraQueRechazaElCierre_MuestraElErrorYNoEnvia(Impresora As String, Mensaje As String)
+        Ui.Ejecutar(Sub()
+                        Preparar(Impresora, EnvioInfo:="SI")
+                        ' The printer holds a document that a sale left open, so it refuses the Z.
+                        Dim F = Global.DrateZo.My.MyProject.Forms.CierreZ
+                        Dim Hasar = CType(GetType(CierreZ).GetField("_hasar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F), hfl.argentina.HasarImpresoraFiscalRG3561)
+                        Dim Epson = Function(Funcion As String, Argumentos As Object()) GetType(CierreZ).GetMethod(Funcion, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Argumentos)
+                        If Impresora = "HASAR 2GEN" Then
+                            Hasar.conectar("10.0.0.5", 300)
+                            Hasar.AbrirDocumento(hfl.argentina.HasarImpresoraFiscalRG3561.TiposComprobante.TICKET_NC)
+                        Else
+                            Epson("ConfigurarPuerto", {"1"})
+                            Epson("Conectar", {})
+                            Epson("AbrirComprobante", {83})
+                        End If
+                        Try
+                            AbrirDesdeElMenu()
+                            Assert.Equal(2, Vistos.Count)
+                            Assert.StartsWith(Mensaje, Vistos(1))
+                            Assert.DoesNotContain(File.ReadAllLines(Diario), Function(l) l.Contains(" Z "))
+                            Assert.Empty(Directory.GetFiles(Correos))
+                        Finally
+                            If Impresora = "EPSON 2GEN" Then
+                                Epson("Conectar", {})
+                                Epson("CerrarComprobante", {})
+                                Epson("Desconectar", {})
+                            End If
+                        End Try
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub SinConfirmar_NoImprimeNiEnviaYSeCierra()
         Ui.Ejecutar(Sub()
