@@ -398,8 +398,8 @@ Partial Public Class Caja
                 Next
 
                 ' From here to the end of the block, a failing statement is skipped and the next
-                ' one runs. The success message therefore appears even if the save or the mail
-                ' step fails.
+                ' one runs; Err then holds the failure, which is shown instead of the success
+                ' message.
                 On Error Resume Next
 
                 Dim Con1 As XLWorkbook = New XLWorkbook()
@@ -476,14 +476,14 @@ Partial Public Class Caja
                 ' The subject carries today's date and the Licencia value, and EnvioInfo is passed
                 ' along.
                 Correo.EnviarCorreo2(Table.Tables("Tabla").Rows(0).Item("mailn").ToString, Table.Tables("Tabla").Rows(0).Item("mailc").ToString, "Envio Automatico DrateZo", "Cierre Caja del Día " & Date.Now.ToShortDateString & " " & Table.Tables("Tabla").Rows(0).Item("Licencia").ToString, Table.Tables("Tabla").Rows(0).Item("EnvioInfo").ToString, DES, True, Table.Tables("Tabla").Rows(0).Item("mailm").ToString)
-                MsgBox("Envío de información correcto")
+                If Err.Number = 0 Then MsgBox("Envío de información correcto") Else MsgBox(Err.Description)
             Else
                 OPC = MsgBox("Desea exportar información a un archivo de Excel?", MsgBoxStyle.YesNo, "Cierre de Caja")
 
                 If OPC = 6 Then
 
-                    ' As in the emailed branch, errors are skipped and execution continues,
-                    ' including past SaveAs to the success message.
+                    ' As in the emailed branch, errors are skipped and execution continues; a
+                    ' failure is shown instead of the success message.
                     On Error Resume Next
 
                     Dim CantProd, CantServ As Integer
@@ -569,7 +569,7 @@ Partial Public Class Caja
 
                         'Guarda el archivo Excel
                         Con.SaveAs(doc.FileName)
-                        MsgBox("Se exportó correctamente")
+                        If Err.Number = 0 Then MsgBox("Se exportó correctamente") Else MsgBox(Err.Description)
                     End If
                 End If
             End If
