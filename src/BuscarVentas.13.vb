@@ -388,9 +388,8 @@ Partial Public Class BuscarVentas
                 Me.Entidad.Items.Add(DTCred.Tables("Tabla").Rows(myindex).Item("Descripcion").ToString)
             Next
 
-            ' This raises an exception when no card is enabled, because index 0 then does not
-            ' exist.
-            Me.Entidad.SelectedIndex = 0
+            ' With no card enabled the list stays empty and nothing is selected.
+            If Me.Entidad.Items.Count > 0 Then Me.Entidad.SelectedIndex = 0
 
         ElseIf TipoTarjeta.Text = "DEBITO" Then
             Dim DTCred As DataSet
@@ -409,7 +408,7 @@ Partial Public Class BuscarVentas
 
             ' Debit and transfer always use a single installment.
             Me.Cuotas.Text = 1
-            Me.Entidad.SelectedIndex = 0
+            If Me.Entidad.Items.Count > 0 Then Me.Entidad.SelectedIndex = 0
         Else
             Me.Entidad.Items.Clear()
             Me.Entidad.Items.Add("TRANSFERENCIA")

@@ -39,7 +39,7 @@ Partial Public Class BuscarVentas
             For i = 0 To Tabla.Tables("Tabla").Rows.Count - 1
                 Me.Entidad.Items.Add(Tabla.Tables("Tabla").Rows(i).Item("Descripcion").ToString)
             Next
-            Me.Entidad.SelectedIndex = 0
+            If Me.Entidad.Items.Count > 0 Then Me.Entidad.SelectedIndex = 0
 
             GroupBox7.Visible = True
             Me.TipoTarjeta.Text = "CREDITO"
@@ -76,7 +76,13 @@ Partial Public Class BuscarVentas
             Acumu = Acumu + CDbl(DataGridView3.Item(1, i).Value)
         Next
         Me.TImporte.Text = FormatNumber(Acumu, 2)
-        Me.TxtResto.Text = Me.TotFinal.Text - Me.TxtEfect.Text - Acumu - Me.MImporte.Text
+        ' An amount that is not a number leaves no remainder, so the payments cannot be saved.
+        ' The remainder is rounded to cents, so payments with cents that cover the total give "0".
+        If IsNumeric(Me.TxtEfect.Text) And IsNumeric(Me.MImporte.Text) Then
+            Me.TxtResto.Text = Math.Round(Me.TotFinal.Text - Me.TxtEfect.Text - Acumu - Me.MImporte.Text, 2)
+        Else
+            Me.TxtResto.Text = ""
+        End If
     End Sub
 
     Private Sub DataGridView3_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView3.CellClick

@@ -452,7 +452,8 @@ Public Class BuscarVentasTests
     <Fact>
     Public Sub CambiarPago_ConRestoNoSeAplica_YNivel2SoloDelDiaConCajaAbiertaYLicenciaQueLoPermita()
         Ui.Ejecutar(Sub()
-                        Dim F = Abrir("2", "UPDATE Caja SET Cierre = '5' WHERE IdVenta = 2;")
+                        ' No credit card enabled: the list of entities stays empty.
+                        Dim F = Abrir("2", "UPDATE Caja SET Cierre = '5' WHERE IdVenta = 2; UPDATE TarjetasCredito SET Habilitada = 'NO';")
                         Ver(F, "3")
                         F.Button10.PerformClick()
                         Assert.Equal("Solo se puede modificar los pagos del dia", Vistos.Last())
@@ -467,6 +468,7 @@ Public Class BuscarVentasTests
 
                         Principal.Licencia.Text = "Tienda Uno"
                         F.Button10.PerformClick()
+                        Assert.Empty(F.Entidad.Items)
                         F.TxtTarj.Text = "100"
                         F.Button11.PerformClick()
                         F.TxtEfect.Text = "300"
@@ -476,6 +478,12 @@ Public Class BuscarVentasTests
                         F.Button9.PerformClick()
                         Assert.Equal("El resto tiene q ser 0", Vistos.Last())
                         Assert.Equal(500.0, Valor("SELECT PagoEfectivo FROM PagoVentas WHERE IdVenta = 1"))
+                        ' A letter typed in an amount leaves no remainder; amounts with cents that cover the total leave 0.
+                        F.TxtEfect.Text = "256a"
+                        Assert.Equal("", F.TxtResto.Text)
+                        F.TxtEfect.Text = "256,4"
+                        F.MImporte.Text = "243,6"
+                        Assert.Equal("0", F.TxtResto.Text)
                         F.Button7.PerformClick()
                         Assert.True(F.Button2.Enabled)
                     End Sub)
