@@ -458,7 +458,10 @@ Partial Public Class BuscarVentas
             ' copy uses EnableWithAutoHeaderText.
             DataGridView1.ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableWithAutoHeaderText
 
-            Clipboard.SetDataObject(Me.DataGridView1.GetClipboardContent())
+            ' With no rows there is nothing to copy, and the clipboard keeps what it held.
+            If Me.DataGridView1.Rows.Count > 0 Then
+                Clipboard.SetDataObject(Me.DataGridView1.GetClipboardContent())
+            End If
 
             DataGridView1.ClearSelection()
 

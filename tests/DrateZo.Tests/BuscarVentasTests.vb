@@ -245,6 +245,10 @@ Public Class BuscarVentasTests
     Public Sub ExportarVistaAExcel_YCopiar_LlevanLaGrilla()
         Ui.Ejecutar(Sub()
                         Dim F = Abrir()
+                        ' A search that finds nothing leaves nothing to copy.
+                        F.Dato1.Text = "carla"
+                        F.Button1.PerformClick()
+                        F.btnCopiar.PerformClick()
                         F.Dato1.Text = "beto"
                         F.Button1.PerformClick()
                         Dim Libro = Path.Combine(Path.GetTempPath(), "bv-" & Guid.NewGuid().ToString("N") & ".xlsx")
