@@ -199,6 +199,13 @@ Partial Public Class BuscarVentas
 
 
                         retorno = AbrirComprobante(3)
+                        ' A refused credit note (a document already open, no paper) ends the method
+                        ' before any local change, as a failed connection does.
+                        If retorno <> 0 Then
+                            MsgBox("Error Comprobante" & retorno)
+                            retorno = Desconectar()
+                            Exit Sub
+                        End If
                         If DataGridView2.Rows.Count > 0 Then
                             For I1 = 0 To DataGridView2.Rows.Count - 1
                                 Dim Itemdescript, pricecode, Itemprice As String
@@ -349,6 +356,13 @@ Partial Public Class BuscarVentas
 
                         'Cerramos el comprobante.
                         retorno = CerrarComprobante()
+                        ' The note is issued only when the printer closes it; otherwise nothing is
+                        ' stored or deleted.
+                        If retorno <> 0 Then
+                            MsgBox("Error Comprobante" & retorno)
+                            retorno = Desconectar()
+                            Exit Sub
+                        End If
                         retorno = Desconectar()
 
                         '   Guardo el numero de fiscal asignado por la impresora....
@@ -390,8 +404,16 @@ Partial Public Class BuscarVentas
                             Exit Sub
                         End If
                         Dim retcomp As Long
+                        Dim lngCerrar As Long
 
                         retcomp = g_objIFiscal.FACTABRE("M", "C", "B", 1, "P", "10", "E", "F", "Cliente General", "", "DNI", "99999995", "N", "Sin Domicilio", "", "", "Fact Nro " & NroFact.Text, "", "C")
+                        ' A refused document ends the method before any local change; the port is
+                        ' closed first.
+                        If retcomp <> 0 Then
+                            MsgBox("Error Comprobante" & retcomp)
+                            lngCerrar = g_objIFiscal.IF_CLOSE()
+                            Exit Sub
+                        End If
                         'Ingresamos todos los items
 
                         If DataGridView2.Rows.Count > 0 Then 'Si el GrillaDetalle tiene al menos un ítem
@@ -463,8 +485,14 @@ Partial Public Class BuscarVentas
 
                         'GUARDO EN LA BASE DE DATOS EL NÚMERO DE FISCAL LE ASIGNE LA IMPRESORA
                         Retcomp = g_objIFiscal.FACTCIERRA("M", "B", "FINAL")
-                        ' The number is read after FACTCIERRA has closed the document.
+                        ' The number is read after FACTCIERRA has closed the document. The port is
+                        ' then closed, as CierreZ does, so that the printer can be opened again.
                         F.NumeroComprobante = g_objIFiscal.IF_READ(3)
+                        lngCerrar = g_objIFiscal.IF_CLOSE()
+                        If Retcomp <> 0 Then
+                            MsgBox("Error Comprobante" & Retcomp)
+                            Exit Sub
+                        End If
                         F.TipoComprobante = "110"
                         F.NumDocumento = "1"
 

@@ -5,7 +5,8 @@ Namespace Global.FiscalNET
     ''' The printer numbers its documents (each type on its own, the Z and X reports too) and appends each one
     ''' to the fiscal journal: the file named by the environment variable DRATEZO_FISCAL, else fiscal.txt in the
     ''' current directory. A document starts with the line "EpsonTicket &lt;type&gt; &lt;number&gt; puerto=&lt;port&gt;
-    ''' &lt;date and time&gt;", its lines follow, indented. An empty port names no device: IF_OPEN then gives -1.
+    ''' &lt;date and time&gt;", its lines follow, indented. An empty port names no device, and a serial port is
+    ''' held by one opener until IF_CLOSE: IF_OPEN then gives -1.
     ''' </summary>
     Public Class EpsonTicket
         Public Property SerialNumber As String
@@ -14,15 +15,19 @@ Namespace Global.FiscalNET
         Private DocumentoAbierto As Boolean
         ' The fields of the last answer, as IF_READ reads them: 1 printer status, 2 fiscal status, 3 number.
         Private Respuesta As String() = {"", "0000", "0000", ""}
+        ' The ports held open, by any instance.
+        Private Shared ReadOnly Ocupados As New HashSet(Of String)
 
         Public Function IF_OPEN(port As String, baud As Long) As Long
-            If port = "" Then Return -1
+            If port = "" OrElse Ocupados.Contains(port) Then Return -1
             Puerto = port
             Abierto = True
+            Ocupados.Add(port)
             Return 0
         End Function
 
         Public Function IF_CLOSE() As Long
+            If Abierto Then Ocupados.Remove(Puerto)
             Abierto = False
             Return 0
         End Function

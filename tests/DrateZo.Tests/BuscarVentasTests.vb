@@ -363,7 +363,8 @@ Public Class BuscarVentasTests
     <InlineData("HASAR 2GEN", "HasarImpresoraFiscalRG3561 TICKET_NC 1 ip=10.0.0.5:300", "|P2|01|U;  ajuste Descuento|160,05|PRECIO_UNITARIO|BASE|1|COMPARATIVO_DEBE;  pago Su pago...|440,45|PRECIO_BASE|PRECIO_UNITARIO|Efectivo...|EFECTIVO")>
     Public Sub AnularVentaFiscal_LaImpresoraDeParametrosEmiteLaNotaDeCredito_YSeRegistraEnCompAfip(Impresora As String, Documento As String, Lineas As String)
         Ui.Ejecutar(Sub()
-                        Dim F = Abrir("1", Fiscal & "UPDATE Parametros SET Impresora = '" & Impresora & "', Puerto = '1', IP = '10.0.0.5', Velocidad = '9600';")
+                        Dim F = Abrir("1", Fiscal & "UPDATE Parametros SET Impresora = '" & Impresora & "', Puerto = '1', IP = '10.0.0.5', Velocidad = '9600';" &
+                                      "UPDATE PagoVentas SET TipoFact = 'Fiscal' WHERE IdVenta = 1;")
                         Ver(F, "4")
                         F.Button2.PerformClick()
                         Assert.Equal("La Venta fue eliminida correctamente", Vistos.Last())
@@ -376,16 +377,31 @@ Public Class BuscarVentasTests
                         Assert.Equal(7L, Valor("SELECT CantStock FROM Productos WHERE IdProducto = 'P2'"))
                         Assert.Equal(2L, Valor("SELECT COUNT(*) FROM VentasEliminadas WHERE IdVenta = 4"))
                         Assert.Equal(0L, Valor("SELECT COUNT(*) FROM Caja WHERE IdVenta = 4"))
+                        ' The printer is free again for the next note.
+                        Ver(F, "1")
+                        F.Button2.PerformClick()
+                        Assert.Equal("La Venta fue eliminida correctamente", Vistos.Last())
                     End Sub)
     End Sub
 
-    <Fact>
-    Public Sub AnularVentaFiscal_SinImpresoraQueResponda_AvisaYNoBorraNada()
+    ' HASAR 2GEN with no address; EPSON 2GEN with a document left open, so that it refuses to open the note.
+    <Theory>
+    <InlineData("HASAR 2GEN", "Código: ")>
+    <InlineData("EPSON 2GEN", "Error Comprobante")>
+    Public Sub AnularVentaFiscal_SinImpresoraQueResponda_AvisaYNoBorraNada(Impresora As String, Aviso As String)
         Ui.Ejecutar(Sub()
-                        Dim F = Abrir("1", Fiscal & "UPDATE Parametros SET Impresora = 'HASAR 2GEN', IP = '';")
+                        Dim F = Abrir("1", Fiscal & "UPDATE Parametros SET Impresora = '" & Impresora & "', IP = '', Puerto = '1', Velocidad = '9600';")
                         Ver(F, "4")
+                        ' A document left open on the Epson 2nd gen printer (the HASAR 2GEN case does not reach it).
+                        Dim Epson = Sub(Funcion As String, Argumentos As Object()) GetType(BuscarVentas).GetMethod(Funcion, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Argumentos)
+                        Epson("ConfigurarPuerto", {"1"})
+                        Epson("Conectar", {})
+                        Epson("AbrirComprobante", {3})
                         F.Button2.PerformClick()
-                        Assert.StartsWith("Código: ", Vistos.Last())
+                        Epson("Conectar", {})
+                        Epson("CerrarComprobante", {})
+                        Epson("Desconectar", {})
+                        Assert.StartsWith(Aviso, Vistos.Last())
                         Assert.Equal(2L, Valor("SELECT COUNT(*) FROM Ventas WHERE IdVenta = 4"))
                         Assert.Equal(0L, Valor("SELECT COUNT(*) FROM CompAfip"))
                     End Sub)
