@@ -59,8 +59,9 @@ Partial Public Class BuscarVentas
     End Sub
 
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
-        ' A double-click on the column header gives RowIndex -1.
-        If e.RowIndex = -1 Then
+        ' A double-click on the column header gives RowIndex -1. The X Producto list (Button12)
+        ' holds products, not sales, so a double-click there opens nothing.
+        If e.RowIndex = -1 Or DataGridView1.Columns(0).Name <> "IdVenta" Then
             Exit Sub
         End If
 

@@ -229,6 +229,9 @@ Public Class BuscarVentasTests
                         Assert.Equal({"2", "1", "1", "0", "4"}, Grilla(F.DataGridView1, 2))
                         Assert.Equal("Total", F.DataGridView1.Rows(4).Cells(1).Value)
                         Assert.Equal("4", F.TxtCantProd.Text)
+                        ' Its lines are products, not sales: a double-click opens none.
+                        Pulsar(F, "DataGridView1_CellDoubleClick", Celda(0, 0))
+                        Assert.False(F.GroupBox4.Visible)
 
                         ' The product alone: the Where once began "where and".
                         F.CheckBox1.Checked = False
