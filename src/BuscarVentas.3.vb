@@ -166,8 +166,9 @@ Partial Public Class BuscarVentas
         Totales(0) = Totales(1) + Totales(2) + Totales(3)
         TxtCantProd.Text = Cant
         TxtImpVend.Text = "$" + FormatNumber(Totales(0), 2)
-        ' This is the average per unit sold. For example, 300 over 4 units shows $75.00.
-        TxtPromVen.Text = "$" + FormatNumber(Totales(0) / Cant, 2)
+        ' This is the average per unit sold. For example, 300 over 4 units shows $75.00; with no
+        ' units it shows $0.00.
+        TxtPromVen.Text = "$" + FormatNumber(If(Cant = 0, 0, Totales(0) / Cant), 2)
     End Sub
 
     Private Sub CheckBox3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox3.CheckedChanged

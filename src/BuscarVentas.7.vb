@@ -362,6 +362,7 @@ Partial Public Class BuscarVentas
             ComentarioMP.Text = ""
             TxtObservaciones.Text = ""
             Button14.Visible = False
+            Button15.Visible = False
         End If
 
     End Sub
@@ -439,6 +440,7 @@ Partial Public Class BuscarVentas
             ComentarioMP.Text = ""
             TxtObservaciones.Text = ""
             Button14.Visible = False
+            Button15.Visible = False
         End If
     End Sub
 
