@@ -229,6 +229,9 @@ Public Class BuscarVentasTests
                         Assert.Equal({"2", "1", "1", "0", "4"}, Grilla(F.DataGridView1, 2))
                         Assert.Equal("Total", F.DataGridView1.Rows(4).Cells(1).Value)
                         Assert.Equal("4", F.TxtCantProd.Text)
+                        ' Its lines are products, not sales: a double-click opens none.
+                        Pulsar(F, "DataGridView1_CellDoubleClick", Celda(0, 0))
+                        Assert.False(F.GroupBox4.Visible)
 
                         ' The product alone: the Where once began "where and".
                         F.CheckBox1.Checked = False
@@ -245,6 +248,10 @@ Public Class BuscarVentasTests
     Public Sub ExportarVistaAExcel_YCopiar_LlevanLaGrilla()
         Ui.Ejecutar(Sub()
                         Dim F = Abrir()
+                        ' A search that finds nothing leaves nothing to copy.
+                        F.Dato1.Text = "carla"
+                        F.Button1.PerformClick()
+                        F.btnCopiar.PerformClick()
                         F.Dato1.Text = "beto"
                         F.Button1.PerformClick()
                         Dim Libro = Path.Combine(Path.GetTempPath(), "bv-" & Guid.NewGuid().ToString("N") & ".xlsx")
@@ -359,7 +366,8 @@ Public Class BuscarVentasTests
     <InlineData("HASAR 2GEN", "HasarImpresoraFiscalRG3561 TICKET_NC 1 ip=10.0.0.5:300", "|P2|01|U;  ajuste Descuento|160,05|PRECIO_UNITARIO|BASE|1|COMPARATIVO_DEBE;  pago Su pago...|440,45|PRECIO_BASE|PRECIO_UNITARIO|Efectivo...|EFECTIVO")>
     Public Sub AnularVentaFiscal_LaImpresoraDeParametrosEmiteLaNotaDeCredito_YSeRegistraEnCompAfip(Impresora As String, Documento As String, Lineas As String)
         Ui.Ejecutar(Sub()
-                        Dim F = Abrir("1", Fiscal & "UPDATE Parametros SET Impresora = '" & Impresora & "', Puerto = '1', IP = '10.0.0.5', Velocidad = '9600';")
+                        Dim F = Abrir("1", Fiscal & "UPDATE Parametros SET Impresora = '" & Impresora & "', Puerto = '1', IP = '10.0.0.5', Velocidad = '9600';" &
+                                      "UPDATE PagoVentas SET TipoFact = 'Fiscal' WHERE IdVenta = 1;")
                         Ver(F, "4")
                         F.Button2.PerformClick()
                         Assert.Equal("La Venta fue eliminida correctamente", Vistos.Last())
@@ -372,16 +380,31 @@ Public Class BuscarVentasTests
                         Assert.Equal(7L, Valor("SELECT CantStock FROM Productos WHERE IdProducto = 'P2'"))
                         Assert.Equal(2L, Valor("SELECT COUNT(*) FROM VentasEliminadas WHERE IdVenta = 4"))
                         Assert.Equal(0L, Valor("SELECT COUNT(*) FROM Caja WHERE IdVenta = 4"))
+                        ' The printer is free again for the next note.
+                        Ver(F, "1")
+                        F.Button2.PerformClick()
+                        Assert.Equal("La Venta fue eliminida correctamente", Vistos.Last())
                     End Sub)
     End Sub
 
-    <Fact>
-    Public Sub AnularVentaFiscal_SinImpresoraQueResponda_AvisaYNoBorraNada()
+    ' HASAR 2GEN with no address; EPSON 2GEN with a document left open, so that it refuses to open the note.
+    <Theory>
+    <InlineData("HASAR 2GEN", "Código: ")>
+    <InlineData("EPSON 2GEN", "Error Comprobante")>
+    Public Sub AnularVentaFiscal_SinImpresoraQueResponda_AvisaYNoBorraNada(Impresora As String, Aviso As String)
         Ui.Ejecutar(Sub()
-                        Dim F = Abrir("1", Fiscal & "UPDATE Parametros SET Impresora = 'HASAR 2GEN', IP = '';")
+                        Dim F = Abrir("1", Fiscal & "UPDATE Parametros SET Impresora = '" & Impresora & "', IP = '', Puerto = '1', Velocidad = '9600';")
                         Ver(F, "4")
+                        ' A document left open on the Epson 2nd gen printer (the HASAR 2GEN case does not reach it).
+                        Dim Epson = Sub(Funcion As String, Argumentos As Object()) GetType(BuscarVentas).GetMethod(Funcion, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Argumentos)
+                        Epson("ConfigurarPuerto", {"1"})
+                        Epson("Conectar", {})
+                        Epson("AbrirComprobante", {3})
                         F.Button2.PerformClick()
-                        Assert.StartsWith("Código: ", Vistos.Last())
+                        Epson("Conectar", {})
+                        Epson("CerrarComprobante", {})
+                        Epson("Desconectar", {})
+                        Assert.StartsWith(Aviso, Vistos.Last())
                         Assert.Equal(2L, Valor("SELECT COUNT(*) FROM Ventas WHERE IdVenta = 4"))
                         Assert.Equal(0L, Valor("SELECT COUNT(*) FROM CompAfip"))
                     End Sub)
@@ -452,7 +475,8 @@ Public Class BuscarVentasTests
     <Fact>
     Public Sub CambiarPago_ConRestoNoSeAplica_YNivel2SoloDelDiaConCajaAbiertaYLicenciaQueLoPermita()
         Ui.Ejecutar(Sub()
-                        Dim F = Abrir("2", "UPDATE Caja SET Cierre = '5' WHERE IdVenta = 2;")
+                        ' No credit card enabled: the list of entities stays empty.
+                        Dim F = Abrir("2", "UPDATE Caja SET Cierre = '5' WHERE IdVenta = 2; UPDATE TarjetasCredito SET Habilitada = 'NO';")
                         Ver(F, "3")
                         F.Button10.PerformClick()
                         Assert.Equal("Solo se puede modificar los pagos del dia", Vistos.Last())
@@ -467,6 +491,7 @@ Public Class BuscarVentasTests
 
                         Principal.Licencia.Text = "Tienda Uno"
                         F.Button10.PerformClick()
+                        Assert.Empty(F.Entidad.Items)
                         F.TxtTarj.Text = "100"
                         F.Button11.PerformClick()
                         F.TxtEfect.Text = "300"
@@ -476,6 +501,12 @@ Public Class BuscarVentasTests
                         F.Button9.PerformClick()
                         Assert.Equal("El resto tiene q ser 0", Vistos.Last())
                         Assert.Equal(500.0, Valor("SELECT PagoEfectivo FROM PagoVentas WHERE IdVenta = 1"))
+                        ' A letter typed in an amount leaves no remainder; amounts with cents that cover the total leave 0.
+                        F.TxtEfect.Text = "256a"
+                        Assert.Equal("", F.TxtResto.Text)
+                        F.TxtEfect.Text = "256,4"
+                        F.MImporte.Text = "243,6"
+                        Assert.Equal("0", F.TxtResto.Text)
                         F.Button7.PerformClick()
                         Assert.True(F.Button2.Enabled)
                     End Sub)
