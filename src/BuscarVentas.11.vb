@@ -37,7 +37,7 @@ Partial Public Class BuscarVentas
         ' give 0.99, which becomes 1 page, and 23 rows give 1.035, which becomes 2 pages.
         CantHojas = (DataGridView2.Rows.Count + Cant) / 22 - 0.01
 
-        Dim CantHojasEnt As Integer = CInt(Microsoft.VisualBasic.Left(CantHojas, 1))
+        Dim CantHojasEnt As Integer = Int(CDbl(CantHojas))
         CantHojasEnt = CantHojasEnt + 1 'Lo utilizamos para manejar la cantidad de hojas a imprimiri.
         ' From here CantHojas holds the invoice number padded to 8 digits, not a page count.
         CantHojas = Fdatos(3)
@@ -96,6 +96,8 @@ Partial Public Class BuscarVentas
         ' TotHoja is declared outside the page loop, so it adds up every page and the last page
         ' sees the whole invoice total.
         Dim TotHoja As Double
+        ' Page 1 overwrites Fdatos(4) with the QR link, so every page prints the barcode kept here.
+        Dim CodBarra As String = Fdatos(4)
         For ii As Integer = 1 To CantHojasEnt
             Miden.NewPage()
             ImpFactura.ImpresionLineas()
@@ -123,7 +125,7 @@ Partial Public Class BuscarVentas
 
                     If CDbl(DataGridView2.Item(4, i).Value.ToString) > 0 Then
 
-                        If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
+                        If TipoFact = 1 Then
 
                             ' Grid prices include 21% VAT, and type A invoices show them net. For
                             ' example, 121 / 1.21 = 100.00.
@@ -156,7 +158,7 @@ Partial Public Class BuscarVentas
                 If Desc.Text <> 0 Then
                     ValorItem = TotHoja * CDbl(Desc.Text) / 100
                     TotHoja = TotHoja - ValorItem
-                    If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
+                    If TipoFact = 1 Then
                         ItemImp = FormatNumber((ValorItem / 1.21), 2)
                     Else
                         ItemImp = FormatNumber((ValorItem), 2)
@@ -167,7 +169,7 @@ Partial Public Class BuscarVentas
                 If Recarg.Text <> 0 Then
                     ValorItem = TotHoja * CDbl(Recarg.Text) / 100
                     TotHoja = TotHoja + ValorItem
-                    If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
+                    If TipoFact = 1 Then
                         ItemImp = FormatNumber((ValorItem / 1.21), 2)
                     Else
                         ItemImp = FormatNumber(ValorItem, 2)
@@ -178,7 +180,7 @@ Partial Public Class BuscarVentas
                 If ImpDesc.Text <> 0 Then
                     ValorItem = CDbl(ImpDesc.Text)
                     TotHoja = TotHoja - ValorItem
-                    If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
+                    If TipoFact = 1 Then
                         ItemImp = FormatNumber((ValorItem / 1.21), 2)
                     Else
                         ItemImp = FormatNumber((ValorItem), 2)
@@ -190,7 +192,7 @@ Partial Public Class BuscarVentas
                     ValorItem = CDbl(ImpRec.Text)
                     TotHoja = TotHoja + ValorItem
 
-                    If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
+                    If TipoFact = 1 Then
                         ItemImp = FormatNumber((ValorItem / 1.21), 2)
 
                     Else
@@ -199,11 +201,11 @@ Partial Public Class BuscarVentas
                     ImpFactura.ImpresionTablaItem("Recargo", "", "", "", ItemImp, "")
                 End If
 
-                ' Redondeo absorbs any gap between the entered total and the computed one, so the
-                ' printed lines add up to TotFinal.
-                If TotFinal.Text <> TotHoja Then
+                ' Redondeo absorbs any gap between the entered total and the computed one, taken to
+                ' the cent, so the printed lines add up to TotFinal.
+                If TotFinal.Text <> Math.Round(TotHoja, 2) Then
                     ItemImp = FormatNumber((TotFinal.Text - TotHoja), 2)
-                    If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
+                    If TipoFact = 1 Then
                         ItemImp = FormatNumber((ItemImp / 1.21), 2)
                     Else
                         ItemImp = FormatNumber((ItemImp), 2)
@@ -267,8 +269,8 @@ Partial Public Class BuscarVentas
                 End If
             End If
 
-            ' Asterisks are stripped from Fdatos(4) before it is printed as fiscal data.
-            CantHojas = Fdatos(4)
+            ' Asterisks are stripped from the barcode before it is printed as fiscal data.
+            CantHojas = CodBarra
             CantHojas = CantHojas.Replace("*", "")
             ImpFactura.ImpresionBaja(ii, CantHojasEnt, "")
             ImpFactura.ImpresionFiscal(CantHojas, Fdatos(1), Fdatos(2))

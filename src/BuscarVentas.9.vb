@@ -14,11 +14,10 @@ Partial Public Class BuscarVentas
 
 
         ' Each page holds 22 lines, and the global adjustments count as lines. Subtracting 0.01
-        ' makes an exact multiple stay on the last full page: 22 lines gives 0.99, then "0", then
-        ' 1 page; 23 lines gives 1.035, then 2 pages. Only the first character is read, so the
-        ' quotient must stay below 10.
+        ' makes an exact multiple stay on the last full page: 22 lines gives 0.99, whose whole
+        ' part 0 gives 1 page; 23 lines gives 1.035, then 2 pages.
         FormatFact = (DataGridView2.Rows.Count + CantDescRec) / 22 - 0.01
-        Dim CantFact As Integer = Strings.Left(FormatFact, 1)
+        Dim CantFact As Integer = Int(CDbl(FormatFact))
         CantFact = CantFact + 1
 
         Dim NumComp As String = Fdatos(3)
@@ -85,8 +84,8 @@ Partial Public Class BuscarVentas
                     ' Rows whose quantity (column 4) is not above zero are neither printed nor
                     ' added to PagSuma. They still count toward the page total.
                     If DataGridView2.Item(4, iB).Value.ToString > 0 Then
-                        If FF(0) = "Resp Inscripto" Then
-                            ' For Resp Inscripto, prices are printed net of VAT by dividing by
+                        If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                            ' For Resp Inscripto on a note A, prices print net of VAT by dividing by
                             ' 1.21. PagSuma always adds the gross amount, so the later Redondeo
                             ' check compares like with like.
                             FormatFact = FormatNumber((DataGridView2.Item(8, iB).Value.ToString / 1.21), 2, , , )
@@ -112,7 +111,7 @@ Partial Public Class BuscarVentas
                 If Not Desc.Text = 0 Then
                     MontoAux = PagSuma * Desc.Text / 100
                     PagSuma = PagSuma - MontoAux
-                    If FF(0) = "Resp Inscripto" Then
+                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
                         FormatFact = FormatNumber(MontoAux / 1.21, 2, , , )
                     Else
                         FormatFact = FormatNumber(MontoAux, 2, , , )
@@ -122,7 +121,7 @@ Partial Public Class BuscarVentas
                 If Not Recarg.Text = 0 Then
                     MontoAux = PagSuma * Recarg.Text / 100
                     PagSuma = PagSuma + MontoAux
-                    If FF(0) = "Resp Inscripto" Then
+                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
                         FormatFact = FormatNumber(MontoAux / 1.21, 2, , , )
                     Else
                         FormatFact = FormatNumber(MontoAux, 2, , , )
@@ -132,7 +131,7 @@ Partial Public Class BuscarVentas
                 If Not ImpDesc.Text = 0 Then
                     MontoAux = ImpDesc.Text
                     PagSuma = PagSuma - MontoAux
-                    If FF(0) = "Resp Inscripto" Then
+                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
                         FormatFact = FormatNumber(MontoAux / 1.21, 2, , , )
                     Else
                         FormatFact = FormatNumber(MontoAux, 2, , , )
@@ -142,18 +141,18 @@ Partial Public Class BuscarVentas
                 If Not ImpRec.Text = 0 Then
                     MontoAux = ImpRec.Text
                     PagSuma = PagSuma + MontoAux
-                    If FF(0) = "Resp Inscripto" Then
+                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
                         FormatFact = FormatNumber(MontoAux / 1.21, 2, , , )
                     Else
                         FormatFact = FormatNumber(MontoAux, 2, , , )
                     End If
                     ImpresionTablaItem("Recargo", "", "", "", FormatFact, "")
                 End If
-                ' Any gap between the stored total and the recomputed sum is printed as Redondeo.
-                ' This keeps the printed lines adding up to TotFinal.
-                If Not TotFinal.Text = PagSuma Then
+                ' Any gap between the stored total and the recomputed sum, taken to the cent, is
+                ' printed as Redondeo. This keeps the printed lines adding up to TotFinal.
+                If Not TotFinal.Text = Math.Round(PagSuma, 2) Then
                     FormatFact = FormatNumber(TotFinal.Text - PagSuma, 2, , , )
-                    If FF(0) = "Resp Inscripto" Then
+                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
                         FormatFact = FormatNumber(FormatFact / 1.21, 2, , , )
                     Else
                         FormatFact = FormatNumber(FormatFact, 2, , , )

@@ -45,6 +45,11 @@ Public Class BuscarVentasTests
     Private Shared ReadOnly FacturaB As String =
         "INSERT INTO CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc, ApellidoyNombre) " &
         "VALUES (4, '" & Hoy & "', '006', 1190.45, 250, 1440.45, '71000000000045', '20991231', '3', '45', 'https://www.afip.gob.ar/fe/qr/?p=e30=', '96', '1', '');"
+    ' Sale 5 (today, ana, for Lopez SA): 230 Tinturas, a line each, cash.
+    Private Shared ReadOnly Grande As String =
+        "WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 230) " &
+        "INSERT INTO Ventas SELECT 5, '" & Hoy & "', 'P2', 'Tintura', 1, 250, 0, 0, 250, 'Publico', 'ana', 'C7' FROM n;" &
+        "INSERT INTO PagoVentas VALUES (5, '" & Hoy & "', '13:00:00', 57500, 0, 0, 0, 0, 57500, 57500, 0, 0, 'NO', 'Manual', '0', '-', '-', '-', '-', '');"
     Private Const Web = "ventas8"
     Private Const MySqlLocal = "Server=127.0.0.1;Database=dratezo;Uid=dratezo;Pwd=dratezo"
 
@@ -537,7 +542,10 @@ Public Class BuscarVentasTests
     Public Sub FiscalizarVenta_AfipElectronicaFact_Monotributo_FacturaCAlConsumidorFinal_EnPdf()
         Ui.Ejecutar(Sub()
                         IniciarAfip()
-                        Dim F = Abrir("1", "UPDATE Parametros SET Impresora = 'AFIP ELECTRONICA FACT', Velocidad = 'Monotributo';")
+                        Afip.FijarUltimo(3, 1, 45)
+                        ' Sale 4 was invoiced A (to Lopez SA) before the shop became Monotributo.
+                        Dim FacturaA = FacturaB.Replace("'006'", "'001'").Replace("'96', '1', ''", "'80', '30712345679', 'Lopez SA'")
+                        Dim F = Abrir("1", Grande & Fiscal & FacturaA & "UPDATE Parametros SET Impresora = 'AFIP ELECTRONICA FACT', Velocidad = 'Monotributo';")
                         Ver(F, "1")
                         F.Button14.PerformClick()
                         Dim C = Afip.Autorizados.Single()
@@ -548,6 +556,21 @@ Public Class BuscarVentasTests
                         Dim Lineas = Texto(Path.Combine(Application.StartupPath, "Facturas", "20-11111111-2011003" & "00000001.pdf"))
                         Assert.Contains(Lineas, Function(l) l.Contains("Shampoo"))
                         Assert.Contains(Lineas, Function(l) l.Contains(C.CAE))
+
+                        ' A Factura C to a Resp Inscripto customer on eleven pages: every line at its price with
+                        ' VAT, and the bar code on each page.
+                        Ver(F, "5")
+                        F.Button14.PerformClick()
+                        Dim D = Afip.Autorizados.Last()
+                        Lineas = Texto(Path.Combine(Application.StartupPath, "Facturas", "20-11111111-2011003" & "00000002.pdf"))
+                        Assert.Equal(230, Lineas.Where(Function(l) l.Contains("Tintura 1 Unidades 250,00 250,00")).Count())
+                        Assert.Equal(11, Lineas.Where(Function(l) l.Contains(D.CAE & D.CAEFchVto)).Count())
+
+                        ' Its credit note C is at prices with VAT too.
+                        Ver(F, "4")
+                        F.Button2.PerformClick()
+                        Lineas = Texto(Path.Combine(Application.StartupPath, "Facturas", "20-11111111-2013003" & "00000001.pdf"))
+                        Assert.Contains(Lineas, Function(l) l.Contains("Tintura 2 Unidades 650,25 1.300,50"))
                     End Sub)
     End Sub
 
