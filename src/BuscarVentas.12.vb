@@ -169,9 +169,9 @@ Partial Public Class BuscarVentas
                     ' at most 25 characters.
                     FDB = Microsoft.VisualBasic.Left(DataGridView2.Item(3, b).Value.ToString, AFIP_CODIGO_UNIDAD_MEDIDA_JGO_PQT_MAZO_NAIPES)
                     PVTA = DataGridView2.Item(4, b).Value.ToString
-                    If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
-                        ' For Resp Inscripto and Monotributista customers, prices print net of 21%
-                        ' VAT. 121 prints as 100,00.
+                    If Fac = 1 Then
+                        ' On a Factura A (Resp Inscripto and Monotributista customers), prices print
+                        ' net of 21% VAT. 121 prints as 100,00.
                         IMPOR = FormatNumber(CDbl(DataGridView2.Item(8, b).Value.ToString) / 1.21, 2)
                     Else
                         IMPOR = DataGridView2.Item(8, b).Value.ToString
@@ -199,7 +199,7 @@ Partial Public Class BuscarVentas
                 ' 99.
                 Rec = RegA * CDbl(Desc.Text) / 100
                 RegA = RegA - Rec
-                If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
+                If Fac = 1 Then
                     IMPOR = FormatNumber(Rec / 1.21, 2)
                 Else
                     IMPOR = FormatNumber(Rec, 2)
@@ -212,7 +212,7 @@ Partial Public Class BuscarVentas
             If CDbl(Recarg.Text) <> 0 Then
                 Rec = RegA * CDbl(Recarg.Text) / 100
                 RegA = RegA + Rec
-                If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
+                If Fac = 1 Then
                     IMPOR = FormatNumber(Rec / 1.21, 2)
                 Else
                     IMPOR = FormatNumber(Rec, 2)
@@ -227,7 +227,7 @@ Partial Public Class BuscarVentas
             If CDbl(ImpDesc.Text) <> 0 Then
                 Rec = ImpDesc.Text
                 RegA = RegA - Rec
-                If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
+                If Fac = 1 Then
                     IMPOR = FormatNumber(Rec / 1.21, 2)
                 Else
                     IMPOR = FormatNumber(Rec, 2)
@@ -240,7 +240,7 @@ Partial Public Class BuscarVentas
             If CDbl(ImpRec.Text) <> 0 Then
                 Rec = ImpRec.Text
                 RegA = RegA + Rec
-                If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
+                If Fac = 1 Then
                     IMPOR = FormatNumber(Rec / 1.21, 2)
                 Else
                     IMPOR = FormatNumber(Rec, 2)
@@ -250,9 +250,9 @@ Partial Public Class BuscarVentas
                 stringFormat.Alignment = StringAlignment.Far
                 e.Graphics.DrawString(IMPOR, MyFont, Brushes.Black, 240, renglones, stringFormat)
             End If
-            ' Customers with a VAT condition get a net subtotal and a VAT line. Everyone else gets
-            ' the total with the VAT-content notice.
-            If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
+            ' A Factura A gets a net subtotal and a VAT line. Factura B and C get the total with the
+            ' VAT-content notice.
+            If Fac = 1 Then
                 renglones = renglones + renglon + renglon
                 e.Graphics.DrawString("SUBTOTAL", MyFont, Brushes.Black, 0, renglones)
                 stringFormat.Alignment = StringAlignment.Far
@@ -327,7 +327,7 @@ Partial Public Class BuscarVentas
                 ImporteCompleto = 0
             End Try
             datos.Add("ver", 1)
-            datos.Add("fecha", DateTime.Now.ToString("yyyy/MM/dd"))
+            datos.Add("fecha", DateTime.Now.ToString("yyyy-MM-dd"))
             datos.Add("cuit", cuit)
 
             ' The variable is reused. Point of sale and voucher number are sent as plain numbers,

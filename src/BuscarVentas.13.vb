@@ -43,27 +43,28 @@ Partial Public Class BuscarVentas
             End If
 
             ' Only the exact text "Resp Inscripto" produces invoice A and the net-of-VAT figures.
-            ' Every other value, including an empty one, prints invoice B.
+            ' Every other value, including an empty one, prints invoice B. A Monotributo issuer
+            ' prints invoice C either way, at prices with VAT.
             If FF(0) = "Resp Inscripto" Then
                 LineaImp = LineaImp + Salto
                 e.Graphics.DrawString("A IVA RESPONSABLE INSCRIPTO", defaultFont, Brushes.Black, 0, LineaImp)
                 defaultFont = New Font("Terminal", 12, FontStyle.Regular)
                 sf.Alignment = StringAlignment.Center
                 LineaImp = LineaImp + Salto + 5
-                e.Graphics.DrawString("FACTURA A", defaultFont, Brushes.Black, 140, LineaImp, sf)
+                e.Graphics.DrawString(If(Velocidad = "Monotributo", "FACTURA C", "FACTURA A"), defaultFont, Brushes.Black, 140, LineaImp, sf)
                 defaultFont = New Font("Terminal", 9, FontStyle.Regular)
                 LineaImp = LineaImp + Salto + 5
-                e.Graphics.DrawString("Original (Cod.001)", defaultFont, Brushes.Black, 140, LineaImp, sf)
+                e.Graphics.DrawString(If(Velocidad = "Monotributo", "Original (Cod.011)", "Original (Cod.001)"), defaultFont, Brushes.Black, 140, LineaImp, sf)
             Else
                 LineaImp = LineaImp + Salto
                 e.Graphics.DrawString("A CONSUMIDOR FINAL", defaultFont, Brushes.Black, 0, LineaImp)
                 defaultFont = New Font("Terminal", 12, FontStyle.Regular)
                 sf.Alignment = StringAlignment.Center
                 LineaImp = LineaImp + Salto + 5
-                e.Graphics.DrawString("FACTURA B", defaultFont, Brushes.Black, 140, LineaImp, sf)
+                e.Graphics.DrawString(If(Velocidad = "Monotributo", "FACTURA C", "FACTURA B"), defaultFont, Brushes.Black, 140, LineaImp, sf)
                 defaultFont = New Font("Terminal", 9, FontStyle.Regular)
                 LineaImp = LineaImp + Salto + 5
-                e.Graphics.DrawString("Original (Cod.006)", defaultFont, Brushes.Black, 140, LineaImp, sf)
+                e.Graphics.DrawString(If(Velocidad = "Monotributo", "Original (Cod.011)", "Original (Cod.006)"), defaultFont, Brushes.Black, 140, LineaImp, sf)
             End If
 
             Nfact = NroFact.Text
@@ -105,7 +106,7 @@ Partial Public Class BuscarVentas
                     ' Descriptions are cut to 35 characters to fit the 280-unit print width.
                     Artic = Microsoft.VisualBasic.Strings.Left(DataGridView2.Item(3, j).Value.ToString, 35)
                     Pv = DataGridView2.Item(4, j).Value.ToString
-                    If FF(0) = "Resp Inscripto" Then
+                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
                         ' Invoice A shows unit prices without 21% VAT, so a stored 121 prints as
                         ' 100,00. Other conditions print the stored price unchanged.
                         Precio = FormatNumber((DataGridView2.Item(8, j).Value.ToString) / 1.21, 2)
@@ -137,7 +138,7 @@ Partial Public Class BuscarVentas
                 Dim IDesc As Double
                 IDesc = ((Importe * Desc.Text) / 100)
                 Importe = Importe - IDesc
-                If FF(0) = "Resp Inscripto" Then
+                If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
                     Precio = FormatNumber((IDesc / 1.21), 2)
                 Else
                     Precio = FormatNumber(IDesc, 2)
@@ -152,7 +153,7 @@ Partial Public Class BuscarVentas
                 Dim IRec As Double
                 IRec = ((Importe * Recarg.Text) / 100)
                 Importe = Importe + IRec
-                If FF(0) = "Resp Inscripto" Then
+                If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
                     Precio = FormatNumber((IRec / 1.21), 2)
                 Else
                     Precio = FormatNumber(IRec, 2)
@@ -167,7 +168,7 @@ Partial Public Class BuscarVentas
                 Dim IDesc As Double
                 IDesc = CDbl(ImpDesc.Text)
                 Importe = Importe - IDesc
-                If FF(0) = "Resp Inscripto" Then
+                If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
                     Precio = FormatNumber((IDesc / 1.21), 2)
                 Else
                     Precio = FormatNumber(IDesc, 2)
@@ -182,7 +183,7 @@ Partial Public Class BuscarVentas
                 Dim IRec As Double
                 IRec = CDbl(ImpRec.Text)
                 Importe = Importe + IRec
-                If FF(0) = "Resp Inscripto" Then
+                If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
                     Precio = FormatNumber((IRec / 1.21), 2)
                 Else
                     Precio = FormatNumber(IRec, 2)
@@ -193,7 +194,7 @@ Partial Public Class BuscarVentas
                 e.Graphics.DrawString(Precio, defaultFont, Brushes.Black, 280, LineaImp, sf)
             End If
 
-            If FF(0) = "Resp Inscripto" Then
+            If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
                 LineaImp = LineaImp + Salto + Salto
                 e.Graphics.DrawString("SUBTOTAL", defaultFont, Brushes.Black, 0, LineaImp)
                 sf.Alignment = StringAlignment.Far
@@ -351,11 +352,16 @@ Partial Public Class BuscarVentas
         DACf.Fill(DTCf.Tables("Tabla"))
         Funcionesbd.Conn.Close()
 
-        ' When there is no CompAfip row for the sale, Fdatos keeps the values it held before.
+        ' When there is no CompAfip row for the sale, the CAE, its due date and the code are
+        ' empty, not those of the sale printed before.
         If DTCf.Tables("Tabla").Rows.Count > 0 Then
             Fdatos(1) = DTCf.Tables("Tabla").Rows(0).Item("CAE").ToString
             Fdatos(2) = DTCf.Tables("Tabla").Rows(0).Item("VencCAE").ToString
             Fdatos(4) = DTCf.Tables("Tabla").Rows(0).Item("CodBarras").ToString
+        Else
+            Fdatos(1) = ""
+            Fdatos(2) = ""
+            Fdatos(4) = ""
         End If
 
         Dim pdImpresion As New PrintDocument

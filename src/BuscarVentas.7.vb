@@ -117,7 +117,7 @@ Partial Public Class BuscarVentas
 
                     Aux1 = DataGridView2.Item(4, t).Value.ToString
 
-                    If FF(0) = "001" Then
+                    If tcmp = 3 Then
                         CantLetra = FormatNumber(CDbl(DataGridView2.Item(8, t).Value.ToString) / 1.21, 2)
                     Else
                         CantLetra = DataGridView2.Item(8, t).Value.ToString
@@ -139,7 +139,7 @@ Partial Public Class BuscarVentas
                 Recargo = (Subtotal * CDbl(Desc.Text)) / 100
                 Subtotal = Subtotal - Recargo
 
-                If FF(0) = "001" Then
+                If tcmp = 3 Then
                     CantLetra = FormatNumber(Recargo / 1.21, 2)
                 Else
                     CantLetra = FormatNumber(Recargo, 2)
@@ -153,7 +153,7 @@ Partial Public Class BuscarVentas
             If CDbl(Recarg.Text) <> 0 Then
                 Recargo = (Subtotal * CDbl(Recarg.Text)) / 100
                 Subtotal = Subtotal + Recargo
-                If FF(0) = "001" Then
+                If tcmp = 3 Then
                     CantLetra = FormatNumber(Recargo / 1.21, 2)
                 Else
                     CantLetra = FormatNumber(Recargo, 2)
@@ -170,7 +170,7 @@ Partial Public Class BuscarVentas
                 Recargo = CDbl(ImpDesc.Text)
                 Subtotal = Subtotal - Recargo
 
-                If FF(0) = "001" Then
+                If tcmp = 3 Then
                     CantLetra = FormatNumber(Recargo / 1.21, 2)
                 Else
                     CantLetra = FormatNumber(Recargo, 2)
@@ -185,7 +185,7 @@ Partial Public Class BuscarVentas
             If CDbl(ImpRec.Text) <> 0 Then
                 Recargo = CDbl(ImpRec.Text)
                 Subtotal = Subtotal + Recargo
-                If FF(0) = "001" Then
+                If tcmp = 3 Then
                     CantLetra = FormatNumber(Recargo / 1.21, 2)
                 Else
                     CantLetra = FormatNumber(Recargo, 2)
@@ -196,7 +196,7 @@ Partial Public Class BuscarVentas
                 e.Graphics.DrawString(CantLetra, FontFRG, Brushes.Black, 280, LineasImpresas, formato)
             End If
 
-            If FF(0) = "001" Then
+            If tcmp = 3 Then
                 LineasImpresas = LineasImpresas + LONG_LINEA + LONG_LINEA
                 e.Graphics.DrawString("SUBTOTAL", FontFRG, Brushes.Black, 0, LineasImpresas)
                 formato.Alignment = StringAlignment.Far
@@ -229,7 +229,7 @@ Partial Public Class BuscarVentas
                 A_Precio = 0
             End Try
             ObjetoJSON.Add("ver", CType(1, Int32))
-            ObjetoJSON.Add("fecha", DateTime.Now.ToString("yyyy/MM/dd"))
+            ObjetoJSON.Add("fecha", DateTime.Now.ToString("yyyy-MM-dd"))
             ObjetoJSON.Add("cuit", CType(A_Cuit, Int64))
             A_Cuit = CType(DatosFiscales(8), Int64)
             ObjetoJSON.Add("ptoVta", CType(A_Cuit, Int64))

@@ -360,7 +360,7 @@ Public Class NotaDebito
 
 
             v.Add("ver", 1) ' Versión del formato de los datos (1 por el momento)
-            v.Add("fecha", Date.Now.ToString("yyyy/MM/dd"))
+            v.Add("fecha", Date.Now.ToString("yyyy-MM-dd"))
             v.Add("cuit", cuit) ' cuit (sin guiones)
             cuit = DatosFiscales(8)
             v.Add("ptoVta", cuit)

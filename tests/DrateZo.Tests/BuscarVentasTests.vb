@@ -508,7 +508,8 @@ Public Class BuscarVentasTests
         Ui.Ejecutar(Sub()
                         IniciarAfip()
                         Afip.FijarUltimo(3, 1, 20)
-                        Dim F = Abrir("1", "UPDATE Parametros SET Impresora = 'AFIP ELECTRONICA', IP = 'DrateZo-Ticket';")
+                        Dim F = Abrir("1", Fiscal & "UPDATE Ventas SET Cliente = 'C7' WHERE IdVenta = 1;" &
+                                      "UPDATE Parametros SET Impresora = 'AFIP ELECTRONICA', IP = 'DrateZo-Ticket';")
                         Ver(F, "2")
                         Assert.True(F.Button14.Visible)
                         Assert.False(F.Button15.Visible)
@@ -526,6 +527,8 @@ Public Class BuscarVentasTests
                             Assert.Contains(Linea, Lineas)
                         Next
                         Assert.Contains(Lineas, Function(l) l.Contains("CAE: " & C.CAE))
+                        Dim Qr = Text.Encoding.ASCII.GetString(Convert.FromBase64String(F.QrCodeImgControl1.Text.Replace("https://www.afip.gob.ar/fe/qr/?p=", "")))
+                        Assert.Contains("""fecha"":""" & Date.Today.ToString("yyyy-MM-dd") & """", Qr)
 
                         ' The fiscal sale now offers the reprint, from its CompAfip row.
                         Ver(F, "2")
@@ -535,6 +538,24 @@ Public Class BuscarVentasTests
                         Assert.Contains("Fecha " & Date.Today.ToString("dd/MM/yyyy") & " Hora " & TimeString.Substring(0, 2), String.Join(vbLf, Copia))
                         Assert.Contains(Copia, Function(l) l.Contains("CAE: " & C.CAE))
                         Assert.Single(Afip.Autorizados)
+                        ' A fiscal sale with no voucher stored gets no other sale's CAE.
+                        Ver(F, "4")
+                        F.Button15.PerformClick()
+                        Assert.DoesNotContain(Ticket("Comp. Nº 00000045"), Function(l) l.Contains(C.CAE))
+
+                        ' Under Monotributo the customer gets a Factura C: prices with VAT, no VAT line.
+                        Campo(F, "Velocidad", "Monotributo")
+                        Ver(F, "1")
+                        F.Button14.PerformClick()
+                        Lineas = Ticket("Original (Cod.011)")
+                        Assert.Contains("2 X 100", Lineas)
+                        Assert.DoesNotContain(Lineas, Function(l) l.StartsWith("IVA 21%"))
+                        ' And so does its reprint.
+                        Ver(F, "1")
+                        F.Button15.PerformClick()
+                        Lineas = Ticket("Comp. Nº 00000001")
+                        Assert.Contains("FACTURA C", Lineas)
+                        Assert.Contains("2 X 100", Lineas)
                     End Sub)
     End Sub
 

@@ -126,6 +126,7 @@ Public Class NotaDebitoTests
                         ' The QR gives this debit note: type 7, number 5.
                         Dim Qr = Text.Encoding.ASCII.GetString(Convert.FromBase64String(F.QrCodeImgControl1.Text.Replace("https://www.afip.gob.ar/fe/qr/?p=", "")))
                         Assert.Contains("""tipoCmp"":7,""nroCmp"":5,""importe"":1210.0", Qr)
+                        Assert.Contains("""fecha"":""" & Date.Today.ToString("yyyy-MM-dd") & """", Qr)
                     End Sub)
     End Sub
 
