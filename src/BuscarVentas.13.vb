@@ -45,6 +45,7 @@ Partial Public Class BuscarVentas
             ' Only the exact text "Resp Inscripto" produces invoice A and the net-of-VAT figures.
             ' Every other value, including an empty one, prints invoice B. A Monotributo issuer
             ' prints invoice C either way, at prices with VAT.
+            Dim FacturaA As Boolean = Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto"
             If FF(0) = "Resp Inscripto" Then
                 LineaImp = LineaImp + Salto
                 e.Graphics.DrawString("A IVA RESPONSABLE INSCRIPTO", defaultFont, Brushes.Black, 0, LineaImp)
@@ -106,7 +107,7 @@ Partial Public Class BuscarVentas
                     ' Descriptions are cut to 35 characters to fit the 280-unit print width.
                     Artic = Microsoft.VisualBasic.Strings.Left(DataGridView2.Item(3, j).Value.ToString, 35)
                     Pv = DataGridView2.Item(4, j).Value.ToString
-                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                    If FacturaA Then
                         ' Invoice A shows unit prices without 21% VAT, so a stored 121 prints as
                         ' 100,00. Other conditions print the stored price unchanged.
                         Precio = FormatNumber((DataGridView2.Item(8, j).Value.ToString) / 1.21, 2)
@@ -138,7 +139,7 @@ Partial Public Class BuscarVentas
                 Dim IDesc As Double
                 IDesc = ((Importe * Desc.Text) / 100)
                 Importe = Importe - IDesc
-                If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                If FacturaA Then
                     Precio = FormatNumber((IDesc / 1.21), 2)
                 Else
                     Precio = FormatNumber(IDesc, 2)
@@ -153,7 +154,7 @@ Partial Public Class BuscarVentas
                 Dim IRec As Double
                 IRec = ((Importe * Recarg.Text) / 100)
                 Importe = Importe + IRec
-                If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                If FacturaA Then
                     Precio = FormatNumber((IRec / 1.21), 2)
                 Else
                     Precio = FormatNumber(IRec, 2)
@@ -168,7 +169,7 @@ Partial Public Class BuscarVentas
                 Dim IDesc As Double
                 IDesc = CDbl(ImpDesc.Text)
                 Importe = Importe - IDesc
-                If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                If FacturaA Then
                     Precio = FormatNumber((IDesc / 1.21), 2)
                 Else
                     Precio = FormatNumber(IDesc, 2)
@@ -183,7 +184,7 @@ Partial Public Class BuscarVentas
                 Dim IRec As Double
                 IRec = CDbl(ImpRec.Text)
                 Importe = Importe + IRec
-                If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                If FacturaA Then
                     Precio = FormatNumber((IRec / 1.21), 2)
                 Else
                     Precio = FormatNumber(IRec, 2)
@@ -194,7 +195,7 @@ Partial Public Class BuscarVentas
                 e.Graphics.DrawString(Precio, defaultFont, Brushes.Black, 280, LineaImp, sf)
             End If
 
-            If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+            If FacturaA Then
                 LineaImp = LineaImp + Salto + Salto
                 e.Graphics.DrawString("SUBTOTAL", defaultFont, Brushes.Black, 0, LineaImp)
                 sf.Alignment = StringAlignment.Far

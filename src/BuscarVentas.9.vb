@@ -51,6 +51,9 @@ Partial Public Class BuscarVentas
         End If
 
         Dim path As String = Application.StartupPath & "\Facturas\" & Nomarch
+        ' Only a Resp Inscripto issuer's note A to a Resp Inscripto customer prints prices net of VAT;
+        ' a Monotributo issuer's note C prints them with VAT.
+        Dim NotaA As Boolean = Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto"
 
         Dim pdfDoc As New iTextSharp.text.Document(iTextSharp.text.PageSize.A4, 72, 72, 72, 72)
         ' FileMode.Create overwrites an earlier PDF with the same name. FileShare.None makes this
@@ -84,7 +87,7 @@ Partial Public Class BuscarVentas
                     ' Rows whose quantity (column 4) is not above zero are neither printed nor
                     ' added to PagSuma. They still count toward the page total.
                     If DataGridView2.Item(4, iB).Value.ToString > 0 Then
-                        If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                        If NotaA Then
                             ' For Resp Inscripto on a note A, prices print net of VAT by dividing by
                             ' 1.21. PagSuma always adds the gross amount, so the later Redondeo
                             ' check compares like with like.
@@ -111,7 +114,7 @@ Partial Public Class BuscarVentas
                 If Not Desc.Text = 0 Then
                     MontoAux = PagSuma * Desc.Text / 100
                     PagSuma = PagSuma - MontoAux
-                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                    If NotaA Then
                         FormatFact = FormatNumber(MontoAux / 1.21, 2, , , )
                     Else
                         FormatFact = FormatNumber(MontoAux, 2, , , )
@@ -121,7 +124,7 @@ Partial Public Class BuscarVentas
                 If Not Recarg.Text = 0 Then
                     MontoAux = PagSuma * Recarg.Text / 100
                     PagSuma = PagSuma + MontoAux
-                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                    If NotaA Then
                         FormatFact = FormatNumber(MontoAux / 1.21, 2, , , )
                     Else
                         FormatFact = FormatNumber(MontoAux, 2, , , )
@@ -131,7 +134,7 @@ Partial Public Class BuscarVentas
                 If Not ImpDesc.Text = 0 Then
                     MontoAux = ImpDesc.Text
                     PagSuma = PagSuma - MontoAux
-                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                    If NotaA Then
                         FormatFact = FormatNumber(MontoAux / 1.21, 2, , , )
                     Else
                         FormatFact = FormatNumber(MontoAux, 2, , , )
@@ -141,7 +144,7 @@ Partial Public Class BuscarVentas
                 If Not ImpRec.Text = 0 Then
                     MontoAux = ImpRec.Text
                     PagSuma = PagSuma + MontoAux
-                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                    If NotaA Then
                         FormatFact = FormatNumber(MontoAux / 1.21, 2, , , )
                     Else
                         FormatFact = FormatNumber(MontoAux, 2, , , )
@@ -152,7 +155,7 @@ Partial Public Class BuscarVentas
                 ' printed as Redondeo. This keeps the printed lines adding up to TotFinal.
                 If Not TotFinal.Text = Math.Round(PagSuma, 2) Then
                     FormatFact = FormatNumber(TotFinal.Text - PagSuma, 2, , , )
-                    If Velocidad <> "Monotributo" And FF(0) = "Resp Inscripto" Then
+                    If NotaA Then
                         FormatFact = FormatNumber(FormatFact / 1.21, 2, , , )
                     Else
                         FormatFact = FormatNumber(FormatFact, 2, , , )

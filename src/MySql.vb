@@ -7,6 +7,8 @@ Public Class MySql
     Private Porcen As Integer
     ' The values of the rows that Fila adds to the statement in SQL, its parameters @p0, @p1...
     Private Valores As New List(Of String)
+    ' The product columns that the uploads and the ActProductos inserts carry, in their order.
+    Private ReadOnly Campos As String() = {"Codigo", "CodigoBarras", "Descripcion", "PrecioPublico", "PrecioProfesional"}
     Public Sub SaveData(ByVal Cadena As String)
         Using connection As New MySqlConnection(Conexion.ConexionCadena)
             Dim command As New MySqlCommand(Cadena, connection)
@@ -23,7 +25,7 @@ Public Class MySql
     ''' <summary>The row's product values as a VALUES tuple of parameters, their values kept for SaveData.</summary>
     Private Function Fila(Producto As DataRow) As String
         Dim Nombres As New List(Of String)
-        For Each Campo In {"Codigo", "CodigoBarras", "Descripcion", "PrecioPublico", "PrecioProfesional"}
+        For Each Campo In Campos
             Nombres.Add("@p" & Valores.Count)
             Valores.Add(Producto(Campo).ToString)
         Next
@@ -154,7 +156,7 @@ Public Class MySql
                 cmd.CommandType = CommandType.Text
                 cmd.Connection = Conn
                 cmd.CommandText = SQL
-                For Each Campo In {"codigo", "codigobarras", "Descripcion", "PrecioPublico", "PrecioProfesional"}
+                For Each Campo In Campos
                     cmd.Parameters.AddWithValue("?", ds1.Tables("Tabla").Rows(i)(Campo).ToString)
                 Next
                 cmd.ExecuteNonQuery()
@@ -454,7 +456,7 @@ Public Class MySql
             cmd.CommandType = CommandType.Text
             cmd.Connection = Conn
             cmd.CommandText = SQL
-            For Each Campo In {"Codigo", "CodigoBarras", "Descripcion", "PrecioPublico", "PrecioProfesional"}
+            For Each Campo In Campos
                 cmd.Parameters.AddWithValue("?", ds11.Tables("Tabla").Rows(i)(Campo).ToString)
             Next
             cmd.ExecuteNonQuery()
