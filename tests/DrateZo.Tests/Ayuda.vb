@@ -167,3 +167,25 @@ Public Module Base
         Return If(Tabla.Rows.Count = 0, Nothing, Tabla.Rows(0)(0))
     End Function
 End Module
+
+''' <summary>
+''' A document left open on the Epson 2nd gen printer on port 1 (its native stand-in holds one state for the whole
+''' process), through the Declare functions of the form given, as a sale that failed midway leaves it; Cerrar closes it.
+''' </summary>
+Public Module DocumentoEpson
+    Private Sub Llamar(Formulario As Type, Funcion As String, ParamArray Argumentos As Object())
+        Formulario.GetMethod(Funcion, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Argumentos)
+    End Sub
+
+    Public Sub Dejar(Formulario As Type, TipoDocumento As Integer)
+        Llamar(Formulario, "ConfigurarPuerto", "1")
+        Llamar(Formulario, "Conectar")
+        Llamar(Formulario, "AbrirComprobante", TipoDocumento)
+    End Sub
+
+    Public Sub Cerrar(Formulario As Type)
+        Llamar(Formulario, "Conectar")
+        Llamar(Formulario, "CerrarComprobante")
+        Llamar(Formulario, "Desconectar")
+    End Sub
+End Module

@@ -99,14 +99,11 @@ Public Class CierreZTests
                         ' The printer holds a document that a sale left open, so it refuses the Z.
                         Dim F = Global.DrateZo.My.MyProject.Forms.CierreZ
                         Dim Hasar = CType(GetType(CierreZ).GetField("_hasar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F), hfl.argentina.HasarImpresoraFiscalRG3561)
-                        Dim Epson = Function(Funcion As String, Argumentos As Object()) GetType(CierreZ).GetMethod(Funcion, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Argumentos)
                         If Impresora = "HASAR 2GEN" Then
                             Hasar.conectar("10.0.0.5", 300)
                             Hasar.AbrirDocumento(hfl.argentina.HasarImpresoraFiscalRG3561.TiposComprobante.TICKET_NC)
                         Else
-                            Epson("ConfigurarPuerto", {"1"})
-                            Epson("Conectar", {})
-                            Epson("AbrirComprobante", {83})
+                            DocumentoEpson.Dejar(GetType(CierreZ), 83)
                         End If
                         Try
                             AbrirDesdeElMenu()
@@ -116,9 +113,7 @@ Public Class CierreZTests
                             Assert.Empty(Directory.GetFiles(Correos))
                         Finally
                             If Impresora = "EPSON 2GEN" Then
-                                Epson("Conectar", {})
-                                Epson("CerrarComprobante", {})
-                                Epson("Desconectar", {})
+                                DocumentoEpson.Cerrar(GetType(CierreZ))
                             End If
                         End Try
                     End Sub)
