@@ -23,14 +23,14 @@ Partial Public Class BuscarVentas
         ' only if Vencimiento is stored in the same sortable "s" format, such as
         ' 2024-05-01T10:30:00.
         If im < fact Then
-            Funcionesbd.l = New LoginClass("wsfe", url, "C:\certificado.pfx", "CERTIFICATE_PASSWORD")
+            Funcionesbd.Login = New LoginClass("wsfe", url, "C:\certificado.pfx", "CERTIFICATE_PASSWORD")
 
 
-            Funcionesbd.l.hacerLogin()
+            Funcionesbd.Login.hacerLogin()
 
             ' If the login yields no token, the ticket is read from the first row of
             ' factelectronica; an empty table throws here.
-            If Funcionesbd.l.Token = Nothing Then
+            If Funcionesbd.Login.Token = Nothing Then
                 Dim dataset As New DataSet
                 Dim oleDbDataAdapter1 As New OleDbDataAdapter("Select * from factelectronica", Funcionesbd.Conn)
                 dataset.Tables.Add("Tabla")
@@ -41,8 +41,8 @@ Partial Public Class BuscarVentas
                 Funcionesbd.Vencimiento = dataset.Tables("Tabla").Rows(0)("Vencimiento").ToString
 
             Else
-                Funcionesbd.Tok = Funcionesbd.l.Token
-                Funcionesbd.Sig = Funcionesbd.l.Sign
+                Funcionesbd.Tok = Funcionesbd.Login.Token
+                Funcionesbd.Sig = Funcionesbd.Login.Sign
             End If
 
             ' The update has no filter, so every row gets the ticket, while the read above uses
@@ -112,7 +112,7 @@ Partial Public Class BuscarVentas
             ' Inicio de un proceso de facturación
             Dim service = New WSFE.Service()
             service.Url = My.Settings.DrateZo_WSFE_Service
-            service.ClientCertificates.Add(Funcionesbd.l.certificado)
+            service.ClientCertificates.Add(Funcionesbd.Login.certificado)
 
             Dim request = New WSFE.FECAERequest()
             Dim header = New WSFE.FECAECabRequest()

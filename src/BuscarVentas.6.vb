@@ -13,9 +13,9 @@ Partial Public Class BuscarVentas
         ' 2024-05-01T10:30:00), so a stored expiry in any other format does not order correctly
         ' and may force or skip a login.
         If dVencimiento < DateTime.Now.AddMinutes(0).ToString("s") Then
-            Funcionesbd.l = New LoginClass("wsfe", url, "C:\certificado.pfx", "CERTIFICATE_PASSWORD")
-            Funcionesbd.l.hacerLogin()
-            If Funcionesbd.l.Token = Nothing Then
+            Funcionesbd.Login = New LoginClass("wsfe", url, "C:\certificado.pfx", "CERTIFICATE_PASSWORD")
+            Funcionesbd.Login.hacerLogin()
+            If Funcionesbd.Login.Token = Nothing Then
                 Dim db As New DataSet
                 Dim da As New OleDbDataAdapter("Select * from factelectronica", Funcionesbd.Conn)
                 db.Tables.Add("Tabla")
@@ -25,8 +25,8 @@ Partial Public Class BuscarVentas
                 Funcionesbd.Sig = db.Tables("Tabla").Rows(0).Item("Sign").ToString
                 Funcionesbd.Vencimiento = db.Tables("Tabla").Rows(0).Item("Vencimiento").ToString
             Else
-                Funcionesbd.Tok = Funcionesbd.l.Token
-                Funcionesbd.Sig = Funcionesbd.l.Sign
+                Funcionesbd.Tok = Funcionesbd.Login.Token
+                Funcionesbd.Sig = Funcionesbd.Login.Sign
             End If
             Funcionesbd.SQL = "UPDATE FactElectronica SET "
             Funcionesbd.SQL += "Token = '" & Replace(Funcionesbd.Tok, "'", "''") & "', "
@@ -105,7 +105,7 @@ Partial Public Class BuscarVentas
             ' Instanciacion de WS AFIP
             Service = New WSFE.Service
             Service.Url = My.Settings.DrateZo_WSFE_Service
-            Service.ClientCertificates.Add(Funcionesbd.l.certificado)
+            Service.ClientCertificates.Add(Funcionesbd.Login.certificado)
 
             FERequest = New WSFE.FECAERequest
             FECabReq = New WSFE.FECAECabRequest

@@ -12,7 +12,7 @@ Public Module Funcionesbd
     Public cmd As New OleDbCommand
     ' The WSAA login for the electronic invoices and its ticket; Vencimiento is the ticket's expiry in sortable "s"
     ' text, compared as text with Now.ToString("s").
-    Public l As LoginClass
+    Public Login As LoginClass
     Public Tok As String
     Public Sig As String
     Public Vencimiento As String

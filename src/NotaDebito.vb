@@ -59,9 +59,9 @@ Public Class NotaDebito
         Dim CondIva As Integer
 
         If Vencimiento < DateTime.Now.AddMinutes(0).ToString("s") Then
-            l = New LoginClass("wsfe", url, "C:\certificado.pfx", "CERT_PASSWORD")
-            l.hacerLogin()
-            If l.Token = Nothing Then
+            Login = New LoginClass("wsfe", url, "C:\certificado.pfx", "CERT_PASSWORD")
+            Login.hacerLogin()
+            If Login.Token = Nothing Then
                 Dim T As New DataSet
                 Dim CmdT As New OleDbDataAdapter("Select * from factelectronica", Conn)
                 T.Tables.Add("Tabla")
@@ -71,8 +71,8 @@ Public Class NotaDebito
                 Sig = T.Tables("Tabla").Rows(0).Item("Sign").ToString
                 Vencimiento = T.Tables("Tabla").Rows(0).Item("Vencimiento").ToString
             Else
-                Tok = l.Token
-                Sig = l.Sign
+                Tok = Login.Token
+                Sig = Login.Sign
             End If
             SQL = "UPDATE FactElectronica SET "
             SQL = SQL + "Token = '" & Tok & "', "
@@ -106,7 +106,7 @@ Public Class NotaDebito
             authRequest.Token = Tok
             serv = New WSFE.Service
             serv.Url = My.Settings.DrateZo_WSFE_Service
-            serv.ClientCertificates.Add(l.certificado)
+            serv.ClientCertificates.Add(Login.certificado)
             Dim eCabReq As New WSFE.FECAERequest
             Dim cabReq As New WSFE.FECAECabRequest
             Dim detReq As New WSFE.FECAEDetRequest

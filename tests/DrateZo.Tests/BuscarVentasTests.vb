@@ -67,7 +67,7 @@ Public Class BuscarVentasTests
         Environment.SetEnvironmentVariable("DRATEZO_FISCAL", Diario)
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Facturas"))
         Global.DrateZo.My.MySettings.Default("ConexionMySql") = MySqlLocal
-        Funcionesbd.l = Nothing
+        Funcionesbd.Login = Nothing
         Funcionesbd.Tok = Nothing
         Funcionesbd.Sig = Nothing
         Funcionesbd.Vencimiento = Nothing

@@ -28,7 +28,7 @@ Public Class NotaDebitoTests
         Global.DrateZo.My.MySettings.Default("RalvaTix_ar_gov_afip_wsaa_LoginCMSService") = "http://127.0.0.1:" & Puerto & "/ws/services/LoginCms"
         Global.DrateZo.My.MySettings.Default("DrateZo_WSFE_Service") = "http://127.0.0.1:" & Puerto & "/wsfev1/service.asmx"
         ' As the program starts: no ticket yet.
-        Funcionesbd.l = Nothing
+        Funcionesbd.Login = Nothing
         Funcionesbd.Tok = Nothing
         Funcionesbd.Sig = Nothing
         Funcionesbd.Vencimiento = Nothing
@@ -139,7 +139,7 @@ Public Class NotaDebitoTests
                         Assert.Equal(1, Afip.Logins)
                         ' The program starts again: WSAA refuses a new ticket while the one it issued is valid, and the
                         ' note goes out with the ticket kept in FactElectronica.
-                        Funcionesbd.l = Nothing
+                        Funcionesbd.Login = Nothing
                         Funcionesbd.Tok = Nothing
                         Funcionesbd.Sig = Nothing
                         Funcionesbd.Vencimiento = Nothing
