@@ -1,7 +1,5 @@
 Imports System.Data.OleDb
 Imports FiscalNET
-Imports faicc3
-Imports HASAR
 Imports System.Threading
 
 
