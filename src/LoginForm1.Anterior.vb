@@ -4,21 +4,21 @@ Imports System.Data.OleDb
 Public Class LoginForm1
     Dim Web As String
     Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK.Click
-        Dim AdaptadorParametros As New Data.OleDb.OleDbDataAdapter("Select * from Usuarios where Usuario = ?", Conn)
-        AdaptadorParametros.SelectCommand.Parameters.AddWithValue("@Usuario", UsernameTextBox.Text)
-        Dim DSParametros As New DataSet
-        DSParametros.Tables.Add("Tabla")
-        AdaptadorParametros.Fill(DSParametros.Tables("Tabla"))
-        If DSParametros.Tables("Tabla").Rows.Count > 0 Then
-            If PasswordTextBox.Text = DSParametros.Tables("Tabla").Rows(0)("Contraseña").ToString And UsernameTextBox.Text <> "Stock" Then
+        Dim AdaptadorUsuarios As New Data.OleDb.OleDbDataAdapter("Select * from Usuarios where Usuario = ?", Conn)
+        AdaptadorUsuarios.SelectCommand.Parameters.AddWithValue("@Usuario", UsernameTextBox.Text)
+        Dim DSUsuarios As New DataSet
+        DSUsuarios.Tables.Add("Tabla")
+        AdaptadorUsuarios.Fill(DSUsuarios.Tables("Tabla"))
+        If DSUsuarios.Tables("Tabla").Rows.Count > 0 Then
+            If PasswordTextBox.Text = DSUsuarios.Tables("Tabla").Rows(0)("Contraseña").ToString And UsernameTextBox.Text <> "Stock" Then
                 MDIParent1.Show()
-                MDIParent1.Usuario.Text = DSParametros.Tables("Tabla").Rows(0)("Usuario").ToString
-                MDIParent1.NivelAcceso.Text = DSParametros.Tables("Tabla").Rows(0)("Perfil").ToString
+                MDIParent1.Usuario.Text = DSUsuarios.Tables("Tabla").Rows(0)("Usuario").ToString
+                MDIParent1.NivelAcceso.Text = DSUsuarios.Tables("Tabla").Rows(0)("Perfil").ToString
                 MDIParent1.Licencia.Text = Label1.Text
                 MDIParent1.Web = Web
                 If Web <> "" And Web <> "NO" Then
                     SQL = "Insert into controlusuarios" + Web + " (Usuario, Perfil, Fecha, Hora, Tipo) "
-                    SQL = SQL + "values ('" + MySqlHelper.EscapeString(DSParametros.Tables("Tabla").Rows(0)("Usuario").ToString) + "','" + MySqlHelper.EscapeString(DSParametros.Tables("Tabla").Rows(0)("Perfil").ToString) + "','" + Date.Now.ToShortDateString + "','" + TimeString + "','INGRESO')"
+                    SQL = SQL + "values ('" + MySqlHelper.EscapeString(DSUsuarios.Tables("Tabla").Rows(0)("Usuario").ToString) + "','" + MySqlHelper.EscapeString(DSUsuarios.Tables("Tabla").Rows(0)("Perfil").ToString) + "','" + Date.Now.ToShortDateString + "','" + TimeString + "','INGRESO')"
                     SaveData(SQL)
                 End If
 
