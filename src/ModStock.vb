@@ -202,10 +202,10 @@ Public Class ModStock
         ' An empty invoice number blocks both the stock update and the export.
         If TxtFact.Text <> "" Then
             If DataGridView1.Rows.Count > 0 Then
-                Dim StocknOew As Integer
+                Dim StockNuevo As Integer
                 ' Every stock update runs before any movement row is inserted.
                 For i As Integer = 0 To DataGridView1.Rows.Count - 1
-                    StocknOew = 0
+                    StockNuevo = 0
                     Dim DatosP As New DataSet
                     Dim DatProd As OleDbDataAdapter = New OleDbDataAdapter("Select * from Productos where idproducto like ?", Conn)
                     DatProd.SelectCommand.Parameters.AddWithValue("@IdProducto", DataGridView1.Item(0, i).Value.ToString)
@@ -215,10 +215,10 @@ Public Class ModStock
                     ' With one numeric operand, VB's + adds numerically, so stock "10" plus grid
                     ' quantity "3" gives 13. An empty CantStock counts as 0 through Val. Rows(0)
                     ' requires the product to still exist in Productos.
-                    StocknOew = Val(DatosP.Tables("Tabla").Rows(0)("CantStock").ToString) + DataGridView1.Item(2, i).Value.ToString
+                    StockNuevo = Val(DatosP.Tables("Tabla").Rows(0)("CantStock").ToString) + DataGridView1.Item(2, i).Value.ToString
 
                     SQL = "UPDATE Productos SET "
-                    SQL = SQL & "CantStock = '" & StocknOew & "' "
+                    SQL = SQL & "CantStock = '" & StockNuevo & "' "
                     SQL = SQL & "WHERE IdProducto ='" & DataGridView1.Item(0, i).Value.ToString.Replace("'", "''") & "'"
                     Conectarse()
                     ' itemsUpd sums quantities, not rows. Rows of 3 and 5 report 8 in the final
