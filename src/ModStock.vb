@@ -228,14 +228,14 @@ Public Class ModStock
                 ' Movements are logged in a second pass over the same rows, one per grid row. Free
                 ' items are stored as "SI" and all others as "NO".
                 For i As Integer = 0 To DataGridView1.Rows.Count - 1
-                    Dim Bonb As String
+                    Dim Bonif As String
                     If DataGridView1.Item(5, i).Value = True Then
-                        Bonb = "SI"
+                        Bonif = "SI"
                     Else
-                        Bonb = "NO"
+                        Bonif = "NO"
                     End If
                     SQL = "Insert into MovimientosStock (Fecha, TipoMovimiento, IdProducto, Descripcion, Cantidad, ImporteUnitario, ImporteTotal, Bonificado, Factura, Usuario) "
-                    SQL = SQL + "values (" & "'" & Date.Today.Date & "'" & "," & "'" & ComboBox1.Text.Replace("'", "''") & "'," & "'" & DataGridView1.Item(0, i).Value.ToString.Replace("'", "''") & "','" & DataGridView1.Item(1, i).Value.ToString.Replace("'", "''") & "','" & DataGridView1.Item(2, i).Value & "','" & DataGridView1.Item(3, i).Value.ToString.Replace("'", "''") & "','" & DataGridView1.Item(4, i).Value & "','" & Bonb & "','" & TxtFact.Text.Replace("'", "''") & "','" & MDIParent1.Usuario.Text.Replace("'", "''") & "')"
+                    SQL = SQL + "values (" & "'" & Date.Today.Date & "'" & "," & "'" & ComboBox1.Text.Replace("'", "''") & "'," & "'" & DataGridView1.Item(0, i).Value.ToString.Replace("'", "''") & "','" & DataGridView1.Item(1, i).Value.ToString.Replace("'", "''") & "','" & DataGridView1.Item(2, i).Value & "','" & DataGridView1.Item(3, i).Value.ToString.Replace("'", "''") & "','" & DataGridView1.Item(4, i).Value & "','" & Bonif & "','" & TxtFact.Text.Replace("'", "''") & "','" & MDIParent1.Usuario.Text.Replace("'", "''") & "')"
                     Conectarse()
 
                 Next
