@@ -262,8 +262,8 @@ Public Class ModStock
                         Directory.CreateDirectory(folderPath)
                     End If
 
-                Dim journal As New ClosedXML.Excel.XLWorkbook()
-                Dim ws As ClosedXML.Excel.IXLWorksheet = journal.Worksheets.Add("Stock")
+                Dim workbook As New ClosedXML.Excel.XLWorkbook()
+                Dim ws As ClosedXML.Excel.IXLWorksheet = workbook.Worksheets.Add("Stock")
                 Dim rowIndex As Integer = 2 ' Índice de fila inicial
                 ' Agregar encabezados de columnas
                 For col As Integer = 0 To DataGridView1.Columns.Count - 2
@@ -299,7 +299,7 @@ Public Class ModStock
                 Dim path As String = "C:\descargas\StockIngreso.xlsx" ' Ruta y nombre del archivo
                 ' The same file name is used every time, so each intake overwrites the previous
                 ' sheet.
-                journal.SaveAs(path)
+                workbook.SaveAs(path)
 
                 EnviarCorreo2(DatPA.Tables("Tabla").Rows(0)("mailn").ToString(), DatPA.Tables("Tabla").Rows(0)("mailc").ToString(), "Envio Automatico DrateZo", "Ingreso de Stock - " & Date.Now.ToShortDateString & " " & DatPA.Tables("Tabla").Rows(0)("Licencia").ToString, DatPA.Tables("Tabla").Rows(0)("EnvioInfo").ToString, path, True, DatPA.Tables("Tabla").Rows(0)("mailm").ToString())
                 Catch ex As UnauthorizedAccessException
