@@ -218,12 +218,12 @@ Public Class MySql
         Dim odata As New Data.OleDb.OleDbDataAdapter("Select * from Parametros", Conn)
         ds.Tables.Add("Tabla")
         odata.Fill(ds.Tables("Tabla"))
-        Dim ParteneISNA, ParteIva As String
+        Dim ParteNeta, ParteIva As String
         For i = 0 To ds11.Tables("Tabla").Rows.Count - 1
-            ParteneISNA = FormatNumber(ds11.Tables("Tabla").Rows(i)("TotalFinal").ToString / 1.21, 2)
-            ParteIva = FormatNumber(ds11.Tables("Tabla").Rows(i)("TotalFinal").ToString - ParteneISNA, 2)
+            ParteNeta = FormatNumber(ds11.Tables("Tabla").Rows(i)("TotalFinal").ToString / 1.21, 2)
+            ParteIva = FormatNumber(ds11.Tables("Tabla").Rows(i)("TotalFinal").ToString - ParteNeta, 2)
             SQL = "Insert into CompAfip (IdVenta, fecha, TipoComp, Neto, Iva, Total, CAE, VencCae, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc, ApellidoyNombre) "
-            SQL &= "values ('" & ds11.Tables("Tabla").Rows(i)("IdVenta").ToString & "','" & ds11.Tables("Tabla").Rows(i)("Fecha").ToString & "','083','" & ParteneISNA & "','" & ParteIva & "','" & FormatNumber(ds11.Tables("Tabla").Rows(i)("TotalFinal").ToString, 2) & "','-','-','" & ds.Tables("Tabla").Rows(0)("PuntoVta").ToString & "','" & ds11.Tables("Tabla").Rows(i)("NumeroFact").ToString & "','-','096','1','')"
+            SQL &= "values ('" & ds11.Tables("Tabla").Rows(i)("IdVenta").ToString & "','" & ds11.Tables("Tabla").Rows(i)("Fecha").ToString & "','083','" & ParteNeta & "','" & ParteIva & "','" & FormatNumber(ds11.Tables("Tabla").Rows(i)("TotalFinal").ToString, 2) & "','-','-','" & ds.Tables("Tabla").Rows(0)("PuntoVta").ToString & "','" & ds11.Tables("Tabla").Rows(i)("NumeroFact").ToString & "','-','096','1','')"
             Conectarse()
         Next
     End Sub
