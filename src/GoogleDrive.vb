@@ -9,11 +9,11 @@ Imports Google.Apis.Auth.OAuth2
 Public Class GoogleDrive
     Dim Service As New DriveService()
     Private Sub CreateService()
-        Dim AcstrClientId As String = "YOUR_CLIENT_ID.apps.googleusercontent.com"
-        Dim AcstrClientSecretKey As String = "YOUR_CLIENT_SECRET"
+        Dim ClientId As String = "YOUR_CLIENT_ID.apps.googleusercontent.com"
+        Dim ClientSecret As String = "YOUR_CLIENT_SECRET"
         ' Result blocks the form until authorization completes, and the token is kept under the
         ' key "user".
-        Dim credential As UserCredential = GoogleWebAuthorizationBroker.AuthorizeAsync(New ClientSecrets() With {.ClientId = AcstrClientId, .ClientSecret = AcstrClientSecretKey}, {DriveService.Scope.Drive}, "user", CancellationToken.None).Result
+        Dim credential As UserCredential = GoogleWebAuthorizationBroker.AuthorizeAsync(New ClientSecrets() With {.ClientId = ClientId, .ClientSecret = ClientSecret}, {DriveService.Scope.Drive}, "user", CancellationToken.None).Result
         Service = New DriveService(New BaseClientService.Initializer() With {.HttpClientInitializer = credential, .ApplicationName = "Google Drive VB Dot Net"})
     End Sub
     Private Sub UploadFile(ByVal FilePath As String)
