@@ -28,9 +28,7 @@ Public Class GoogleDrive
         ' and year with no zero padding.
         NewFile.Title = MDIParent1.Licencia.Text
         NewFile.Description = Date.Now.Day & " " & Date.Now.Month & " " & Date.Now.Year
-        Dim array1 As Byte()
-        array1 = System.IO.File.ReadAllBytes(FilePath)
-        Dim stream As New IO.MemoryStream(array1)
+        Dim stream As New IO.MemoryStream(System.IO.File.ReadAllBytes(FilePath))
         Dim updateRequest As FilesResource.InsertMediaUpload = Service.Files.Insert(NewFile, stream, NewFile.MimeType)
         Dim Progreso As IUploadProgress = updateRequest.Upload()
         If Progreso.Status <> UploadStatus.Completed Then
@@ -74,8 +72,7 @@ Public Class GoogleDrive
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         CreateService()
-        Dim strPath As String = Application.StartupPath
-        UploadFile(strPath & "\Datos.accdb")
+        UploadFile(Application.StartupPath & "\Datos.accdb")
 
     End Sub
 
