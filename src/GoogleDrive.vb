@@ -9,11 +9,11 @@ Imports Google.Apis.Auth.OAuth2
 Public Class GoogleDrive
     Dim Service As New DriveService()
     Private Sub CreateService()
-        Dim AcstrClientId As String = "YOUR_CLIENT_ID.apps.googleusercontent.com"
-        Dim AcstrClientSecretKey As String = "YOUR_CLIENT_SECRET"
+        Dim ClientId As String = "YOUR_CLIENT_ID.apps.googleusercontent.com"
+        Dim ClientSecret As String = "YOUR_CLIENT_SECRET"
         ' Result blocks the form until authorization completes, and the token is kept under the
         ' key "user".
-        Dim credential As UserCredential = GoogleWebAuthorizationBroker.AuthorizeAsync(New ClientSecrets() With {.ClientId = AcstrClientId, .ClientSecret = AcstrClientSecretKey}, {DriveService.Scope.Drive}, "user", CancellationToken.None).Result
+        Dim credential As UserCredential = GoogleWebAuthorizationBroker.AuthorizeAsync(New ClientSecrets() With {.ClientId = ClientId, .ClientSecret = ClientSecret}, {DriveService.Scope.Drive}, "user", CancellationToken.None).Result
         Service = New DriveService(New BaseClientService.Initializer() With {.HttpClientInitializer = credential, .ApplicationName = "Google Drive VB Dot Net"})
     End Sub
     Private Sub UploadFile(ByVal FilePath As String)
@@ -28,9 +28,7 @@ Public Class GoogleDrive
         ' and year with no zero padding.
         NewFile.Title = MDIParent1.Licencia.Text
         NewFile.Description = Date.Now.Day & " " & Date.Now.Month & " " & Date.Now.Year
-        Dim array1 As Byte()
-        array1 = System.IO.File.ReadAllBytes(FilePath)
-        Dim stream As New IO.MemoryStream(array1)
+        Dim stream As New IO.MemoryStream(System.IO.File.ReadAllBytes(FilePath))
         Dim updateRequest As FilesResource.InsertMediaUpload = Service.Files.Insert(NewFile, stream, NewFile.MimeType)
         Dim Progreso As IUploadProgress = updateRequest.Upload()
         If Progreso.Status <> UploadStatus.Completed Then
@@ -74,8 +72,7 @@ Public Class GoogleDrive
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         CreateService()
-        Dim strPath As String = Application.StartupPath
-        UploadFile(strPath & "\Datos.accdb")
+        UploadFile(Application.StartupPath & "\Datos.accdb")
 
     End Sub
 
