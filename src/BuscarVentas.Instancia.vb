@@ -1,6 +1,5 @@
 Imports System.Drawing.Printing
 Imports System.Security
-Imports DrateZo.Class_SQLDB
 Imports MySql.Data.MySqlClient
 Partial Public Class BuscarVentas
     Inherits System.Windows.Forms.Form
