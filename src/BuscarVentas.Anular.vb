@@ -125,9 +125,9 @@ Partial Public Class BuscarVentas
                         ' stored as the text of today's date in the current culture.
                         SQL = "Insert into CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc) "
                         SQL = SQL & "values (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
-                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(Fdatos(5)), Neto, Iva,
-                         TotFinal.Text, Convert.ToString(Fdatos(1)), Convert.ToString(Fdatos(2)), Convert.ToString(Puerto), Convert.ToString(Fdatos(3)), F4,
-                         Convert.ToString(Fdatos(6)), Convert.ToString(Fdatos(7)))
+                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Fdatos(5), Neto, Iva,
+                         TotFinal.Text, Fdatos(1), Fdatos(2), Puerto, Fdatos(3), F4,
+                         Fdatos(6), Fdatos(7))
                     End If
                     '___________________BORRAR VENTAG_DS_FACT___________
                     If ImpresoraAuto = "AFIP ELECTRONICA FACT" And TipoFact.Text = "Fiscal" Then
@@ -165,9 +165,9 @@ Partial Public Class BuscarVentas
 
                         SQL = "Insert into CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc) "
                         SQL = SQL & "values (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
-                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(Fdatos(5)), Neto, Iva,
-                         TotFinal.Text, Convert.ToString(Fdatos(1)), Convert.ToString(Fdatos(2)), Convert.ToString(Puerto), Convert.ToString(Fdatos(3)), F4,
-                         Convert.ToString(Fdatos(6)), Convert.ToString(Fdatos(7)))
+                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Fdatos(5), Neto, Iva,
+                         TotFinal.Text, Fdatos(1), Fdatos(2), Puerto, Fdatos(3), F4,
+                         Fdatos(6), Fdatos(7))
 
                     End If
                     '_______INICIO IMPRESIÓN EPSON 2GEN_______________________________________________________________________________________
@@ -375,9 +375,9 @@ Partial Public Class BuscarVentas
                         ' CodBarras. The remaining eleven placeholders match the eleven values in
                         ' order, with CodDocumento going to TipoDoc and NumDocumento to NumDoc.
                         SQL = SQL & "values (?, ?, ?, ?, ?, ?, '-', '-', ?, ?, '-', ?, ?, ?)"
-                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(F.TipoComprobante), Neto, Iva,
-                         TotFinal.Text, Convert.ToString(F.PuntoVentas), Convert.ToString(F.NumeroComprobante),
-                         Convert.ToString(F.CodDocumento), Convert.ToString(F.NumDocumento), Convert.ToString(F.ApellidoyNombre))
+                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), F.TipoComprobante, Neto, Iva,
+                         TotFinal.Text, F.PuntoVentas, F.NumeroComprobante,
+                         F.CodDocumento, F.NumDocumento, F.ApellidoyNombre)
 
                     End If
                     '______FIN IMPRESIÓN EPSON 2GEN_______________________________________________________________________________________
@@ -505,9 +505,9 @@ Partial Public Class BuscarVentas
                         Iva = FormatNumber((TotFinal.Text - Neto), 2)
                         SQL = "Insert into CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc, ApellidoyNombre) "
                         SQL = SQL & "values (?, ?, ?, ?, ?, ?, '-', '-', ?, ?, '-', ?, ?, ?)"
-                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(F.TipoComprobante), Neto, Iva,
-                         TotFinal.Text, Convert.ToString(F.PuntoVentas), Convert.ToString(F.NumeroComprobante),
-                         Convert.ToString(F.CodDocumento), Convert.ToString(F.NumDocumento), Convert.ToString(F.ApellidoyNombre))
+                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), F.TipoComprobante, Neto, Iva,
+                         TotFinal.Text, F.PuntoVentas, F.NumeroComprobante,
+                         F.CodDocumento, F.NumDocumento, F.ApellidoyNombre)
                     End If
                     '*******FIN IMPRESIÓN EPSON 1 GEN************************************************
 
@@ -625,9 +625,9 @@ Partial Public Class BuscarVentas
 
                             SQL = "Insert into CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc, ApellidoyNombre) "
                             SQL = SQL & "values (?, ?, ?, ?, ?, ?, '-', '-', ?, ?, '-', ?, ?, ?)"
-                            EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(F.TipoComprobante), Neto, Iva,
-                             TotFinal.Text, Convert.ToString(F.PuntoVentas), Convert.ToString(F.NumeroComprobante),
-                             Convert.ToString(F.CodDocumento), Convert.ToString(F.NumDocumento), Convert.ToString(F.ApellidoyNombre))
+                            EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), F.TipoComprobante, Neto, Iva,
+                             TotFinal.Text, F.PuntoVentas, F.NumeroComprobante,
+                             F.CodDocumento, F.NumDocumento, F.ApellidoyNombre)
                         Catch ex As Exception
                             MsgBox("Error en Impresión Fiscal " & ex.Message, MsgBoxStyle.Critical, "ERROR conexión...")
                             Exit Sub
@@ -768,9 +768,9 @@ Partial Public Class BuscarVentas
 
                             SQL = "Insert into CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc, ApellidoyNombre) "
                             SQL = SQL & "values (?, ?, ?, ?, ?, ?, '-', '-', ?, ?, '-', ?, ?, ?)"
-                            EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(F.TipoComprobante), Neto, Iva,
-                             TotFinal.Text, Convert.ToString(F.PuntoVentas), Convert.ToString(F.NumeroComprobante),
-                             Convert.ToString(F.CodDocumento), Convert.ToString(F.NumDocumento), Convert.ToString(F.ApellidoyNombre))
+                            EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), F.TipoComprobante, Neto, Iva,
+                             TotFinal.Text, F.PuntoVentas, F.NumeroComprobante,
+                             F.CodDocumento, F.NumDocumento, F.ApellidoyNombre)
 
                         Catch
                             Me.Cursor = Cursors.Arrow

@@ -105,7 +105,7 @@ Partial Public Class BuscarVentas
             Button15.Visible = False
         End If
 
-        Fecha.Text = Format(Ds.Tables("Tabla").Rows(0)("Fecha").ToString, "Short Date").ToString
+        Fecha.Text = Format(Ds.Tables("Tabla").Rows(0)("Fecha").ToString, "Short Date")
         Hora.Text = Ds.Tables("Tabla").Rows(0)("Hora").ToString
         ' FormatNumber uses two decimals with the current culture's separators, so 1234.5 becomes
         ' "1,234.50" under en-US settings.
