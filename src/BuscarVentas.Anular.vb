@@ -101,8 +101,8 @@ Partial Public Class BuscarVentas
                         pp.PrinterSettings.PrinterName = IP
 
                         ' PaperSize takes hundredths of an inch, so the width is 2.4 inches; the
-                        ' height is MAX_COMMAND.
-                        Dim rsize As New PaperSize("Custom Paper Size", 240, MAX_COMMAND)
+                        ' height is 10 inches.
+                        Dim rsize As New PaperSize("Custom Paper Size", 240, 1000)
                         pp.PrinterSettings.DefaultPageSettings.PaperSize = rsize
                         pp.Print()
 
@@ -174,9 +174,9 @@ Partial Public Class BuscarVentas
 
                     If ImpresoraAuto = "EPSON 2GEN" And TipoFact.Text = "Fiscal" Then
 
-                        ' Capacity 200 matches the buffer length passed to
-                        ' ConsultarNumeroComprobanteActual below; change both together.
-                        Dim respuesta2 As New StringBuilder(200)
+                        ' MAX_ANSWER is also the buffer length passed to
+                        ' ConsultarNumeroComprobanteActual below.
+                        Dim respuesta2 As New StringBuilder(MAX_ANSWER)
 
                         'Es fundamental abrir y cerrar la conexión
                         'Para abrir:
@@ -198,7 +198,7 @@ Partial Public Class BuscarVentas
                         End If
 
 
-                        retorno = AbrirComprobante(3)
+                        retorno = AbrirComprobante(ID_TIPO_COMPROBANTE_TIQUE_NOTA_DE_CREDITO)
                         ' A refused credit note (a document already open, no paper) ends the method
                         ' before any local change, as a failed connection does.
                         If retorno <> 0 Then
@@ -209,7 +209,7 @@ Partial Public Class BuscarVentas
                         If DataGridView2.Rows.Count > 0 Then
                             For I1 = 0 To DataGridView2.Rows.Count - 1
                                 Dim Itemdescript, pricecode, Itemprice As String
-                                Itemdescript = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, AFIP_CODIGO_UNIDAD_MEDIDA_JGO_PQT_MAZO_NAIPES)
+                                Itemdescript = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, 25)
                                 pricecode = DataGridView2.Item(4, I1).Value.ToString
                                 ' Converts the formatted price to the form sent to the printer,
                                 ' assuming the current culture writes thousands with "." and
@@ -221,7 +221,7 @@ Partial Public Class BuscarVentas
                                 Itemprice = Itemprice.Replace(".", "")
                                 Itemprice = Itemprice.Replace(",", ".")
                                 Itemprice = Itemprice & "00"
-                                retorno = ImprimirItem(200, Itemdescript, pricecode, Itemprice, 5, 0, "", 1, "1234567890", "", 7)
+                                retorno = ImprimirItem(ID_MODIFICADOR_AGREGAR_ITEM, Itemdescript, pricecode, Itemprice, ID_TASA_IVA_21_00, ID_IMPUESTO_NINGUNO, "", ID_CODIGO_INTERNO, "1234567890", "", AFIP_CODIGO_UNIDAD_MEDIDA_UNIDAD)
                                 ' Column 4 is the quantity and column 8 the unit price. This
                                 ' product sum is the base for the percentage discount and
                                 ' surcharge below.
@@ -243,7 +243,7 @@ Partial Public Class BuscarVentas
                             importedesccod = importedesccod.Replace(",", ".")
 
                             importedesccod = importedesccod & "00"
-                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE_NEGATIVO, "Descuento", importedesccod, 0, "DescuentoPorc")
+                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE_NEGATIVO, "Descuento", importedesccod, ID_TASA_IVA_NINGUNO, "DescuentoPorc")
 
                         End If
 
@@ -257,7 +257,7 @@ Partial Public Class BuscarVentas
                             importereccod = importereccod.Replace(".", "")
                             importereccod = importereccod.Replace(",", ".")
                             importereccod = importereccod & "00"
-                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE, "Recargo", importereccod, 0, "RecargoPorc")
+                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE, "Recargo", importereccod, ID_TASA_IVA_NINGUNO, "RecargoPorc")
                         End If
 
 
@@ -270,7 +270,7 @@ Partial Public Class BuscarVentas
                             importedescod = importedescod.Replace(".", "")
                             importedescod = importedescod.Replace(",", ".")
                             importedescod = importedescod & "00"
-                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE_NEGATIVO, "Descuento Imp", importedescod, 0, "DescuentoImp")
+                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE_NEGATIVO, "Descuento Imp", importedescod, ID_TASA_IVA_NINGUNO, "DescuentoImp")
                         End If
 
 
@@ -284,7 +284,7 @@ Partial Public Class BuscarVentas
                             importereccod = importereccod.Replace(".", "")
                             importereccod = importereccod.Replace(",", ".")
                             importereccod = importereccod & "00"
-                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE, "Recargo Imp", importereccod, 0, "RecargoImp")
+                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE, "Recargo Imp", importereccod, ID_TASA_IVA_NINGUNO, "RecargoImp")
                         End If
 
                         'Imprimimos subtotal parcial de la transacción
@@ -303,7 +303,7 @@ Partial Public Class BuscarVentas
                             importeef = importeef.Replace(".", "")
                             importeef = importeef.Replace(",", ".")
                             importeef = importeef & "00"
-                            retorno = CargarPago(200, 8, 1, importeef, "", "", "", "")
+                            retorno = CargarPago(ID_MODIFICADOR_AGREGAR, AFIP_CODIGO_FORMA_DE_PAGO_EFECTIVO, 1, importeef, "", "", "", "")
                         End If
                         If Tarjeta.Text > 0 Then
 
@@ -317,7 +317,7 @@ Partial Public Class BuscarVentas
                                 ' so the screen shows 1 afterwards. Any TipoTarj other than
                                 ' "CREDITO" takes the other branch.
                                 If CuotasTarj.Text = "-" Then CuotasTarj.Text = "1"
-                                retorno = CargarPago(200, 20, CuotasTarj.Text, importetarj, "", "", "", "")
+                                retorno = CargarPago(ID_MODIFICADOR_AGREGAR, AFIP_CODIGO_FORMA_DE_PAGO_TARJETA_DE_CREDITO, CuotasTarj.Text, importetarj, "", "", "", "")
                             Else
                                 Dim importetarj As String
                                 importetarj = FormatNumber(Tarjeta.Text, 2)
@@ -326,7 +326,7 @@ Partial Public Class BuscarVentas
                                 importetarj = importetarj & "00"
 
                                 If CuotasTarj.Text = "-" Then CuotasTarj.Text = "1"
-                                retorno = CargarPago(200, 21, CuotasTarj.Text, importetarj, "", "", "", "")
+                                retorno = CargarPago(ID_MODIFICADOR_AGREGAR, AFIP_CODIGO_FORMA_DE_PAGO_TARJETA_DE_DEBITO, CuotasTarj.Text, importetarj, "", "", "", "")
                             End If
 
                         End If
@@ -337,14 +337,14 @@ Partial Public Class BuscarVentas
                             importeCH = importeCH.Replace(".", "")
                             importeCH = importeCH.Replace(",", ".")
                             importeCH = importeCH & "00"
-                            retorno = CargarPago(200, 99, 1, importeCH, "", "", "", "")
+                            retorno = CargarPago(ID_MODIFICADOR_AGREGAR, AFIP_CODIGO_FORMA_DE_PAGO_OTROS_MEDIOS, 1, importeCH, "", "", "", "")
 
 
                         End If
 
                         ' The voucher number is read while the document is still open, before
                         ' CerrarComprobante.
-                        retorno = ConsultarNumeroComprobanteActual(respuesta2, 200)
+                        retorno = ConsultarNumeroComprobanteActual(respuesta2, MAX_ANSWER)
 
                         F.NumeroComprobante = respuesta2.ToString
                         F.TipoComprobante = "110"
@@ -419,7 +419,7 @@ Partial Public Class BuscarVentas
                         If DataGridView2.Rows.Count > 0 Then 'Si el GrillaDetalle tiene al menos un ítem
                             For I1 = 0 To DataGridView2.Rows.Count - 1
                                 Dim Item, cantidad, Precio As String
-                                Item = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, AFIP_CODIGO_UNIDAD_MEDIDA_JGO_PQT_MAZO_NAIPES)
+                                Item = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, 25)
                                 cantidad = DataGridView2.Item(4, I1).Value.ToString
                                 Precio = FormatNumber(DataGridView2.Item(8, I1).Value.ToString, 2)
 
