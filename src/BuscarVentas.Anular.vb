@@ -208,9 +208,9 @@ Partial Public Class BuscarVentas
                         End If
                         If DataGridView2.Rows.Count > 0 Then
                             For I1 = 0 To DataGridView2.Rows.Count - 1
-                                Dim Itemdescript, pricecode, Itemprice As String
+                                Dim Itemdescript, cantidad, Itemprice As String
                                 Itemdescript = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, 25)
-                                pricecode = DataGridView2.Item(4, I1).Value.ToString
+                                cantidad = DataGridView2.Item(4, I1).Value.ToString
                                 ' Converts the formatted price to the form sent to the printer,
                                 ' assuming the current culture writes thousands with "." and
                                 ' decimals with ",". 1234.5 formats as "1.234,50", becomes
@@ -221,7 +221,7 @@ Partial Public Class BuscarVentas
                                 Itemprice = Itemprice.Replace(".", "")
                                 Itemprice = Itemprice.Replace(",", ".")
                                 Itemprice = Itemprice & "00"
-                                retorno = ImprimirItem(ID_MODIFICADOR_AGREGAR_ITEM, Itemdescript, pricecode, Itemprice, ID_TASA_IVA_21_00, ID_IMPUESTO_NINGUNO, "", ID_CODIGO_INTERNO, "1234567890", "", AFIP_CODIGO_UNIDAD_MEDIDA_UNIDAD)
+                                retorno = ImprimirItem(ID_MODIFICADOR_AGREGAR_ITEM, Itemdescript, cantidad, Itemprice, ID_TASA_IVA_21_00, ID_IMPUESTO_NINGUNO, "", ID_CODIGO_INTERNO, "1234567890", "", AFIP_CODIGO_UNIDAD_MEDIDA_UNIDAD)
                                 ' Column 4 is the quantity and column 8 the unit price. This
                                 ' product sum is the base for the percentage discount and
                                 ' surcharge below.
@@ -533,15 +533,15 @@ Partial Public Class BuscarVentas
                                     ' nor added to Total.
                                     If DataGridView2.Item(4, I1).Value.ToString > 0 Then
                                         Dim Articulo As String
-                                        Dim PrecioCodigo As String
+                                        Dim Cantidad As String
                                         Dim PrecioItem As String
 
                                         Articulo = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, 20)
-                                        PrecioCodigo = DataGridView2.Item(4, I1).Value.ToString
+                                        Cantidad = DataGridView2.Item(4, I1).Value.ToString
                                         PrecioItem = DataGridView2.Item(8, I1).Value.ToString
                                         PrecioItem = PrecioItem.Replace(".", "")
                                         PrecioItem = PrecioItem.Replace(",", ".")
-                                        prn.ImprimirItem(Articulo, PrecioCodigo, PrecioItem, 21)
+                                        prn.ImprimirItem(Articulo, Cantidad, PrecioItem, 21)
 
                                         Total = Total + (CDbl(DataGridView2.Item(4, I1).Value) * CDbl(DataGridView2.Item(8, I1).Value))
                                     End If

@@ -115,8 +115,8 @@ Partial Public Class BuscarVentas
         Call Llenar(SQL)
         TxtCant.Text = DataGridView1.Rows.Count
         Dim Cant As Integer = 0
-        Dim Contra As Integer
-        Dim Venta As Double, Resto As String = "NO"
+        Dim CantVentas As Integer
+        Dim Venta As Double, VentaAnterior As String = "NO"
         Dim Totales(3) As Double
         Dim TotalVenta As Double = 0
         Dim SubtotalProducto As Double
@@ -151,15 +151,15 @@ Partial Public Class BuscarVentas
                 SubtotalProducto = SubtotalProducto * DataGridView1(6, i).Value.ToString
                 Venta = Venta + SubtotalProducto
                 ' Rows of one sale sit next to each other because of the Order by IdVenta, so
-                ' these totals are added once per sale and not once per line. Resto starts as "NO"
-                ' so that the first row always counts.
-                If Resto <> DataGridView1(0, i).Value.ToString Then
-                    Contra = Contra + 1
+                ' these totals are added once per sale and not once per line.
+                ' VentaAnterior starts as "NO" so that the first row always counts.
+                If VentaAnterior <> DataGridView1(0, i).Value.ToString Then
+                    CantVentas = CantVentas + 1
                     Totales(1) = Totales(1) + DataGridView1(17, i).Value.ToString
                     Totales(2) = Totales(2) + DataGridView1(19, i).Value.ToString
                     Totales(3) = Totales(3) + DataGridView1(18, i).Value.ToString
                 End If
-                Resto = DataGridView1(0, i).Value.ToString
+                VentaAnterior = DataGridView1(0, i).Value.ToString
             Next
         End If
         ' The amount sold is the sum of columns 17, 19 and 18, counted once per sale.
