@@ -332,12 +332,12 @@ Partial Public Class BuscarVentas
                         End If
 
                         If MP.Text > 0 Then
-                            Dim importeCH As String
-                            importeCH = FormatNumber(MP.Text, 2)
-                            importeCH = importeCH.Replace(".", "")
-                            importeCH = importeCH.Replace(",", ".")
-                            importeCH = importeCH & "00"
-                            retorno = CargarPago(ID_MODIFICADOR_AGREGAR, AFIP_CODIGO_FORMA_DE_PAGO_OTROS_MEDIOS, 1, importeCH, "", "", "", "")
+                            Dim importeMP As String
+                            importeMP = FormatNumber(MP.Text, 2)
+                            importeMP = importeMP.Replace(".", "")
+                            importeMP = importeMP.Replace(",", ".")
+                            importeMP = importeMP & "00"
+                            retorno = CargarPago(ID_MODIFICADOR_AGREGAR, AFIP_CODIGO_FORMA_DE_PAGO_OTROS_MEDIOS, 1, importeMP, "", "", "", "")
 
 
                         End If
@@ -599,14 +599,14 @@ Partial Public Class BuscarVentas
                             End If
 
 
-                            Dim importereccod1 As String
-                            importereccod1 = TotFinal.Text
-                            importereccod1 = importereccod1.Replace(".", "")
-                            importereccod1 = importereccod1.Replace(",", ".")
+                            Dim importepago As String
+                            importepago = TotFinal.Text
+                            importepago = importepago.Replace(".", "")
+                            importepago = importepago.Replace(",", ".")
 
                             Dim Pagodev As Integer
 
-                            prn.ImprimirPago("Pago...", importereccod1, , )
+                            prn.ImprimirPago("Pago...", importepago, , )
                             ' Pagodev starts at 0; the number stored below is Pagodev as it stands
                             ' after CerrarDNFH.
                             prn.CerrarDNFH(1, Pagodev)
@@ -682,7 +682,7 @@ Partial Public Class BuscarVentas
 
                             If DataGridView2.Rows.Count > 0 Then
                                 For I1 = 0 To DataGridView2.Rows.Count - 1
-                                    Dim item30mls As HasarImpresoraFiscalRG3561.RespuestaImprimirItem = hasar.ImprimirItem(DataGridView2.Item(3, I1).Value.ToString(), DataGridView2.Item(4, I1).Value.ToString(), DataGridView2.Item(8, I1).Value.ToString(), HasarImpresoraFiscalRG3561.CondicionesIVA.RESPONSABLE_INSCRIPTO, 21, HasarImpresoraFiscalRG3561.ModosDeMonto.SIN_AJUSTE, HasarImpresoraFiscalRG3561.ModosDeImpuestosInternos.PRECIO_CON_INCLUIDOS, 0, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, HasarImpresoraFiscalRG3561.ModosDePrecio.BASE, 1, DataGridView2.Item(2, I1).Value.ToString(), "01", HasarImpresoraFiscalRG3561.UnidadesMedida.U)
+                                    Dim item As HasarImpresoraFiscalRG3561.RespuestaImprimirItem = hasar.ImprimirItem(DataGridView2.Item(3, I1).Value.ToString(), DataGridView2.Item(4, I1).Value.ToString(), DataGridView2.Item(8, I1).Value.ToString(), HasarImpresoraFiscalRG3561.CondicionesIVA.RESPONSABLE_INSCRIPTO, 21, HasarImpresoraFiscalRG3561.ModosDeMonto.SIN_AJUSTE, HasarImpresoraFiscalRG3561.ModosDeImpuestosInternos.PRECIO_CON_INCLUIDOS, 0, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, HasarImpresoraFiscalRG3561.ModosDePrecio.BASE, 1, DataGridView2.Item(2, I1).Value.ToString(), "01", HasarImpresoraFiscalRG3561.UnidadesMedida.U)
                                     Total = Total + (CDbl(DataGridView2.Item(4, I1).Value) * CDbl(DataGridView2.Item(8, I1).Value))
                                 Next
                             End If
@@ -721,22 +721,22 @@ Partial Public Class BuscarVentas
 
                             End If
 
-                            Dim efectivo As HasarImpresoraFiscalRG3561.RespuestaImprimirPago
-                            ' Each ImprimirPago reassigns efectivo, so only the last response is
+                            Dim pago As HasarImpresoraFiscalRG3561.RespuestaImprimirPago
+                            ' Each ImprimirPago reassigns pago, so only the last response is
                             ' kept.
                             If Efect.Text > 0 Then
-                                efectivo = hasar.ImprimirPago("Su pago...", Efect.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Efectivo...", HasarImpresoraFiscalRG3561.TiposPago.EFECTIVO)
+                                pago = hasar.ImprimirPago("Su pago...", Efect.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Efectivo...", HasarImpresoraFiscalRG3561.TiposPago.EFECTIVO)
                             End If
                             If Tarjeta.Text > 0 Then
                                 If TipoTarj.Text = "CREDITO" Then
-                                    efectivo = hasar.ImprimirPago("Su pago...", Tarjeta.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Tarjeta...", HasarImpresoraFiscalRG3561.TiposPago.TARJETA_CREDITO)
+                                    pago = hasar.ImprimirPago("Su pago...", Tarjeta.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Tarjeta...", HasarImpresoraFiscalRG3561.TiposPago.TARJETA_CREDITO)
                                 Else
-                                    efectivo = hasar.ImprimirPago("Su pago...", Tarjeta.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Tarjeta...", HasarImpresoraFiscalRG3561.TiposPago.TARJETA_DEBITO)
+                                    pago = hasar.ImprimirPago("Su pago...", Tarjeta.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Tarjeta...", HasarImpresoraFiscalRG3561.TiposPago.TARJETA_DEBITO)
                                 End If
 
                             End If
                             If MP.Text > 0 Then
-                                efectivo = hasar.ImprimirPago("Su pago...", MP.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "MercadoPago...", HasarImpresoraFiscalRG3561.TiposPago.SIN_CLASIFICASR)
+                                pago = hasar.ImprimirPago("Su pago...", MP.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "MercadoPago...", HasarImpresoraFiscalRG3561.TiposPago.SIN_CLASIFICASR)
                             End If
                             Me.Cursor = Cursors.Arrow
                             Dim subtotal As HasarImpresoraFiscalRG3561.RespuestaConsultarSubtotal
