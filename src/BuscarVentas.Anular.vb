@@ -101,8 +101,8 @@ Partial Public Class BuscarVentas
                         pp.PrinterSettings.PrinterName = IP
 
                         ' PaperSize takes hundredths of an inch, so the width is 2.4 inches; the
-                        ' height is MAX_COMMAND.
-                        Dim rsize As New PaperSize("Custom Paper Size", 240, MAX_COMMAND)
+                        ' height is 10 inches.
+                        Dim rsize As New PaperSize("Custom Paper Size", 240, 1000)
                         pp.PrinterSettings.DefaultPageSettings.PaperSize = rsize
                         pp.Print()
 
@@ -125,9 +125,9 @@ Partial Public Class BuscarVentas
                         ' stored as the text of today's date in the current culture.
                         SQL = "Insert into CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc) "
                         SQL = SQL & "values (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
-                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(Fdatos(5)), Neto, Iva,
-                         TotFinal.Text, Convert.ToString(Fdatos(1)), Convert.ToString(Fdatos(2)), Convert.ToString(Puerto), Convert.ToString(Fdatos(3)), F4,
-                         Convert.ToString(Fdatos(6)), Convert.ToString(Fdatos(7)))
+                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Fdatos(5), Neto, Iva,
+                         TotFinal.Text, Fdatos(1), Fdatos(2), Puerto, Fdatos(3), F4,
+                         Fdatos(6), Fdatos(7))
                     End If
                     '___________________BORRAR VENTAG_DS_FACT___________
                     If ImpresoraAuto = "AFIP ELECTRONICA FACT" And TipoFact.Text = "Fiscal" Then
@@ -165,18 +165,18 @@ Partial Public Class BuscarVentas
 
                         SQL = "Insert into CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc) "
                         SQL = SQL & "values (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
-                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(Fdatos(5)), Neto, Iva,
-                         TotFinal.Text, Convert.ToString(Fdatos(1)), Convert.ToString(Fdatos(2)), Convert.ToString(Puerto), Convert.ToString(Fdatos(3)), F4,
-                         Convert.ToString(Fdatos(6)), Convert.ToString(Fdatos(7)))
+                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Fdatos(5), Neto, Iva,
+                         TotFinal.Text, Fdatos(1), Fdatos(2), Puerto, Fdatos(3), F4,
+                         Fdatos(6), Fdatos(7))
 
                     End If
                     '_______INICIO IMPRESIÓN EPSON 2GEN_______________________________________________________________________________________
 
                     If ImpresoraAuto = "EPSON 2GEN" And TipoFact.Text = "Fiscal" Then
 
-                        ' Capacity 200 matches the buffer length passed to
-                        ' ConsultarNumeroComprobanteActual below; change both together.
-                        Dim respuesta2 As New StringBuilder(200)
+                        ' MAX_ANSWER is also the buffer length passed to
+                        ' ConsultarNumeroComprobanteActual below.
+                        Dim respuesta2 As New StringBuilder(MAX_ANSWER)
 
                         'Es fundamental abrir y cerrar la conexión
                         'Para abrir:
@@ -198,7 +198,7 @@ Partial Public Class BuscarVentas
                         End If
 
 
-                        retorno = AbrirComprobante(3)
+                        retorno = AbrirComprobante(ID_TIPO_COMPROBANTE_TIQUE_NOTA_DE_CREDITO)
                         ' A refused credit note (a document already open, no paper) ends the method
                         ' before any local change, as a failed connection does.
                         If retorno <> 0 Then
@@ -208,9 +208,9 @@ Partial Public Class BuscarVentas
                         End If
                         If DataGridView2.Rows.Count > 0 Then
                             For I1 = 0 To DataGridView2.Rows.Count - 1
-                                Dim Itemdescript, pricecode, Itemprice As String
-                                Itemdescript = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, AFIP_CODIGO_UNIDAD_MEDIDA_JGO_PQT_MAZO_NAIPES)
-                                pricecode = DataGridView2.Item(4, I1).Value.ToString
+                                Dim Itemdescript, cantidad, Itemprice As String
+                                Itemdescript = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, 25)
+                                cantidad = DataGridView2.Item(4, I1).Value.ToString
                                 ' Converts the formatted price to the form sent to the printer,
                                 ' assuming the current culture writes thousands with "." and
                                 ' decimals with ",". 1234.5 formats as "1.234,50", becomes
@@ -221,7 +221,7 @@ Partial Public Class BuscarVentas
                                 Itemprice = Itemprice.Replace(".", "")
                                 Itemprice = Itemprice.Replace(",", ".")
                                 Itemprice = Itemprice & "00"
-                                retorno = ImprimirItem(200, Itemdescript, pricecode, Itemprice, 5, 0, "", 1, "1234567890", "", 7)
+                                retorno = ImprimirItem(ID_MODIFICADOR_AGREGAR_ITEM, Itemdescript, cantidad, Itemprice, ID_TASA_IVA_21_00, ID_IMPUESTO_NINGUNO, "", ID_CODIGO_INTERNO, "1234567890", "", AFIP_CODIGO_UNIDAD_MEDIDA_UNIDAD)
                                 ' Column 4 is the quantity and column 8 the unit price. This
                                 ' product sum is the base for the percentage discount and
                                 ' surcharge below.
@@ -243,7 +243,7 @@ Partial Public Class BuscarVentas
                             importedesccod = importedesccod.Replace(",", ".")
 
                             importedesccod = importedesccod & "00"
-                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE_NEGATIVO, "Descuento", importedesccod, 0, "DescuentoPorc")
+                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE_NEGATIVO, "Descuento", importedesccod, ID_TASA_IVA_NINGUNO, "DescuentoPorc")
 
                         End If
 
@@ -257,7 +257,7 @@ Partial Public Class BuscarVentas
                             importereccod = importereccod.Replace(".", "")
                             importereccod = importereccod.Replace(",", ".")
                             importereccod = importereccod & "00"
-                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE, "Recargo", importereccod, 0, "RecargoPorc")
+                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE, "Recargo", importereccod, ID_TASA_IVA_NINGUNO, "RecargoPorc")
                         End If
 
 
@@ -270,7 +270,7 @@ Partial Public Class BuscarVentas
                             importedescod = importedescod.Replace(".", "")
                             importedescod = importedescod.Replace(",", ".")
                             importedescod = importedescod & "00"
-                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE_NEGATIVO, "Descuento Imp", importedescod, 0, "DescuentoImp")
+                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE_NEGATIVO, "Descuento Imp", importedescod, ID_TASA_IVA_NINGUNO, "DescuentoImp")
                         End If
 
 
@@ -284,7 +284,7 @@ Partial Public Class BuscarVentas
                             importereccod = importereccod.Replace(".", "")
                             importereccod = importereccod.Replace(",", ".")
                             importereccod = importereccod & "00"
-                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE, "Recargo Imp", importereccod, 0, "RecargoImp")
+                            retorno = CargarAjuste(ID_MODIFICADOR_AJUSTE, "Recargo Imp", importereccod, ID_TASA_IVA_NINGUNO, "RecargoImp")
                         End If
 
                         'Imprimimos subtotal parcial de la transacción
@@ -303,7 +303,7 @@ Partial Public Class BuscarVentas
                             importeef = importeef.Replace(".", "")
                             importeef = importeef.Replace(",", ".")
                             importeef = importeef & "00"
-                            retorno = CargarPago(200, 8, 1, importeef, "", "", "", "")
+                            retorno = CargarPago(ID_MODIFICADOR_AGREGAR, AFIP_CODIGO_FORMA_DE_PAGO_EFECTIVO, 1, importeef, "", "", "", "")
                         End If
                         If Tarjeta.Text > 0 Then
 
@@ -317,7 +317,7 @@ Partial Public Class BuscarVentas
                                 ' so the screen shows 1 afterwards. Any TipoTarj other than
                                 ' "CREDITO" takes the other branch.
                                 If CuotasTarj.Text = "-" Then CuotasTarj.Text = "1"
-                                retorno = CargarPago(200, 20, CuotasTarj.Text, importetarj, "", "", "", "")
+                                retorno = CargarPago(ID_MODIFICADOR_AGREGAR, AFIP_CODIGO_FORMA_DE_PAGO_TARJETA_DE_CREDITO, CuotasTarj.Text, importetarj, "", "", "", "")
                             Else
                                 Dim importetarj As String
                                 importetarj = FormatNumber(Tarjeta.Text, 2)
@@ -326,25 +326,25 @@ Partial Public Class BuscarVentas
                                 importetarj = importetarj & "00"
 
                                 If CuotasTarj.Text = "-" Then CuotasTarj.Text = "1"
-                                retorno = CargarPago(200, 21, CuotasTarj.Text, importetarj, "", "", "", "")
+                                retorno = CargarPago(ID_MODIFICADOR_AGREGAR, AFIP_CODIGO_FORMA_DE_PAGO_TARJETA_DE_DEBITO, CuotasTarj.Text, importetarj, "", "", "", "")
                             End If
 
                         End If
 
                         If MP.Text > 0 Then
-                            Dim importeCH As String
-                            importeCH = FormatNumber(MP.Text, 2)
-                            importeCH = importeCH.Replace(".", "")
-                            importeCH = importeCH.Replace(",", ".")
-                            importeCH = importeCH & "00"
-                            retorno = CargarPago(200, 99, 1, importeCH, "", "", "", "")
+                            Dim importeMP As String
+                            importeMP = FormatNumber(MP.Text, 2)
+                            importeMP = importeMP.Replace(".", "")
+                            importeMP = importeMP.Replace(",", ".")
+                            importeMP = importeMP & "00"
+                            retorno = CargarPago(ID_MODIFICADOR_AGREGAR, AFIP_CODIGO_FORMA_DE_PAGO_OTROS_MEDIOS, 1, importeMP, "", "", "", "")
 
 
                         End If
 
                         ' The voucher number is read while the document is still open, before
                         ' CerrarComprobante.
-                        retorno = ConsultarNumeroComprobanteActual(respuesta2, 200)
+                        retorno = ConsultarNumeroComprobanteActual(respuesta2, MAX_ANSWER)
 
                         F.NumeroComprobante = respuesta2.ToString
                         F.TipoComprobante = "110"
@@ -375,9 +375,9 @@ Partial Public Class BuscarVentas
                         ' CodBarras. The remaining eleven placeholders match the eleven values in
                         ' order, with CodDocumento going to TipoDoc and NumDocumento to NumDoc.
                         SQL = SQL & "values (?, ?, ?, ?, ?, ?, '-', '-', ?, ?, '-', ?, ?, ?)"
-                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(F.TipoComprobante), Neto, Iva,
-                         TotFinal.Text, Convert.ToString(F.PuntoVentas), Convert.ToString(F.NumeroComprobante),
-                         Convert.ToString(F.CodDocumento), Convert.ToString(F.NumDocumento), Convert.ToString(F.ApellidoyNombre))
+                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), F.TipoComprobante, Neto, Iva,
+                         TotFinal.Text, F.PuntoVentas, F.NumeroComprobante,
+                         F.CodDocumento, F.NumDocumento, F.ApellidoyNombre)
 
                     End If
                     '______FIN IMPRESIÓN EPSON 2GEN_______________________________________________________________________________________
@@ -419,7 +419,7 @@ Partial Public Class BuscarVentas
                         If DataGridView2.Rows.Count > 0 Then 'Si el GrillaDetalle tiene al menos un ítem
                             For I1 = 0 To DataGridView2.Rows.Count - 1
                                 Dim Item, cantidad, Precio As String
-                                Item = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, AFIP_CODIGO_UNIDAD_MEDIDA_JGO_PQT_MAZO_NAIPES)
+                                Item = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, 25)
                                 cantidad = DataGridView2.Item(4, I1).Value.ToString
                                 Precio = FormatNumber(DataGridView2.Item(8, I1).Value.ToString, 2)
 
@@ -505,9 +505,9 @@ Partial Public Class BuscarVentas
                         Iva = FormatNumber((TotFinal.Text - Neto), 2)
                         SQL = "Insert into CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc, ApellidoyNombre) "
                         SQL = SQL & "values (?, ?, ?, ?, ?, ?, '-', '-', ?, ?, '-', ?, ?, ?)"
-                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(F.TipoComprobante), Neto, Iva,
-                         TotFinal.Text, Convert.ToString(F.PuntoVentas), Convert.ToString(F.NumeroComprobante),
-                         Convert.ToString(F.CodDocumento), Convert.ToString(F.NumDocumento), Convert.ToString(F.ApellidoyNombre))
+                        EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), F.TipoComprobante, Neto, Iva,
+                         TotFinal.Text, F.PuntoVentas, F.NumeroComprobante,
+                         F.CodDocumento, F.NumDocumento, F.ApellidoyNombre)
                     End If
                     '*******FIN IMPRESIÓN EPSON 1 GEN************************************************
 
@@ -533,15 +533,15 @@ Partial Public Class BuscarVentas
                                     ' nor added to Total.
                                     If DataGridView2.Item(4, I1).Value.ToString > 0 Then
                                         Dim Articulo As String
-                                        Dim PrecioCodigo As String
+                                        Dim Cantidad As String
                                         Dim PrecioItem As String
 
                                         Articulo = Microsoft.VisualBasic.Left(DataGridView2.Item(3, I1).Value.ToString, 20)
-                                        PrecioCodigo = DataGridView2.Item(4, I1).Value.ToString
+                                        Cantidad = DataGridView2.Item(4, I1).Value.ToString
                                         PrecioItem = DataGridView2.Item(8, I1).Value.ToString
                                         PrecioItem = PrecioItem.Replace(".", "")
                                         PrecioItem = PrecioItem.Replace(",", ".")
-                                        prn.ImprimirItem(Articulo, PrecioCodigo, PrecioItem, 21)
+                                        prn.ImprimirItem(Articulo, Cantidad, PrecioItem, 21)
 
                                         Total = Total + (CDbl(DataGridView2.Item(4, I1).Value) * CDbl(DataGridView2.Item(8, I1).Value))
                                     End If
@@ -599,14 +599,14 @@ Partial Public Class BuscarVentas
                             End If
 
 
-                            Dim importereccod1 As String
-                            importereccod1 = TotFinal.Text
-                            importereccod1 = importereccod1.Replace(".", "")
-                            importereccod1 = importereccod1.Replace(",", ".")
+                            Dim importepago As String
+                            importepago = TotFinal.Text
+                            importepago = importepago.Replace(".", "")
+                            importepago = importepago.Replace(",", ".")
 
                             Dim Pagodev As Integer
 
-                            prn.ImprimirPago("Pago...", importereccod1, , )
+                            prn.ImprimirPago("Pago...", importepago, , )
                             ' Pagodev starts at 0; the number stored below is Pagodev as it stands
                             ' after CerrarDNFH.
                             prn.CerrarDNFH(1, Pagodev)
@@ -625,9 +625,9 @@ Partial Public Class BuscarVentas
 
                             SQL = "Insert into CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc, ApellidoyNombre) "
                             SQL = SQL & "values (?, ?, ?, ?, ?, ?, '-', '-', ?, ?, '-', ?, ?, ?)"
-                            EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(F.TipoComprobante), Neto, Iva,
-                             TotFinal.Text, Convert.ToString(F.PuntoVentas), Convert.ToString(F.NumeroComprobante),
-                             Convert.ToString(F.CodDocumento), Convert.ToString(F.NumDocumento), Convert.ToString(F.ApellidoyNombre))
+                            EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), F.TipoComprobante, Neto, Iva,
+                             TotFinal.Text, F.PuntoVentas, F.NumeroComprobante,
+                             F.CodDocumento, F.NumDocumento, F.ApellidoyNombre)
                         Catch ex As Exception
                             MsgBox("Error en Impresión Fiscal " & ex.Message, MsgBoxStyle.Critical, "ERROR conexión...")
                             Exit Sub
@@ -682,7 +682,7 @@ Partial Public Class BuscarVentas
 
                             If DataGridView2.Rows.Count > 0 Then
                                 For I1 = 0 To DataGridView2.Rows.Count - 1
-                                    Dim item30mls As HasarImpresoraFiscalRG3561.RespuestaImprimirItem = hasar.ImprimirItem(DataGridView2.Item(3, I1).Value.ToString(), DataGridView2.Item(4, I1).Value.ToString(), DataGridView2.Item(8, I1).Value.ToString(), HasarImpresoraFiscalRG3561.CondicionesIVA.RESPONSABLE_INSCRIPTO, 21, HasarImpresoraFiscalRG3561.ModosDeMonto.SIN_AJUSTE, HasarImpresoraFiscalRG3561.ModosDeImpuestosInternos.PRECIO_CON_INCLUIDOS, 0, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, HasarImpresoraFiscalRG3561.ModosDePrecio.BASE, 1, DataGridView2.Item(2, I1).Value.ToString(), "01", HasarImpresoraFiscalRG3561.UnidadesMedida.U)
+                                    Dim item As HasarImpresoraFiscalRG3561.RespuestaImprimirItem = hasar.ImprimirItem(DataGridView2.Item(3, I1).Value.ToString(), DataGridView2.Item(4, I1).Value.ToString(), DataGridView2.Item(8, I1).Value.ToString(), HasarImpresoraFiscalRG3561.CondicionesIVA.RESPONSABLE_INSCRIPTO, 21, HasarImpresoraFiscalRG3561.ModosDeMonto.SIN_AJUSTE, HasarImpresoraFiscalRG3561.ModosDeImpuestosInternos.PRECIO_CON_INCLUIDOS, 0, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, HasarImpresoraFiscalRG3561.ModosDePrecio.BASE, 1, DataGridView2.Item(2, I1).Value.ToString(), "01", HasarImpresoraFiscalRG3561.UnidadesMedida.U)
                                     Total = Total + (CDbl(DataGridView2.Item(4, I1).Value) * CDbl(DataGridView2.Item(8, I1).Value))
                                 Next
                             End If
@@ -721,22 +721,22 @@ Partial Public Class BuscarVentas
 
                             End If
 
-                            Dim efectivo As HasarImpresoraFiscalRG3561.RespuestaImprimirPago
-                            ' Each ImprimirPago reassigns efectivo, so only the last response is
+                            Dim pago As HasarImpresoraFiscalRG3561.RespuestaImprimirPago
+                            ' Each ImprimirPago reassigns pago, so only the last response is
                             ' kept.
                             If Efect.Text > 0 Then
-                                efectivo = hasar.ImprimirPago("Su pago...", Efect.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Efectivo...", HasarImpresoraFiscalRG3561.TiposPago.EFECTIVO)
+                                pago = hasar.ImprimirPago("Su pago...", Efect.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Efectivo...", HasarImpresoraFiscalRG3561.TiposPago.EFECTIVO)
                             End If
                             If Tarjeta.Text > 0 Then
                                 If TipoTarj.Text = "CREDITO" Then
-                                    efectivo = hasar.ImprimirPago("Su pago...", Tarjeta.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Tarjeta...", HasarImpresoraFiscalRG3561.TiposPago.TARJETA_CREDITO)
+                                    pago = hasar.ImprimirPago("Su pago...", Tarjeta.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Tarjeta...", HasarImpresoraFiscalRG3561.TiposPago.TARJETA_CREDITO)
                                 Else
-                                    efectivo = hasar.ImprimirPago("Su pago...", Tarjeta.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Tarjeta...", HasarImpresoraFiscalRG3561.TiposPago.TARJETA_DEBITO)
+                                    pago = hasar.ImprimirPago("Su pago...", Tarjeta.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "Tarjeta...", HasarImpresoraFiscalRG3561.TiposPago.TARJETA_DEBITO)
                                 End If
 
                             End If
                             If MP.Text > 0 Then
-                                efectivo = hasar.ImprimirPago("Su pago...", MP.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "MercadoPago...", HasarImpresoraFiscalRG3561.TiposPago.SIN_CLASIFICASR)
+                                pago = hasar.ImprimirPago("Su pago...", MP.Text, HasarImpresoraFiscalRG3561.ModosDePago.PRECIO_BASE, HasarImpresoraFiscalRG3561.ModosDeDisplay.PRECIO_UNITARIO, "MercadoPago...", HasarImpresoraFiscalRG3561.TiposPago.SIN_CLASIFICASR)
                             End If
                             Me.Cursor = Cursors.Arrow
                             Dim subtotal As HasarImpresoraFiscalRG3561.RespuestaConsultarSubtotal
@@ -768,9 +768,9 @@ Partial Public Class BuscarVentas
 
                             SQL = "Insert into CompAfip (IdVenta, Fecha, TipoComp, Neto, Iva, Total, CAE, VencCAE, PuntoVta, NumeroComp, CodBarras, TipoDoc, NumDoc, ApellidoyNombre) "
                             SQL = SQL & "values (?, ?, ?, ?, ?, ?, '-', '-', ?, ?, '-', ?, ?, ?)"
-                            EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), Convert.ToString(F.TipoComprobante), Neto, Iva,
-                             TotFinal.Text, Convert.ToString(F.PuntoVentas), Convert.ToString(F.NumeroComprobante),
-                             Convert.ToString(F.CodDocumento), Convert.ToString(F.NumDocumento), Convert.ToString(F.ApellidoyNombre))
+                            EjecutarSQL(SQL, IdVenta.Text, CStr(Date.Now.Date), F.TipoComprobante, Neto, Iva,
+                             TotFinal.Text, F.PuntoVentas, F.NumeroComprobante,
+                             F.CodDocumento, F.NumDocumento, F.ApellidoyNombre)
 
                         Catch
                             Me.Cursor = Cursors.Arrow
