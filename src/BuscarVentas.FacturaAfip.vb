@@ -259,7 +259,7 @@ Partial Public Class BuscarVentas
 
                     Next
                 End If
-                MsgBox("Error para realizar comprobante: " & MSG.ToString, , "AFIP")
+                MsgBox("Error para realizar comprobante: " & MSG, , "AFIP")
             End If
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -251,18 +251,18 @@ Partial Public Class BuscarVentas
 
             If Velocidad = "Monotributo" Then
 
-                ImpFactura.ImpresionEncabezado("Factura C", "011", CantHojas, Date.Now.ToShortDateString.ToString)
+                ImpFactura.ImpresionEncabezado("Factura C", "011", CantHojas, Date.Now.ToShortDateString)
                 If ii = CantHojasEnt Then
                     ImpFactura.ImpresionTotales("Factura C", ValSinIva, ImpIva, TotFinal.Text, LeyIB, Leyenda, Ley147)
                 End If
             Else
                 If FF(0) = "Resp Inscripto" Or FF(0) = "Monotributista" Then
-                    ImpFactura.ImpresionEncabezado("Factura A", "001", CantHojas, Date.Now.ToShortDateString.ToString)
+                    ImpFactura.ImpresionEncabezado("Factura A", "001", CantHojas, Date.Now.ToShortDateString)
                     If ii = CantHojasEnt Then
                         ImpFactura.ImpresionTotales("Factura A", ValSinIva, ImpIva, TotFinal.Text, LeyIB, Leyenda, "NO")
                     End If
                 Else
-                    ImpFactura.ImpresionEncabezado("Factura B", "006", CantHojas, Date.Now.ToShortDateString.ToString)
+                    ImpFactura.ImpresionEncabezado("Factura B", "006", CantHojas, Date.Now.ToShortDateString)
                     If ii = CantHojasEnt Then
                         ImpFactura.ImpresionTotales("Factura B", ValSinIva, ImpIva, TotFinal.Text, LeyIB, Leyenda, Ley147)
                     End If

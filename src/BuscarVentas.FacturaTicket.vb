@@ -146,7 +146,7 @@ Partial Public Class BuscarVentas
             renglones = renglones + renglon
             stringFormat.Alignment = StringAlignment.Far
             ' Uses the moment of printing, as the QR "fecha" does, so the two dates agree.
-            e.Graphics.DrawString("Fecha " & DateTime.Now.ToShortDateString().ToString & " Hora " & DateTime.Now.ToLongTimeString().ToString, MyFont, Brushes.Black, 240, renglones, stringFormat)
+            e.Graphics.DrawString("Fecha " & DateTime.Now.ToShortDateString() & " Hora " & DateTime.Now.ToLongTimeString(), MyFont, Brushes.Black, 240, renglones, stringFormat)
             ' A document of exactly "1" skips the customer block. The QR then also sends nroDocRec
             ' = 1.
             If FF(2) <> "1" Then
@@ -167,7 +167,7 @@ Partial Public Class BuscarVentas
                 For b = 0 To DataGridView2.Rows.Count - 1
                     ' Columns used: 3 description, 4 quantity, 8 unit price. The description keeps
                     ' at most 25 characters.
-                    FDB = Microsoft.VisualBasic.Left(DataGridView2.Item(3, b).Value.ToString, AFIP_CODIGO_UNIDAD_MEDIDA_JGO_PQT_MAZO_NAIPES)
+                    FDB = Microsoft.VisualBasic.Left(DataGridView2.Item(3, b).Value.ToString, 25)
                     PVTA = DataGridView2.Item(4, b).Value.ToString
                     If Fac = 1 Then
                         ' On a Factura A (Resp Inscripto and Monotributista customers), prices print

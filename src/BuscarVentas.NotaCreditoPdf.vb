@@ -194,20 +194,20 @@ Partial Public Class BuscarVentas
             TIVA = FormatNumber(TotFinal.Text - TGrav, 2, , , )
 
             If Velocidad = "Monotributo" Then
-                ImpresionEncabezado("Nota de Credito C", "013", NumComp, Date.Now.ToShortDateString.ToString) 'TXT, TNUMMERO, TPTOVENTA, FECHA)  Cargo los datos del cliente 'My routine
+                ImpresionEncabezado("Nota de Credito C", "013", NumComp, Date.Now.ToShortDateString) 'TXT, TNUMMERO, TPTOVENTA, FECHA)  Cargo los datos del cliente 'My routine
                 CodigoCmp = 13
                 If iWhile = CantFact Then
                     ImpresionTotales("Factura C", TGrav, TIVA, TotFinal.Text, LeyIB, Leyenda, Ley147) 'TXT, NETO, IVA, TOTAL    Cargo los datos de los totales de la factura  'My routine
                 End If
             Else
                 If FF(0) = "Resp Inscripto" Then
-                    ImpresionEncabezado("Nota de Credito A", "003", NumComp, Date.Now.ToShortDateString.ToString) 'TXT, TNUMMERO  Cargo los datos del cliente 'My routine
+                    ImpresionEncabezado("Nota de Credito A", "003", NumComp, Date.Now.ToShortDateString) 'TXT, TNUMMERO  Cargo los datos del cliente 'My routine
                     CodigoCmp = 3
                     If iWhile = CantFact Then
                         ImpresionTotales("Factura A", TGrav, TIVA, TotFinal.Text, LeyIB, Leyenda, "NO") 'TXT, NETO, IVA, TOTAL    Cargo los datos de los totales de la factura  'My routine
                     End If
                 Else
-                    ImpresionEncabezado("Nota de Credito B", "008", NumComp, Date.Now.ToShortDateString.ToString) 'TXT, TNUMMERO  Cargo los datos del cliente 'My routine
+                    ImpresionEncabezado("Nota de Credito B", "008", NumComp, Date.Now.ToShortDateString) 'TXT, TNUMMERO  Cargo los datos del cliente 'My routine
                     CodigoCmp = 8
                     If iWhile = CantFact Then
                         ImpresionTotales("Factura B", TGrav, TIVA, TotFinal.Text, LeyIB, Leyenda, Ley147) 'TXT, NETO, IVA, TOTAL    Cargo los datos de los totales de la factura     'My routine
@@ -373,7 +373,7 @@ Partial Public Class BuscarVentas
                         Dim ps As System.Drawing.Printing.PaperSize
                         ' PaperSize is in hundredths of an inch, so this is a 2.4 in wide, 10 in
                         ' tall ticket.
-                        ps = New System.Drawing.Printing.PaperSize("Custom Paper Size", 240, MAX_COMMAND)
+                        ps = New System.Drawing.Printing.PaperSize("Custom Paper Size", 240, 1000)
                         pd.PrinterSettings.DefaultPageSettings.PaperSize = ps
                         pd.Print()
                     ElseIf TipoImp = "AFIP ELECTRONICA FACT" Then

@@ -97,9 +97,9 @@ Partial Public Class BuscarVentas
             formato.Alignment = StringAlignment.Far
             e.Graphics.DrawString(Aux1 & "-" & Aux, FontFRG, Brushes.Black, 280, LineasImpresas, formato)
             LineasImpresas = LineasImpresas + LONG_LINEA
-            e.Graphics.DrawString("Fecha " & DateTime.Now.ToShortDateString().ToString, FontFRG, Brushes.Black, 0, LineasImpresas)
+            e.Graphics.DrawString("Fecha " & DateTime.Now.ToShortDateString(), FontFRG, Brushes.Black, 0, LineasImpresas)
             formato.Alignment = StringAlignment.Far
-            e.Graphics.DrawString("Hora " & DateTime.Now.ToLongTimeString().ToString, FontFRG, Brushes.Black, 280, LineasImpresas, formato)
+            e.Graphics.DrawString("Hora " & DateTime.Now.ToLongTimeString(), FontFRG, Brushes.Black, 280, LineasImpresas, formato)
             If FF(2) <> "1" Then
                 LineasImpresas = LineasImpresas + LONG_LINEA
                 LineasImpresas = LineasImpresas + LONG_LINEA
@@ -113,7 +113,7 @@ Partial Public Class BuscarVentas
             LONG_LINEA = 16
             If DataGridView2.Rows.Count > 0 Then
                 For t = 0 To DataGridView2.Rows.Count - 1
-                    Aux = Microsoft.VisualBasic.Left(DataGridView2.Item(3, t).Value.ToString, AFIP_CODIGO_UNIDAD_MEDIDA_PICOGRAMO)
+                    Aux = Microsoft.VisualBasic.Left(DataGridView2.Item(3, t).Value.ToString, 35)
 
                     Aux1 = DataGridView2.Item(4, t).Value.ToString
 
@@ -215,7 +215,7 @@ Partial Public Class BuscarVentas
             e.Graphics.DrawString(TotFinal.Text, FontFRG, Brushes.Black, 280, LineasImpresas, formato)
 
             Dim ObjetoJSON As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
-            Dim E_Cuit As String = CType(DatosFiscales(1), String)
+            Dim E_Cuit As String = DatosFiscales(1)
             If E_Cuit = "" Then
                 E_Cuit = CType(1, String)
             End If
@@ -228,29 +228,29 @@ Partial Public Class BuscarVentas
             Catch ex As Exception
                 A_Precio = 0
             End Try
-            ObjetoJSON.Add("ver", CType(1, Int32))
+            ObjetoJSON.Add("ver", 1)
             ObjetoJSON.Add("fecha", DateTime.Now.ToString("yyyy-MM-dd"))
-            ObjetoJSON.Add("cuit", CType(A_Cuit, Int64))
+            ObjetoJSON.Add("cuit", A_Cuit)
             A_Cuit = CType(DatosFiscales(8), Int64)
-            ObjetoJSON.Add("ptoVta", CType(A_Cuit, Int64))
-            ObjetoJSON.Add("tipoCmp", CType(tcmp, Int32))
+            ObjetoJSON.Add("ptoVta", A_Cuit)
+            ObjetoJSON.Add("tipoCmp", tcmp)
             A_Cuit = CType(Fdatos(3), Int64)
-            ObjetoJSON.Add("nroCmp", CType(A_Cuit, Int64))
+            ObjetoJSON.Add("nroCmp", A_Cuit)
             ObjetoJSON.Add("importe", A_Precio)
-            ObjetoJSON.Add("moneda", CType("PES", String))
-            ObjetoJSON.Add("ctz", CType(1, Int32))
-            ObjetoJSON.Add("tipoDocRec", CType(tautdoc, Int32))
+            ObjetoJSON.Add("moneda", "PES")
+            ObjetoJSON.Add("ctz", 1)
+            ObjetoJSON.Add("tipoDocRec", tautdoc)
             A_Cuit = 1
             If FF(2) <> "1" Then
-                E_Cuit = CType(FF(2), String)
+                E_Cuit = FF(2)
                 If E_Cuit = "" Then
                     E_Cuit = CType(1, String)
                 End If
                 E_Cuit = E_Cuit.Replace("-", "")
                 A_Cuit = CLng(E_Cuit)
             End If
-            ObjetoJSON.Add("nroDocRec", CType(A_Cuit, Int64))
-            ObjetoJSON.Add("tipoCodAut", CType("E", String))
+            ObjetoJSON.Add("nroDocRec", A_Cuit)
+            ObjetoJSON.Add("tipoCodAut", "E")
             ObjetoJSON.Add("codAut", Fdatos(1))
             Dim JSonfinal As String = Newtonsoft.Json.JsonConvert.SerializeObject(ObjetoJSON)
             Dim bytesTobeEncoded As Byte() = Encoding.ASCII.GetBytes(JSonfinal)
@@ -321,7 +321,7 @@ Partial Public Class BuscarVentas
             End If
 
 
-            Fecha.Text = Format((DSs.Tables("Tabla").Rows(0).Item("Fecha").ToString), "Short Date").ToString
+            Fecha.Text = Format((DSs.Tables("Tabla").Rows(0).Item("Fecha").ToString), "Short Date")
             Hora.Text = DSs.Tables("Tabla").Rows(0).Item("Hora").ToString
             TotVta.Text = FormatNumber(DSs.Tables("Tabla").Rows(0).Item("TotalVta").ToString, 2)
             Desc.Text = DSs.Tables("Tabla").Rows(0).Item("TotalDescuento").ToString
@@ -400,7 +400,7 @@ Partial Public Class BuscarVentas
             Else
                 Button15.Visible = False
             End If
-            Fecha.Text = Format((DSs.Tables("Tabla").Rows(0).Item("Fecha").ToString), "Short Date").ToString
+            Fecha.Text = Format((DSs.Tables("Tabla").Rows(0).Item("Fecha").ToString), "Short Date")
             Hora.Text = DSs.Tables("Tabla").Rows(0).Item("Hora").ToString
             TotVta.Text = FormatNumber(DSs.Tables("Tabla").Rows(0).Item("TotalVta").ToString, 2)
             Desc.Text = DSs.Tables("Tabla").Rows(0).Item("TotalDescuento").ToString

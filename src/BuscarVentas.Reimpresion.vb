@@ -4,7 +4,6 @@ Imports System.Text
 Imports System.Drawing.Printing
 Imports System.Runtime.InteropServices
 Imports Gma.QrCodeNet.Encoding
-Imports HasarLibreriaFiscal3561
 Imports FiscalNET
 
 

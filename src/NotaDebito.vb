@@ -330,7 +330,7 @@ Public Class NotaDebito
 
             Neto = FormatNumber(CDbl(txtImporteTotal.Text) / 1.21, 2)
             Iva = FormatNumber(CDbl(txtImporteTotal.Text) - CDbl(Neto), 2)
-            ImpFactura.ImpresionEncabezado("Nota de Debito B", "007", N, Date.Now.ToShortDateString.ToString)
+            ImpFactura.ImpresionEncabezado("Nota de Debito B", "007", N, Date.Now.ToShortDateString)
             Dim Tipocbt As Integer = 7
             ImpFactura.ImpresionTotales("Factura B", Neto, Iva, txtImporteTotal.Text, "NO", "", "NO")
             N = Fdatos(4)
