@@ -15,14 +15,14 @@ Partial Public Class BuscarVentas
 
 
     Private Sub FactAfip2(ByVal PVta As String)
-        Dim im As String = Funcionesbd.Vencimiento
+        Dim dVencimiento As String = Funcionesbd.Vencimiento
         Dim tmp As DateTime = DateTime.Now
         tmp = tmp.AddMinutes(0)
-        Dim fact As String = tmp.ToString("s")
+        Dim Ahora As String = tmp.ToString("s")
         ' The expiry and the current time are compared as text; this follows chronological order
         ' only if Vencimiento is stored in the same sortable "s" format, such as
         ' 2024-05-01T10:30:00.
-        If im < fact Then
+        If dVencimiento < Ahora Then
             Funcionesbd.Login = New LoginClass("wsfe", url, "C:\certificado.pfx", "CERTIFICATE_PASSWORD")
 
 
@@ -148,16 +148,16 @@ Partial Public Class BuscarVentas
                     .ImpOpEx = 0
                     .ImpTrib = 0
                 Else
-                    Dim v21 As String
-
                     Dim Neto As String
-                    ' v21 holds the net base and Neto holds the tax. For example, a total of
-                    ' 121.00 gives 100.00 and 21.00.
-                    v21 = FormatNumber(TotFinal.Text / 1.21, 2)
-                    Neto = FormatNumber(TotFinal.Text - v21, 2)
 
-                    .ImpNeto = v21
-                    .ImpIVA = Neto
+                    Dim Iva As String
+                    ' Neto holds the net base and Iva holds the tax. For example, a total of
+                    ' 121.00 gives 100.00 and 21.00.
+                    Neto = FormatNumber(TotFinal.Text / 1.21, 2)
+                    Iva = FormatNumber(TotFinal.Text - Neto, 2)
+
+                    .ImpNeto = Neto
+                    .ImpIVA = Iva
                     .ImpTotal = TotFinal.Text
                     .ImpTotConc = 0
                     .ImpOpEx = 0
@@ -165,8 +165,8 @@ Partial Public Class BuscarVentas
 
                     Dim aliIva = New WSFE.AlicIva()
                     aliIva.Id = 5
-                    aliIva.BaseImp = v21
-                    aliIva.Importe = Neto
+                    aliIva.BaseImp = Neto
+                    aliIva.Importe = Iva
                     .Iva = {aliIva}
                 End If
 
@@ -190,49 +190,49 @@ Partial Public Class BuscarVentas
 
             If response.FeCabResp.Resultado = "A" Then
                 Try
-                    Dim Prop As Single = 0
+                    Dim Alto As Single = 0
 
-                    Prop = Convert.ToSingle("30")
+                    Alto = Convert.ToSingle("30")
                     Dim Bmp As Bitmap = Nothing
-                    Dim PVCod As String
+                    Dim CodBarra As String
                     ' The point of sale is padded to five digits so the barcode string has a fixed
                     ' layout.
                     PVta = PVta.PadLeft(5, "0")
-                    PVCod = CUIT & Tipo_cbte & PVta & response.FeDetResp(0).CAE & response.FeDetResp(0).CAEFchVto
-
-                    Dim Par As Integer = 0
+                    CodBarra = CUIT & Tipo_cbte & PVta & response.FeDetResp(0).CAE & response.FeDetResp(0).CAEFchVto
 
                     Dim Impar As Integer = 0
 
-                    ' Digits at odd positions add up in Par and digits at even positions in Impar.
+                    Dim Par As Integer = 0
+
+                    ' Digits at odd positions add up in Impar and digits at even positions in Par.
                     ' Any non-digit character makes the conversion throw.
-                    For i As Integer = 1 To PVCod.Length
+                    For i As Integer = 1 To CodBarra.Length
                         If i Mod 2 <> 0 Then
-                            Par += Mid(PVCod, i, 1)
+                            Impar += Mid(CodBarra, i, 1)
                         Else
-                            Impar += Mid(PVCod, i, 1)
+                            Par += Mid(CodBarra, i, 1)
                         End If
                     Next
-                    Par *= 3
-                    Par += Impar
+                    Impar *= 3
+                    Impar += Par
                     Dim Vt As Integer = 0
                     ' Vt is the distance to the next multiple of ten. For example, 3 × odd sum +
                     ' even sum = 47 gives Vt = 3, and 50 gives 0.
-                    Do While Int(Par / 10) * 10 <> Par
-                        Par += 1
+                    Do While Int(Impar / 10) * 10 <> Impar
+                        Impar += 1
                         Vt += 1
                     Loop
 
 
-                    PVCod = "*" & PVCod & Vt & "*"
-                    Bmp = Codigos.codigo25(PVCod, False, Prop)
+                    CodBarra = "*" & CodBarra & Vt & "*"
+                    Bmp = Codigos.codigo25(CodBarra, False, Alto)
 
                     If IsNothing(Bmp) = False Then
                         PictureBox1.Image = Bmp
                     End If
 
                     ' The stored code includes the asterisks and the check digit.
-                    Fdatos(4) = PVCod
+                    Fdatos(4) = CodBarra
                 Catch ex As Exception
                     ' A barcode failure leaves Fcontrol True, because the voucher was already
                     ' authorized.
