@@ -63,17 +63,17 @@ Partial Public Class BuscarVentas
         pdfDoc.Open()
         Cb = Pdfw.DirectContent
 
-        For iWhile As Integer = 1 To CantFact
+        For Hoja As Integer = 1 To CantFact
             pdfDoc.NewPage()
 
             ImpresionLineas() 'My routine
-            ImpresionTabla(iWhile) 'My routine
-            Dim FilaHasta As Integer = 1
-            Dim FilaDesde As Integer = iWhile * 22
-            Dim FilaAuxD As Integer = (iWhile - 1) * 22
+            ImpresionTabla(Hoja) 'My routine
+            Dim FilaDesde As Integer = 1
+            Dim FilaHasta As Integer = Hoja * 22
+            Dim FilaAuxD As Integer = (Hoja - 1) * 22
             Dim FilaAuxH As Integer
-            If FilaDesde < (DataGridView2.Rows.Count + CantDescRec) Then
-                FilaAuxH = FilaDesde
+            If FilaHasta < (DataGridView2.Rows.Count + CantDescRec) Then
+                FilaAuxH = FilaHasta
             Else
                 FilaAuxH = DataGridView2.Rows.Count + CantDescRec
             End If
@@ -106,7 +106,7 @@ Partial Public Class BuscarVentas
 
             Next
 
-            If iWhile = CantFact Then
+            If Hoja = CantFact Then
 
                 ' Adjustments apply in this order, each to the running total. Percentage discount,
                 ' then percentage surcharge on the discounted sum, then the fixed amounts. Items
@@ -196,20 +196,20 @@ Partial Public Class BuscarVentas
             If Velocidad = "Monotributo" Then
                 ImpresionEncabezado("Nota de Credito C", "013", NumComp, Date.Now.ToShortDateString) 'TXT, TNUMMERO, TPTOVENTA, FECHA)  Cargo los datos del cliente 'My routine
                 CodigoCmp = 13
-                If iWhile = CantFact Then
+                If Hoja = CantFact Then
                     ImpresionTotales("Factura C", TGrav, TIVA, TotFinal.Text, LeyIB, Leyenda, Ley147) 'TXT, NETO, IVA, TOTAL    Cargo los datos de los totales de la factura  'My routine
                 End If
             Else
                 If FF(0) = "Resp Inscripto" Then
                     ImpresionEncabezado("Nota de Credito A", "003", NumComp, Date.Now.ToShortDateString) 'TXT, TNUMMERO  Cargo los datos del cliente 'My routine
                     CodigoCmp = 3
-                    If iWhile = CantFact Then
+                    If Hoja = CantFact Then
                         ImpresionTotales("Factura A", TGrav, TIVA, TotFinal.Text, LeyIB, Leyenda, "NO") 'TXT, NETO, IVA, TOTAL    Cargo los datos de los totales de la factura  'My routine
                     End If
                 Else
                     ImpresionEncabezado("Nota de Credito B", "008", NumComp, Date.Now.ToShortDateString) 'TXT, TNUMMERO  Cargo los datos del cliente 'My routine
                     CodigoCmp = 8
-                    If iWhile = CantFact Then
+                    If Hoja = CantFact Then
                         ImpresionTotales("Factura B", TGrav, TIVA, TotFinal.Text, LeyIB, Leyenda, Ley147) 'TXT, NETO, IVA, TOTAL    Cargo los datos de los totales de la factura     'My routine
                     End If
                 End If
@@ -217,7 +217,7 @@ Partial Public Class BuscarVentas
 
             CodBarra = Fdatos(4).Replace("*", "")
 
-            ImpresionBaja(iWhile, CantFact, "") 'Hasta ahora solo esta en fijo solo la primer linea.   'My routine
+            ImpresionBaja(Hoja, CantFact, "") 'Hasta ahora solo esta en fijo solo la primer linea.   'My routine
             ImpresionFiscal(CodBarra, Fdatos(1), Fdatos(2)) 'Datos fiscales   'My routine
 
             Cb.EndText()
@@ -296,13 +296,13 @@ Partial Public Class BuscarVentas
             PictureBox1.Image.Save(stream, System.Drawing.Imaging.ImageFormat.Jpeg)
             Dim b As Byte() = stream.GetBuffer
 
-            Dim e107 As iTextSharp.text.Image = iTextSharp.text.Image.GetInstance(b)
+            Dim ImagenQr As iTextSharp.text.Image = iTextSharp.text.Image.GetInstance(b)
 
-            e107.ScalePercent(70.0F)
+            ImagenQr.ScalePercent(70.0F)
 
             ' The QR image is drawn at the same absolute position, at 70% scale, on every page.
-            e107.SetAbsolutePosition(20, 20)
-            pdfDoc.Add(e107)
+            ImagenQr.SetAbsolutePosition(20, 20)
+            pdfDoc.Add(ImagenQr)
             Pdfw.Flush()
         Next
 
@@ -346,7 +346,7 @@ Partial Public Class BuscarVentas
                         FF(0) = Dts.Tables("Tabla").Rows(0).Item("Facturacion").ToString
                         FF(1) = Dts.Tables("Tabla").Rows(0).Item("DescCliente").ToString
                         FF(2) = Dts.Tables("Tabla").Rows(0).Item("Documento").ToString
-                        ' An empty document becomes the "1" marker that PrintFactAfip checks for.
+                        ' An empty document becomes the "1" marker that PrintFactAfip2 checks for.
                         If FF(2) = "" Then
                             FF(2) = "1"
                         End If
