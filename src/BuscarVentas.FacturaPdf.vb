@@ -85,12 +85,12 @@ Partial Public Class BuscarVentas
 
         'CREACION DE PDF
 
-        Dim Miden As New iTextSharp.text.Document(iTextSharp.text.PageSize.A4, 72, 72, 72, 72)
+        Dim pdfDoc As New iTextSharp.text.Document(iTextSharp.text.PageSize.A4, 72, 72, 72, 72)
         ' FileMode.Create overwrites an earlier PDF with the same name, so reprinting an invoice
         ' replaces its file.
         Dim salida As New FileStream(NombreFactura, FileMode.Create, FileAccess.Write, FileShare.None)
-        ImpFactura.Pdfw = iTextSharp.text.pdf.PdfWriter.GetInstance(Miden, salida)
-        Miden.Open()
+        ImpFactura.Pdfw = iTextSharp.text.pdf.PdfWriter.GetInstance(pdfDoc, salida)
+        pdfDoc.Open()
         ImpFactura.Cb = ImpFactura.Pdfw.DirectContent
 
         ' TotHoja is declared outside the page loop, so it adds up every page and the last page
@@ -99,7 +99,7 @@ Partial Public Class BuscarVentas
         ' Page 1 overwrites Fdatos(4) with the QR link, so every page prints the barcode kept here.
         Dim CodBarra As String = Fdatos(4)
         For ii As Integer = 1 To CantHojasEnt
-            Miden.NewPage()
+            pdfDoc.NewPage()
             ImpFactura.ImpresionLineas()
 
             ImpFactura.ImpresionTabla(ii)
@@ -365,7 +365,7 @@ Partial Public Class BuscarVentas
             pic.ScalePercent(70.0F)
             ' The QR is placed at 70% scale, 20 points from the bottom-left corner of every page.
             pic.SetAbsolutePosition(20.0F, 20.0F)
-            Miden.Add(pic)
+            pdfDoc.Add(pic)
 
             ImpFactura.Pdfw.Flush()
 
@@ -373,11 +373,11 @@ Partial Public Class BuscarVentas
 
         ' The document must be closed before Process.Start, because the stream was opened with
         ' FileShare.None and the PDF is incomplete until closed.
-        Miden.Close()
+        pdfDoc.Close()
         ' iTextSharp.LGPLv2.Core leaves the stream open when the document closes.
         salida.Close()
         ImpFactura.Pdfw = Nothing
-        Miden = Nothing
+        pdfDoc = Nothing
         ' This opens the PDF with the program Windows associates with .pdf files.
         Try
             Process.Start(NombreFactura)
