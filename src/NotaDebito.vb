@@ -52,10 +52,10 @@ Public Class NotaDebito
     Public Property authRequest As WSFE.FEAuthRequest
 
     Private Sub FactAfip(PVta As String)
-        Dim cde As String
-        Dim Cpt As String
-        Dim cT As String
-        Dim cN As String
+        Dim Cuit As String
+        Dim TipoComprobante As String
+        Dim TipoDocumento As String
+        Dim NroDocumento As String
         Dim CondIva As Integer
 
         If Vencimiento < DateTime.Now.AddMinutes(0).ToString("s") Then
@@ -80,12 +80,12 @@ Public Class NotaDebito
             SQL = SQL + "Vencimiento = '" & Vencimiento & "'"
             Conectarse()
         End If
-        cde = DatosFiscales(1)     '''Numero de CUIT'''
-        cde = cde.Replace("-", "") '''Quito los guiones( sino me tomar mal el nro)'
+        Cuit = DatosFiscales(1)     '''Numero de CUIT'''
+        Cuit = Cuit.Replace("-", "") '''Quito los guiones( sino me tomar mal el nro)'
         CondIva = CondicionIVAReceptorInt("Consumidor Final")
-        Cpt = "007" '''Nota de Débito'''
-        cT = "96"
-        cN = 1  '''Numero de documento para solicitar el CAE'''
+        TipoComprobante = "007" '''Nota de Débito'''
+        TipoDocumento = "96"
+        NroDocumento = 1  '''Numero de documento para solicitar el CAE'''
 
         FF(2) = 1
 
@@ -96,12 +96,12 @@ Public Class NotaDebito
 
             Dim serv As WSFE.Service
             Dim CodBarras As String
-            Dim C As Integer
-            Dim J As Integer
+            Dim Impar As Integer
+            Dim Par As Integer
             Dim DigitoVerificador As Integer
 
             authRequest = New WSFE.FEAuthRequest
-            authRequest.Cuit = CLng(cde)
+            authRequest.Cuit = CLng(Cuit)
             authRequest.Sign = Sig
             authRequest.Token = Tok
             serv = New WSFE.Service
@@ -113,22 +113,22 @@ Public Class NotaDebito
             Dim CompAsoc As New WSFE.CbteAsoc
             cabReq.CantReg = 1
             cabReq.PtoVta = Int(PVta)
-            cabReq.CbteTipo = Int(Cpt)
+            cabReq.CbteTipo = Int(TipoComprobante)
             eCabReq.FeCabReq = cabReq
             With detReq
                 .Concepto = 1
-                .DocTipo = CInt(cT)
-                .DocNro = Long.Parse(cN)
+                .DocTipo = CInt(TipoDocumento)
+                .DocNro = Long.Parse(NroDocumento)
                 .CondicionIVAReceptorId = CondIva
                 .CondicionIVAReceptorIdSpecified = True
-                CompAsoc.Cuit = cde
+                CompAsoc.Cuit = Cuit
                 CompAsoc.Nro = txtNumNotaCred.Text
                 CompAsoc.PtoVta = PVta
                 CompAsoc.Tipo = CInt("008")
                 .CbtesAsoc = New WSFE.CbteAsoc() {CompAsoc}
 
                 '--Obtengo el ultimo comprobante---------'
-                Dim UltComp As WSFE.FERecuperaLastCbteResponse = serv.FECompUltimoAutorizado(authRequest, Int(PVta), Int(Cpt))
+                Dim UltComp As WSFE.FERecuperaLastCbteResponse = serv.FECompUltimoAutorizado(authRequest, Int(PVta), Int(TipoComprobante))
                 '--Aumento el numero del ultimo comprobante en uno---------'
                 .CbteDesde = UltComp.CbteNro + 1
                 .CbteHasta = UltComp.CbteNro + 1
@@ -140,15 +140,15 @@ Public Class NotaDebito
                     .ImpOpEx = 0 '''Exento'''
                     .ImpTrib = 0 '''Tributos'''
                 Else
-                    Dim v1 As String = FormatNumber(CDbl(txtImporteTotal.Text) / 1.21, 2)
-                    Dim v2 As String = FormatNumber(CDbl(txtImporteTotal.Text) - CDbl(v1), 2)
-                    .ImpNeto = CDbl(v1)
-                    .ImpIVA = CDbl(v2)
+                    Dim Neto As String = FormatNumber(CDbl(txtImporteTotal.Text) / 1.21, 2)
+                    Dim ImpIva As String = FormatNumber(CDbl(txtImporteTotal.Text) - CDbl(Neto), 2)
+                    .ImpNeto = CDbl(Neto)
+                    .ImpIVA = CDbl(ImpIva)
                     .ImpTotal = CDbl(txtImporteTotal.Text) '''Signo pesos'''
                     .ImpTotConc = 0 '''No Gravado'''
                     .ImpOpEx = 0 '''Exento'''
                     .ImpTrib = 0 '''Tributos'''
-                    Dim Iva As New WSFE.AlicIva With {.Id = 5, .BaseImp = CDbl(v1), .Importe = CDbl(v2)}
+                    Dim Iva As New WSFE.AlicIva With {.Id = 5, .BaseImp = CDbl(Neto), .Importe = CDbl(ImpIva)}
                     .Iva = New WSFE.AlicIva() {Iva} '''Iva = 6 => 13% Arma el Array del IVA / 5=> 21 10.5=>4 27=>6'''
                 End If
                 .MonId = "PES" '''Pesos Argtntinos'''
@@ -160,9 +160,9 @@ Public Class NotaDebito
             Fdatos(1) = FEResponse.FeDetResp(0).CAE
             Fdatos(2) = FEResponse.FeDetResp(0).CAEFchVto
             Fdatos(3) = FEResponse.FeDetResp(0).CbteDesde
-            Fdatos(5) = Cpt
-            Fdatos(6) = cT
-            Fdatos(7) = cN
+            Fdatos(5) = TipoComprobante
+            Fdatos(6) = TipoDocumento
+            Fdatos(7) = NroDocumento
             Fcontrol = True
             If FEResponse.FeCabResp.Resultado = "A" Then
                 Try
@@ -173,20 +173,20 @@ Public Class NotaDebito
 
 
                     PVta = PVta.PadLeft(5, "0")
-                    CodBarras = cde & Cpt & PVta & FEResponse.FeDetResp(0).CAE & FEResponse.FeDetResp(0).CAEFchVto
+                    CodBarras = Cuit & TipoComprobante & PVta & FEResponse.FeDetResp(0).CAE & FEResponse.FeDetResp(0).CAEFchVto
 
                     For i = 1 To CodBarras.Length
                         If i Mod 2 <> 0 Then
-                            C = C + Mid(CodBarras, i, 1)
+                            Impar = Impar + Mid(CodBarras, i, 1)
                         Else
-                            J = J + Mid(CodBarras, i, 1)
+                            Par = Par + Mid(CodBarras, i, 1)
                         End If
                     Next
-                    C = C * 3
-                    C = C + J
+                    Impar = Impar * 3
+                    Impar = Impar + Par
                     DigitoVerificador = 0
-                    While Int(C / 10) * 10 <> C
-                        C = C + 1
+                    While Int(Impar / 10) * 10 <> Impar
+                        Impar = Impar + 1
                         DigitoVerificador = DigitoVerificador + 1
                     End While
                     CodBarras = "*" & CodBarras & DigitoVerificador & "*"
@@ -312,18 +312,18 @@ Public Class NotaDebito
             ''''Imprimir Encabezado y Cliente'''
             ImpFactura.Cb.BeginText()
             ImpFactura.Cb.SetColorFill(BaseColor.BLACK)
-            Dim NroDocRec As Integer '''TIPO DOC CLIENTE'''
+            Dim TipoDocRec As Integer '''TIPO DOC CLIENTE'''
             If FF(2) <> "1" Then
                 If FF(0) = "Resp Inscripto" Then
                     ImpFactura.ImpresionCliente("CUIT", FF(1), "", "Responsable Inscripto", FF(2), "", "", "")
-                    NroDocRec = 80
+                    TipoDocRec = 80
                 Else
                     ImpFactura.ImpresionCliente("DNI", FF(1), "", "Consumidor Final", FF(2), "", "", "")
-                    NroDocRec = 96
+                    TipoDocRec = 96
                 End If
             Else
                 ImpFactura.ImpresionCliente("DNI", "", "", "Consumidor Final", "", "", "", "")
-                NroDocRec = 96
+                TipoDocRec = 96
             End If
             N = Fdatos(3)
             N = N.PadLeft(8, "0")
@@ -350,12 +350,12 @@ Public Class NotaDebito
             Dim cuit As New Int64
             cuit = cuitCadena
 
-            Dim NetoL As Double
+            Dim ImporteTotal As Double
             Try
-                NetoL = CDbl(txtImporteTotal.Text)
+                ImporteTotal = CDbl(txtImporteTotal.Text)
 
             Catch ex As Exception
-                NetoL = 0
+                ImporteTotal = 0
             End Try
 
 
@@ -368,10 +368,10 @@ Public Class NotaDebito
             v.Add("tipoCmp", Tipocbt)
             cuit = Fdatos(3)
             v.Add("nroCmp", cuit)
-            v.Add("importe", NetoL)
+            v.Add("importe", ImporteTotal)
             v.Add("moneda", "PES")
             v.Add("ctz", 1)
-            v.Add("tipoDocRec", NroDocRec)
+            v.Add("tipoDocRec", TipoDocRec)
 
             cuit = 1
             If FF(2) <> "1" Then
