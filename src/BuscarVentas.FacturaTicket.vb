@@ -16,13 +16,13 @@ Partial Public Class BuscarVentas
             Dim renglones As Integer = 0
             Dim renglon As Integer = 12
             Dim b As Integer
-            Dim RegA As Double
+            Dim Subtotal As Double
             Dim FDB As String
             Dim PVTA As String
             Dim IMPOR As String
             Dim Rec As Double
             Dim Fac As Integer
-            Dim MasInfoReceptor As Integer
+            Dim TipoDocRec As Integer
             Dim aux As String
             Dim stringFormat As New StringFormat()
             Dim MyFont As New Font("Terminal", 9, FontStyle.Regular)
@@ -63,7 +63,7 @@ Partial Public Class BuscarVentas
                     MyFont = New Font("Terminal", 9, FontStyle.Regular)
                     renglones = renglones + renglon + 5
                     e.Graphics.DrawString("Original (Cod.011)", MyFont, Brushes.Black, 120, renglones, stringFormat)
-                    MasInfoReceptor = 80
+                    TipoDocRec = 80
                 ElseIf FF(0) = "Monotributista" Then
                     'I-1.3.19
                     renglones = renglones + renglon
@@ -75,7 +75,7 @@ Partial Public Class BuscarVentas
                     MyFont = New Font("Terminal", 9, FontStyle.Regular)
                     renglones = renglones + renglon + 5
                     e.Graphics.DrawString("Original (Cod.011)", MyFont, Brushes.Black, 120, renglones, stringFormat)
-                    MasInfoReceptor = 80
+                    TipoDocRec = 80
                     'F-1.3.19
                 Else
                     renglones = renglones + renglon
@@ -87,7 +87,7 @@ Partial Public Class BuscarVentas
                     MyFont = New Font("Terminal", 9, FontStyle.Regular)
                     renglones = renglones + renglon + 5
                     e.Graphics.DrawString("Original (Cod.011)", MyFont, Brushes.Black, 120, renglones, stringFormat)
-                    MasInfoReceptor = 96
+                    TipoDocRec = 96
                 End If
             Else
                 If FF(0) = "Resp Inscripto" Then
@@ -100,7 +100,7 @@ Partial Public Class BuscarVentas
                     MyFont = New Font("Terminal", 9, FontStyle.Regular)
                     renglones = renglones + renglon + 5
                     e.Graphics.DrawString("Original (Cod.001)", MyFont, Brushes.Black, 120, renglones, stringFormat)
-                    MasInfoReceptor = 80
+                    TipoDocRec = 80
                     Fac = 1
                 ElseIf FF(0) = "Monotributista" Then
                     'I-1.3.19
@@ -113,7 +113,7 @@ Partial Public Class BuscarVentas
                     MyFont = New Font("Terminal", 9, FontStyle.Regular)
                     renglones = renglones + renglon + 5
                     e.Graphics.DrawString("Original (Cod.001)", MyFont, Brushes.Black, 120, renglones, stringFormat)
-                    MasInfoReceptor = 80
+                    TipoDocRec = 80
                     Fac = 1
                     'F-1.3.19
                 Else
@@ -126,7 +126,7 @@ Partial Public Class BuscarVentas
                     MyFont = New Font("Terminal", 9, FontStyle.Regular)
                     renglones = renglones + renglon + 5
                     e.Graphics.DrawString("Original (Cod.006)", MyFont, Brushes.Black, 120, renglones, stringFormat)
-                    MasInfoReceptor = 96
+                    TipoDocRec = 96
                     Fac = 6
                 End If
             End If
@@ -185,10 +185,10 @@ Partial Public Class BuscarVentas
                     ' from the gross one.
                     IMPOR = FormatNumber(CDbl(IMPOR) * CDbl(PVTA), 2)
                     e.Graphics.DrawString(IMPOR, MyFont, Brushes.Black, 240, renglones, stringFormat)
-                    ' RegA adds up gross amounts, quantity × price with VAT. It only drives the
+                    ' Subtotal adds up gross amounts, quantity × price with VAT. It only drives the
                     ' discount and surcharge amounts. The printed total always comes from
                     ' TotFinal.
-                    RegA = RegA + (CDbl(DataGridView2.Item(4, b).Value) * CDbl(DataGridView2.Item(8, b).Value))
+                    Subtotal = Subtotal + (CDbl(DataGridView2.Item(4, b).Value) * CDbl(DataGridView2.Item(8, b).Value))
                 Next
             End If
             ' Empty or non-numeric text in these boxes makes CDbl throw. The outer Catch then
@@ -197,8 +197,8 @@ Partial Public Class BuscarVentas
                 ' The percentage discount applies first. The percentage surcharge then applies to
                 ' the discounted sum. Gross 100, 10% off gives 90; 10% surcharge adds 9, giving
                 ' 99.
-                Rec = RegA * CDbl(Desc.Text) / 100
-                RegA = RegA - Rec
+                Rec = Subtotal * CDbl(Desc.Text) / 100
+                Subtotal = Subtotal - Rec
                 If Fac = 1 Then
                     IMPOR = FormatNumber(Rec / 1.21, 2)
                 Else
@@ -210,8 +210,8 @@ Partial Public Class BuscarVentas
                 e.Graphics.DrawString("-" & IMPOR, MyFont, Brushes.Black, 240, renglones, stringFormat)
             End If
             If CDbl(Recarg.Text) <> 0 Then
-                Rec = RegA * CDbl(Recarg.Text) / 100
-                RegA = RegA + Rec
+                Rec = Subtotal * CDbl(Recarg.Text) / 100
+                Subtotal = Subtotal + Rec
                 If Fac = 1 Then
                     IMPOR = FormatNumber(Rec / 1.21, 2)
                 Else
@@ -222,11 +222,11 @@ Partial Public Class BuscarVentas
                 stringFormat.Alignment = StringAlignment.Far
                 e.Graphics.DrawString(IMPOR, MyFont, Brushes.Black, 240, renglones, stringFormat)
             End If
-            ' Fixed-amount discount and surcharge come after both percentages and change RegA
+            ' Fixed-amount discount and surcharge come after both percentages and change Subtotal
             ' directly.
             If CDbl(ImpDesc.Text) <> 0 Then
                 Rec = ImpDesc.Text
-                RegA = RegA - Rec
+                Subtotal = Subtotal - Rec
                 If Fac = 1 Then
                     IMPOR = FormatNumber(Rec / 1.21, 2)
                 Else
@@ -239,7 +239,7 @@ Partial Public Class BuscarVentas
             End If
             If CDbl(ImpRec.Text) <> 0 Then
                 Rec = ImpRec.Text
-                RegA = RegA + Rec
+                Subtotal = Subtotal + Rec
                 If Fac = 1 Then
                     IMPOR = FormatNumber(Rec / 1.21, 2)
                 Else
@@ -342,7 +342,7 @@ Partial Public Class BuscarVentas
             datos.Add("ctz", 1)
             ' Set together with the heading branch above: 80 or 96 depending on the customer's
             ' condition.
-            datos.Add("tipoDocRec", MasInfoReceptor)
+            datos.Add("tipoDocRec", TipoDocRec)
             cuit = 1
             If FF(2) <> "1" Then
                 aux = FF(2)

@@ -162,12 +162,12 @@ Partial Public Class BuscarVentas
                     .ImpOpEx = 0 'Importe exento
                     .ImpTrib = 0 'Importe total de tributos
 
-                    Dim Iva_viene As New AlicIva()
-                    Iva_viene.Id = 5 'Id del tipo de IVA (5 para 21%)(ver tipos disponibles) 
-                    Iva_viene.BaseImp = ImpNeto
-                    Iva_viene.Importe = iva
+                    Dim aliIva As New AlicIva()
+                    aliIva.Id = 5 'Id del tipo de IVA (5 para 21%)(ver tipos disponibles) 
+                    aliIva.BaseImp = ImpNeto
+                    aliIva.Importe = iva
 
-                    .Iva = {Iva_viene}
+                    .Iva = {aliIva}
                 End If
 
                 .MonId = "PES"
@@ -198,8 +198,8 @@ Partial Public Class BuscarVentas
                     Dim imgHeight As System.Single = Convert.ToSingle("30")
                     Dim barcodeInter2of5 As System.Drawing.Bitmap
                     Dim I As Integer
-                    Dim a1 As Integer
-                    Dim a2 As Integer
+                    Dim Impar As Integer
+                    Dim Par As Integer
                     Dim DV As Integer
                     ' Ponemos el punto de venta con 5 cifras
                     PVta = PVta.PadLeft(5, "0")
@@ -214,16 +214,16 @@ Partial Public Class BuscarVentas
                         ' is the step up to the next multiple of 10. For "1234": (1+3)*3 + (2+4) =
                         ' 18, so DV = 2.
                         If (I Mod 2) <> 0 Then
-                            a1 = a1 + Mid(strcodBarra, I, 1)
+                            Impar = Impar + Mid(strcodBarra, I, 1)
                         Else
-                            a2 = a2 + Mid(strcodBarra, I, 1)
+                            Par = Par + Mid(strcodBarra, I, 1)
                         End If
                     Next
-                    a1 = a1 * 3
-                    a1 = a1 + a2
+                    Impar = Impar * 3
+                    Impar = Impar + Par
                     DV = 0
-                    While (Int(a1 / 10) * 10) <> a1
-                        a1 = a1 + 1
+                    While (Int(Impar / 10) * 10) <> Impar
+                        Impar = Impar + 1
                         DV = DV + 1
                     End While
                     ' Codigo de barras completo

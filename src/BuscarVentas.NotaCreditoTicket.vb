@@ -55,7 +55,7 @@ Partial Public Class BuscarVentas
             End If
 
             Dim tcmp As Integer
-            Dim tautdoc As Integer
+            Dim TipoDocRec As Integer
 
             If Velocidad = "Monotributo" Then
                 tcmp = 13
@@ -64,13 +64,13 @@ Partial Public Class BuscarVentas
                     e.Graphics.DrawString("IVA RESPONSABLE INSCRIPTO", FontFRG, Brushes.Black, 0, LineasImpresas)
                     LineasImpresas = LineasImpresas + LONG_LINEA
                     e.Graphics.DrawString("Nota Credito C Nro.", FontFRG, Brushes.Black, 0, LineasImpresas)
-                    tautdoc = 80
+                    TipoDocRec = 80
                 Else
                     LineasImpresas = LineasImpresas + LONG_LINEA
                     e.Graphics.DrawString("A CONSUMIDOR FINAL", FontFRG, Brushes.Black, 0, LineasImpresas)
                     LineasImpresas = LineasImpresas + LONG_LINEA
                     e.Graphics.DrawString("Nota Credito C Nro.", FontFRG, Brushes.Black, 0, LineasImpresas)
-                    tautdoc = 96
+                    TipoDocRec = 96
                 End If
             Else
                 If FF(0) = "001" Then
@@ -79,14 +79,14 @@ Partial Public Class BuscarVentas
                     LineasImpresas = LineasImpresas + LONG_LINEA
                     e.Graphics.DrawString("Nota Credito A Nro.", FontFRG, Brushes.Black, 0, LineasImpresas)
                     tcmp = 3
-                    tautdoc = 80
+                    TipoDocRec = 80
                 Else
                     LineasImpresas = LineasImpresas + LONG_LINEA
                     e.Graphics.DrawString("A CONSUMIDOR FINAL", FontFRG, Brushes.Black, 0, LineasImpresas)
                     LineasImpresas = LineasImpresas + LONG_LINEA
                     e.Graphics.DrawString("Nota Credito B Nro.", FontFRG, Brushes.Black, 0, LineasImpresas)
                     tcmp = 8
-                    tautdoc = 96
+                    TipoDocRec = 96
                 End If
             End If
 
@@ -239,7 +239,7 @@ Partial Public Class BuscarVentas
             ObjetoJSON.Add("importe", A_Precio)
             ObjetoJSON.Add("moneda", "PES")
             ObjetoJSON.Add("ctz", 1)
-            ObjetoJSON.Add("tipoDocRec", tautdoc)
+            ObjetoJSON.Add("tipoDocRec", TipoDocRec)
             A_Cuit = 1
             If FF(2) <> "1" Then
                 E_Cuit = FF(2)
