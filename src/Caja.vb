@@ -4,7 +4,6 @@ Imports System.Security.Cryptography.X509Certificates
 Imports System.Web.Services
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 Imports FiscalNET
-Imports HasarLibreriaFiscal3561
 Imports iTextSharp.text.pdf
 Imports MySql.Data.MySqlClient
 Imports Google.Apis.Drive.v2
