@@ -258,7 +258,7 @@ Public Class CierreZ
         Return vntStringRes
     End Function
 
-    Private Sub Tarjeta_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub CierreZ_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim Datas As New DataSet
         Dim DataAdapters As New OleDb.OleDbDataAdapter("Select * from Parametros", Conn)
         Datas.Tables.Add("Tabla")
