@@ -24,7 +24,7 @@ Partial Public Class Caja
                 dse8.Tables.Add("Tabla")
                 da8a.Fill(dse8.Tables("Tabla"))
                 If dse8.Tables("Tabla").Rows.Count > 0 Then
-                    Fecha.Text = Format(dse8.Tables("Tabla").Rows(0)("Fecha").ToString, "Short Date").ToString
+                    Fecha.Text = Format(dse8.Tables("Tabla").Rows(0)("Fecha").ToString, "Short Date")
                     Hora.Text = dse8.Tables("Tabla").Rows(0)("Hora").ToString
                     TotVta.Text = FormatNumber(dse8.Tables("Tabla").Rows(0)("TotalVta").ToString, 2)
                     Desc.Text = dse8.Tables("Tabla").Rows(0)("TotalDescuento").ToString
@@ -124,7 +124,7 @@ Partial Public Class Caja
                 dse8.Tables.Add("Tabla")
                 da8a.Fill(dse8.Tables("Tabla"))
                 If dse8.Tables("Tabla").Rows.Count > 0 Then
-                    Fecha.Text = Format(dse8.Tables("Tabla").Rows(0)("Fecha").ToString, "Short Date").ToString
+                    Fecha.Text = Format(dse8.Tables("Tabla").Rows(0)("Fecha").ToString, "Short Date")
                     Hora.Text = dse8.Tables("Tabla").Rows(0)("Hora").ToString
                     TotVta.Text = FormatNumber(dse8.Tables("Tabla").Rows(0)("TotalVta").ToString, 2)
                     Desc.Text = dse8.Tables("Tabla").Rows(0)("TotalDescuento").ToString

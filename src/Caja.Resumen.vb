@@ -47,11 +47,11 @@ Partial Public Class Caja
                 e.Graphics.DrawString("IVA RESPONSABLE INSCRIPTO", fuente, Brushes.Black, 0, y)
             End If
             y += k
-            e.Graphics.DrawString("Fecha " & Date.Now.ToShortDateString.ToString, fuente, Brushes.Black, 0, y)
+            e.Graphics.DrawString("Fecha " & Date.Now.ToShortDateString, fuente, Brushes.Black, 0, y)
             Formato.Alignment = StringAlignment.Far
             ' With Far alignment, x = 240 is the right edge, so times and amounts end flush at
             ' 240.
-            e.Graphics.DrawString("Hora " & Date.Now.ToLongTimeString.ToString, fuente, Brushes.Black, 240, y, Formato)
+            e.Graphics.DrawString("Hora " & Date.Now.ToLongTimeString, fuente, Brushes.Black, 240, y, Formato)
             y += k
             fuente = New Font("Terminal", 11, FontStyle.Regular)
             k = 16
@@ -388,7 +388,7 @@ Partial Public Class Caja
         Funcionesbd.Conn.Close()
         ' Only the first payment row is shown. A sale with no PagoVentas row throws here, and
         ' nothing catches it.
-        Fecha.Text = Format(dt.Tables("Tabla").Rows(0).Item("Fecha").ToString(), "Short Date").ToString
+        Fecha.Text = Format(dt.Tables("Tabla").Rows(0).Item("Fecha").ToString(), "Short Date")
         Hora.Text = dt.Tables("Tabla").Rows(0).Item("Hora").ToString
         TotVta.Text = FormatNumber(dt.Tables("Tabla").Rows(0).Item("TotalVta").ToString, 2)
         Desc.Text = dt.Tables("Tabla").Rows(0).Item("TotalDescuento").ToString
