@@ -17,8 +17,7 @@ Partial Public Class Caja
         End If
 
         Dim OPC As String
-        ' MsgBox returns 6 for Yes and 7 for No; the tests below compare OPC against these
-        ' numbers.
+        ' OPC keeps the answer as text ("6" for Yes, "7" for No), compared with vbYes as a number.
         OPC = MsgBox("Esta seguro que desea realizar el cierre de caja?", MsgBoxStyle.YesNo, "Cierre de Caja")
         Dim TablaC As DataSet = New DataSet
         Dim DataC As OleDbDataAdapter = New OleDbDataAdapter("Select * from caja where Cierre = 'NO'", Conn)
@@ -27,9 +26,9 @@ Partial Public Class Caja
         Conn.Close()
         ' With no open movements, the answer is overridden to No, so nothing is numbered or closed
         ' even after a Yes.
-        If TablaC.Tables("tabla").Rows.Count < 1 Then OPC = 7
+        If TablaC.Tables("tabla").Rows.Count < 1 Then OPC = vbNo
 
-        If OPC = 6 Then
+        If OPC = vbYes Then
             Dim Tabla As DataSet = New DataSet
             Dim Data As OleDbDataAdapter = New OleDbDataAdapter("Select cierrecaja from Numeradores", Conn)
             Tabla.Tables.Add("Tabla")
@@ -354,7 +353,7 @@ Partial Public Class Caja
 
             If strTipoImpresora = "AFIP ELECTRONICA" Then
                 OPC = MsgBox("Desea imprimir el reporte del día?", MsgBoxStyle.YesNo, "Cierre de Caja")
-                If OPC = 6 Then
+                If OPC = vbYes Then
                     Dim pd As New PrintDocument()
                     ' Print raises PrintPage for each page, so the handler is attached before
                     ' Print is called.
@@ -480,7 +479,7 @@ Partial Public Class Caja
             Else
                 OPC = MsgBox("Desea exportar información a un archivo de Excel?", MsgBoxStyle.YesNo, "Cierre de Caja")
 
-                If OPC = 6 Then
+                If OPC = vbYes Then
 
                     ' As in the emailed branch, errors are skipped and execution continues; a
                     ' failure is shown instead of the success message.
