@@ -141,7 +141,7 @@ Partial Public Class Caja
     End Sub
 
     Private Sub Info()
-        Dim TotalFact001, TotalFact006 As Double
+        Dim TotalFiscal, TotalManual As Double
 
         ' Index 1 sums column 6 (ingresos) and index 2 sums column 7 (egresos). For cash, index 0
         ' first collects closing withdrawals and is then reused for the net.
@@ -220,10 +220,9 @@ Partial Public Class Caja
 
         Dim Transfer As Double
         ' Rows 0 to 10 leave room for 11 distinct entities. Column 1 holds the entity name, column
-        ' 2 its running total as text, and column 0 is unused. Despite the names, FactFiscales
-        ' collects CREDITO and FactManuales collects DEBITO.
-        Dim FactFiscales(10, 2) As String
-        Dim FactManuales(10, 2) As String
+        ' 2 its running total as text, and column 0 is unused.
+        Dim TotCredito(10, 2) As String
+        Dim TotDebito(10, 2) As String
 
         Dim dta As New DataSet
         Dim dad As OleDbDataAdapter
@@ -237,52 +236,52 @@ Partial Public Class Caja
             For x As Integer = 0 To dta.Tables("Tabla").Rows.Count - 1
                 If dta.Tables("Tabla").Rows(x).Item("TipoFact").ToString = "Fiscal" Then
                     ' All three payment columns must hold numbers; an empty one throws.
-                    TotalFact001 += dta.Tables("Tabla").Rows(x).Item("PagoEfectivo").ToString
-                    TotalFact001 += dta.Tables("Tabla").Rows(x).Item("PagoMercadoPago").ToString
-                    TotalFact001 += dta.Tables("Tabla").Rows(x).Item("PagoTarjeta").ToString
+                    TotalFiscal += dta.Tables("Tabla").Rows(x).Item("PagoEfectivo").ToString
+                    TotalFiscal += dta.Tables("Tabla").Rows(x).Item("PagoMercadoPago").ToString
+                    TotalFiscal += dta.Tables("Tabla").Rows(x).Item("PagoTarjeta").ToString
                 End If
                 If dta.Tables("Tabla").Rows(x).Item("TipoFact").ToString = "Manual" Then
-                    TotalFact006 += dta.Tables("Tabla").Rows(x).Item("PagoEfectivo").ToString
-                    TotalFact006 += dta.Tables("Tabla").Rows(x).Item("PagoMercadoPago").ToString
-                    TotalFact006 += dta.Tables("Tabla").Rows(x).Item("PagoTarjeta").ToString
+                    TotalManual += dta.Tables("Tabla").Rows(x).Item("PagoEfectivo").ToString
+                    TotalManual += dta.Tables("Tabla").Rows(x).Item("PagoMercadoPago").ToString
+                    TotalManual += dta.Tables("Tabla").Rows(x).Item("PagoTarjeta").ToString
                 End If
 
                 Dim Cadena As String
-                Dim SepIVTasT() As String
-                Dim SepIVImpNetT() As String
-                Dim SepIVImpIvaT() As String
+                Dim Tipos() As String
+                Dim Entidades() As String
+                Dim Montos() As String
                 Cadena = dta.Tables("Tabla").Rows(x).Item("TipoTarjeta").ToString
                 ' TipoTarjeta, EntidadTarjeta and the amounts are "/"-separated lists that share
                 ' the same index. Example: types "CREDITO/DEBITO", entities "A/B" and
                 ' ComentariosMP "1500/800" add 1500 to A under credit and 800 to B under debit. If
                 ' the entity or amount list is shorter than the type list, this throws.
-                SepIVTasT = Cadena.Split("/")
+                Tipos = Cadena.Split("/")
 
                 Cadena = dta.Tables("Tabla").Rows(x).Item("EntidadTarjeta").ToString
-                SepIVImpNetT = Cadena.Split("/")
+                Entidades = Cadena.Split("/")
 
                 ' With a single type, the amount is the whole PagoTarjeta, whatever that type is.
                 ' Only split payments take their amounts from ComentariosMP.
-                If SepIVTasT.Length = 1 Then
+                If Tipos.Length = 1 Then
                     Cadena = dta.Tables("Tabla").Rows(x).Item("PagoTarjeta").ToString
                 Else
                     Cadena = dta.Tables("Tabla").Rows(x).Item("ComentariosMP").ToString
                 End If
 
-                SepIVImpIvaT = Cadena.Split("/")
+                Montos = Cadena.Split("/")
                 ' A type must match "CREDITO", "DEBITO" or "TRANSFERENCIA" exactly. Any other
                 ' entry is skipped.
-                For zz As Integer = 0 To SepIVTasT.Length - 1
+                For zz As Integer = 0 To Tipos.Length - 1
 
-                    'a partir de aca, sepivimpneto contiene entidad tarjeta, como una empresa de tarjeta de credito y sepivimpiva son los montos a cada una de estas empresas de tarjeta de credito. El mismo numero de pocision
-                    'de sepivimpiva pertenece a cada una de las empresas de credito de sepivimpneto.
-                    If SepIVTasT(zz) = "CREDITO" Then
+                    'a partir de aca, Entidades contiene entidad tarjeta, como una empresa de tarjeta de credito y Montos son los montos a cada una de estas empresas de tarjeta de credito. El mismo numero de pocision
+                    'de Montos pertenece a cada una de las empresas de credito de Entidades.
+                    If Tipos(zz) = "CREDITO" Then
                         Dim Bandpar1 As Boolean = False
                         For zzz As Integer = 0 To 10
-                            If FactFiscales(zzz, 1) = SepIVImpNetT(zz) Then
+                            If TotCredito(zzz, 1) = Entidades(zz) Then
                                 ' Adding a Double to the stored text converts it to a number, and
                                 ' the sum is stored back as text.
-                                FactFiscales(zzz, 2) += CDbl(SepIVImpIvaT(zz))
+                                TotCredito(zzz, 2) += CDbl(Montos(zz))
                                 Bandpar1 = True
                             End If
                         Next
@@ -291,55 +290,55 @@ Partial Public Class Caja
                         If Bandpar1 = False Then
                             For zzz As Integer = 0 To 10
                                 ' An unfilled slot is Nothing, which VB treats as equal to "".
-                                If FactFiscales(zzz, 1) = "" And Bandpar1 = False Then
-                                    FactFiscales(zzz, 1) = SepIVImpNetT(zz)
-                                    FactFiscales(zzz, 2) = CDbl(SepIVImpIvaT(zz))
+                                If TotCredito(zzz, 1) = "" And Bandpar1 = False Then
+                                    TotCredito(zzz, 1) = Entidades(zz)
+                                    TotCredito(zzz, 2) = CDbl(Montos(zz))
                                     Bandpar1 = True
                                 End If
                             Next
                         End If
                     End If
 
-                    If SepIVTasT(zz) = "DEBITO" Then
+                    If Tipos(zz) = "DEBITO" Then
                         Dim Bandpar1 As Boolean = False
                         For zzz As Integer = 0 To 10
-                            If FactManuales(zzz, 1) = SepIVImpNetT(zz) Then
-                                FactManuales(zzz, 2) += CDbl(SepIVImpIvaT(zz))
+                            If TotDebito(zzz, 1) = Entidades(zz) Then
+                                TotDebito(zzz, 2) += CDbl(Montos(zz))
                                 Bandpar1 = True
                             End If
                         Next
                         If Bandpar1 = False Then
                             For zzz As Integer = 0 To 10
-                                If FactManuales(zzz, 1) = "" And Bandpar1 = False Then
-                                    FactManuales(zzz, 1) = SepIVImpNetT(zz)
-                                    FactManuales(zzz, 2) = CDbl(SepIVImpIvaT(zz))
+                                If TotDebito(zzz, 1) = "" And Bandpar1 = False Then
+                                    TotDebito(zzz, 1) = Entidades(zz)
+                                    TotDebito(zzz, 2) = CDbl(Montos(zz))
                                     Bandpar1 = True
                                 End If
                             Next
                         End If
                     End If
-                    If SepIVTasT(zz) = "TRANSFERENCIA" Then
-                        Transfer += SepIVImpIvaT(zz)
+                    If Tipos(zz) = "TRANSFERENCIA" Then
+                        Transfer += Montos(zz)
                     End If
                 Next
             Next
 
             DataGridView2.Rows.Add()
             DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Total Factura Fiscal")
-            DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotalFact001, 2)
+            DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotalFiscal, 2)
             MP(0) = MP(1) - MP(2)
             DataGridView2.Rows.Add()
             DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Total Factura Manual")
-            DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotalFact006, 2)
+            DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotalManual, 2)
 
             DataGridView2.Rows.Add()
             DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Tarj. de Crédito")
             DataGridView2(1, DataGridView2.Rows.Count - 1).Value = "--------------"
             For bx As Integer = 0 To 10
-                If FactFiscales(bx, 1) <> "" Then
+                If TotCredito(bx, 1) <> "" Then
                     DataGridView2.Rows.Add()
-                    DataGridView2(0, DataGridView2.Rows.Count - 1).Value = (FactFiscales(bx, 1))
-                    DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(FactFiscales(bx, 2), 2)
+                    DataGridView2(0, DataGridView2.Rows.Count - 1).Value = (TotCredito(bx, 1))
+                    DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotCredito(bx, 2), 2)
                 End If
 
             Next
@@ -347,10 +346,10 @@ Partial Public Class Caja
             DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Tarj. de Débito")
             DataGridView2(1, DataGridView2.Rows.Count - 1).Value = "--------------"
             For bx As Integer = 0 To 10
-                If FactManuales(bx, 1) <> "" Then
+                If TotDebito(bx, 1) <> "" Then
                     DataGridView2.Rows.Add()
-                    DataGridView2(0, DataGridView2.Rows.Count - 1).Value = (FactManuales(bx, 1))
-                    DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(FactManuales(bx, 2), 2)
+                    DataGridView2(0, DataGridView2.Rows.Count - 1).Value = (TotDebito(bx, 1))
+                    DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotDebito(bx, 2), 2)
                 End If
 
             Next
