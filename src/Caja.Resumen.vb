@@ -145,7 +145,7 @@ Partial Public Class Caja
 
         ' Index 1 sums column 6 (ingresos) and index 2 sums column 7 (egresos). For cash, index 0
         ' first collects closing withdrawals and is then reused for the net.
-        Dim Efect(2), Tarj(2), MP(2) As Double
+        Dim TotEfec(2), TotTarj(2), TotMP(2) As Double
 
         Llenar("Select * from Caja where Fecha = #" & Format(Date.Today, "MM\/dd\/yyyy") & "# order by id")
         ' Clearing first keeps a repeated call from appending a second copy of every row.
@@ -156,67 +156,67 @@ Partial Public Class Caja
                 If DataGridView1(5, x).Value.ToString = ("Efectivo") Then
                     ' The cell text is converted to Double using the regional number format. An
                     ' empty or non-numeric cell throws and stops the summary.
-                    Efect(1) += DataGridView1(6, x).Value.ToString
+                    TotEfec(1) += DataGridView1(6, x).Value.ToString
                     ' An egreso with the exact concept "Retiro Cierre Caja" counts as a
                     ' withdrawal, kept apart from ordinary cash egresos.
                     If DataGridView1(4, x).Value.ToString = "Retiro Cierre Caja" Then
-                        Efect(0) += DataGridView1(7, x).Value.ToString
+                        TotEfec(0) += DataGridView1(7, x).Value.ToString
                     Else
-                        Efect(2) += DataGridView1(7, x).Value.ToString
+                        TotEfec(2) += DataGridView1(7, x).Value.ToString
                     End If
                 End If
 
                 ' Card and MercadoPago rows have no withdrawal split, so every egreso counts
                 ' against them.
                 If DataGridView1(5, x).Value.ToString = ("Tarjeta") Then
-                    Tarj(1) += DataGridView1(6, x).Value.ToString
-                    Tarj(2) += DataGridView1(7, x).Value.ToString
+                    TotTarj(1) += DataGridView1(6, x).Value.ToString
+                    TotTarj(2) += DataGridView1(7, x).Value.ToString
 
                 End If
                 If DataGridView1(5, x).Value.ToString = ("MercadoPago") Then
-                    MP(1) += DataGridView1(6, x).Value.ToString
-                    MP(2) += DataGridView1(7, x).Value.ToString
+                    TotMP(1) += DataGridView1(6, x).Value.ToString
+                    TotMP(2) += DataGridView1(7, x).Value.ToString
 
                 End If
             Next
         End If
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Ingreso Efectivo")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Efect(1), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotEfec(1), 2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Egreso Efectivo")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Efect(2), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotEfec(2), 2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Retiro de Caja")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Efect(0), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotEfec(0), 2)
         ' Net cash is ingresos minus egresos minus withdrawals. Example: 10000 in, 2000 out and
         ' 5000 withdrawn leave 3000.
-        Efect(0) = Efect(1) - Efect(2) - Efect(0)
+        TotEfec(0) = TotEfec(1) - TotEfec(2) - TotEfec(0)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Efectivo Total")
         ' A digit count of -1 uses the regional default number of decimals, unlike the fixed 2 of
         ' the other rows.
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Efect(0), -1)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotEfec(0), -1)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Ingreso Tarjeta")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Tarj(1), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotTarj(1), 2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Egreso Tarjeta")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Tarj(2), 2)
-        Tarj(0) = Tarj(1) - Tarj(2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotTarj(2), 2)
+        TotTarj(0) = TotTarj(1) - TotTarj(2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Tarjeta Total")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Tarj(0), -1)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotTarj(0), -1)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Ingreso MercadoPago")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(MP(1), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotMP(1), 2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Egreso MercadoPago")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(MP(2), 2)
-        MP(0) = MP(1) - MP(2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotMP(2), 2)
+        TotMP(0) = TotMP(1) - TotMP(2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("MercadoPago Total")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(MP(0), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotMP(0), 2)
 
         Dim Transfer As Double
         ' Rows 0 to 10 leave room for 11 distinct entities. Column 1 holds the entity name, column
@@ -326,7 +326,7 @@ Partial Public Class Caja
             DataGridView2.Rows.Add()
             DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Total Factura Fiscal")
             DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotalFiscal, 2)
-            MP(0) = MP(1) - MP(2)
+            TotMP(0) = TotMP(1) - TotMP(2)
             DataGridView2.Rows.Add()
             DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Total Factura Manual")
             DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotalManual, 2)
