@@ -181,28 +181,28 @@ Partial Public Class Caja
                     ' EntidadTarjeta "A/B" and ComentariosMP "1500/700" add 1500 to credit entity
                     ' A and 700 to debit entity B.
                     Dim Cadena As String = Datos.Tables("Tabla").Rows(i).Item("TipoTarjeta").ToString
-                    Dim Array() As String = Cadena.Split("/")
+                    Dim Tipos() As String = Cadena.Split("/")
                     Cadena = Datos.Tables("Tabla").Rows(i).Item("EntidadTarjeta").ToString
-                    Dim Array1() As String = Cadena.Split("/")
+                    Dim Entidades() As String = Cadena.Split("/")
 
                     ' With one payment type, the whole PagoTarjeta value is its amount. With
-                    ' several, the per-type amounts come from ComentariosMP. Array1 and Array2
-                    ' need at least as many items as Array, or indexing them fails.
-                    If Array.Length = 1 Then
+                    ' several, the per-type amounts come from ComentariosMP. Entidades and Montos
+                    ' need at least as many items as Tipos, or indexing them fails.
+                    If Tipos.Length = 1 Then
                         Cadena = Datos.Tables("Tabla").Rows(i).Item("PagoTarjeta").ToString
                     Else
                         Cadena = Datos.Tables("Tabla").Rows(i).Item("ComentariosMP").ToString
                     End If
-                    Dim Array2() As String = Cadena.Split("/")
+                    Dim Montos() As String = Cadena.Split("/")
 
                     Dim a, b, c As Integer, band As Boolean
-                    For a = 0 To Array.Length - 1
+                    For a = 0 To Tipos.Length - 1
                         'TOTAL TARJETA DE CREDITO
-                        If Array(a) = "CREDITO" Then
+                        If Tipos(a) = "CREDITO" Then
                             band = False
                             For b = 0 To 10
-                                If TotTC(b, 1) = Array1(a) Then
-                                    TotTC(b, 2) = CDbl(TotTC(b, 2)) + CDbl(Array2(a))
+                                If TotTC(b, 1) = Entidades(a) Then
+                                    TotTC(b, 2) = CDbl(TotTC(b, 2)) + CDbl(Montos(a))
                                     band = True
                                 End If
                             Next
@@ -214,35 +214,35 @@ Partial Public Class Caja
                                     ' When all 11 slots are used, a new name is not added and its
                                     ' amount is dropped.
                                     If TotTC(c, 1) = "" And band = False Then
-                                        TotTC(c, 1) = Array1(a)
-                                        TotTC(c, 2) = CDbl(Array2(a))
+                                        TotTC(c, 1) = Entidades(a)
+                                        TotTC(c, 2) = CDbl(Montos(a))
                                         band = True
                                     End If
                                 Next
                             End If
                         End If
                         'TOTAL TARJETA DE DEBITO
-                        If Array(a) = "DEBITO" Then
+                        If Tipos(a) = "DEBITO" Then
                             band = False
                             For b = 0 To 10
-                                If TotTD(b, 1) = Array1(a) Then
-                                    TotTD(b, 2) = CDbl(TotTD(b, 2)) + CDbl(Array2(a))
+                                If TotTD(b, 1) = Entidades(a) Then
+                                    TotTD(b, 2) = CDbl(TotTD(b, 2)) + CDbl(Montos(a))
                                     band = True
                                 End If
                             Next
                             If band = False Then
                                 For c = 0 To 10
                                     If TotTD(c, 1) = "" And band = False Then
-                                        TotTD(c, 1) = Array1(a)
-                                        TotTD(c, 2) = CDbl(Array2(a))
+                                        TotTD(c, 1) = Entidades(a)
+                                        TotTD(c, 2) = CDbl(Montos(a))
                                         band = True
                                     End If
                                 Next
                             End If
                         End If
                         ' Transfers are summed as one total with no per-entity breakdown.
-                        If Array(a) = "TRANSFERENCIA" Then
-                            TotTransf = TotTransf + Array2(a)
+                        If Tipos(a) = "TRANSFERENCIA" Then
+                            TotTransf = TotTransf + Montos(a)
                         End If
                     Next
                 Next
