@@ -401,8 +401,8 @@ Partial Public Class Caja
                 ' message.
                 On Error Resume Next
 
-                Dim Con1 As XLWorkbook = New XLWorkbook()
-                Dim workSheet As IXLWorksheet = Con1.Worksheets.Add("Cierre de Caja")
+                Dim Libro As XLWorkbook = New XLWorkbook()
+                Dim workSheet As IXLWorksheet = Libro.Worksheets.Add("Cierre de Caja")
                 Dim Fila As Integer = 2
                 ' Row 1 holds the grid headers. Data starts at row 2, and Fila advances only for
                 ' rows actually written.
@@ -469,7 +469,7 @@ Partial Public Class Caja
 
                 'Guarda el archivo Excel
                 DES = ("C:\descargas\CierreCaja.xlsx")
-                Con1.SaveAs(DES)
+                Libro.SaveAs(DES)
 
                 ' The mail fields come from mailn, mailc and mailm of the first Parametros row.
                 ' The subject carries today's date and the Licencia value, and EnvioInfo is passed
@@ -504,8 +504,8 @@ Partial Public Class Caja
 
                         ' This uses the same layout as the emailed workbook; keep both in step
                         ' when changing either.
-                        Dim Con As XLWorkbook = New XLWorkbook()
-                        Dim workSheet As IXLWorksheet = Con.Worksheets.Add("Cierre de Caja")
+                        Dim Libro As XLWorkbook = New XLWorkbook()
+                        Dim workSheet As IXLWorksheet = Libro.Worksheets.Add("Cierre de Caja")
                         Dim Fila As Integer = 2
                         For j = 0 To DataGridView2.Columns.Count - 1
                             workSheet.Cell(1, j + 1).Value = DataGridView2.Columns(j).HeaderText
@@ -567,7 +567,7 @@ Partial Public Class Caja
                         workSheet.Column("D").Width = 17
 
                         'Guarda el archivo Excel
-                        Con.SaveAs(doc.FileName)
+                        Libro.SaveAs(doc.FileName)
                         If Err.Number = 0 Then MsgBox("Se exportó correctamente") Else MsgBox(Err.Description)
                     End If
                 End If
