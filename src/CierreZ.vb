@@ -445,12 +445,12 @@ Public Class CierreZ
             ' Any value other than exactly "NO", including an empty field, turns the export on. An
             ' X report never exports. Both sides of And are evaluated.
             If Data.Tables("Tabla").Rows(0).Item("EnvioInfo").ToString() <> "NO" And Button1.Text = "Z" Then
-                Dim inputo As String
-                inputo = InputBox("Ingrese el numero de Z")
+                Dim NumeroZ As String
+                NumeroZ = InputBox("Ingrese el numero de Z")
                 ' Cancel and an empty entry both return "". The dash keeps the Z number in the
                 ' cash mail subject from being blank.
-                If inputo = "" Then
-                    inputo = "-"
+                If NumeroZ = "" Then
+                    NumeroZ = "-"
                 End If
 
                 ' The backslash makes the slash literal, so the Windows date separator can't
@@ -563,7 +563,7 @@ Public Class CierreZ
                 archivo.SaveAs(ruta)
                 Correo.EnviarCorreo2(Data.Tables("Tabla").Rows(0).Item("mailn").ToString(),
                          Data.Tables("Tabla").Rows(0).Item("mailc").ToString(),
-                         "Envio Automatico DrateZo. Cierre Z numero " & inputo,
+                         "Envio Automatico DrateZo. Cierre Z numero " & NumeroZ,
                          "Caja del dia " & DateTime.Now.ToShortDateString() & " " &
                          Data.Tables("Tabla").Rows(0).Item("Licencia").ToString(),
                          Data.Tables("Tabla").Rows(0).Item("EnvioInfo").ToString(),
