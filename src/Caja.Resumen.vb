@@ -47,11 +47,11 @@ Partial Public Class Caja
                 e.Graphics.DrawString("IVA RESPONSABLE INSCRIPTO", fuente, Brushes.Black, 0, y)
             End If
             y += k
-            e.Graphics.DrawString("Fecha " & Date.Now.ToShortDateString.ToString, fuente, Brushes.Black, 0, y)
+            e.Graphics.DrawString("Fecha " & Date.Now.ToShortDateString, fuente, Brushes.Black, 0, y)
             Formato.Alignment = StringAlignment.Far
             ' With Far alignment, x = 240 is the right edge, so times and amounts end flush at
             ' 240.
-            e.Graphics.DrawString("Hora " & Date.Now.ToLongTimeString.ToString, fuente, Brushes.Black, 240, y, Formato)
+            e.Graphics.DrawString("Hora " & Date.Now.ToLongTimeString, fuente, Brushes.Black, 240, y, Formato)
             y += k
             fuente = New Font("Terminal", 11, FontStyle.Regular)
             k = 16
@@ -141,11 +141,11 @@ Partial Public Class Caja
     End Sub
 
     Private Sub Info()
-        Dim TotalFact001, TotalFact006 As Double
+        Dim TotalFiscal, TotalManual As Double
 
         ' Index 1 sums column 6 (ingresos) and index 2 sums column 7 (egresos). For cash, index 0
         ' first collects closing withdrawals and is then reused for the net.
-        Dim Efect(2), Tarj(2), MP(2) As Double
+        Dim TotEfec(2), TotTarj(2), TotMP(2) As Double
 
         Llenar("Select * from Caja where Fecha = #" & Format(Date.Today, "MM\/dd\/yyyy") & "# order by id")
         ' Clearing first keeps a repeated call from appending a second copy of every row.
@@ -156,74 +156,73 @@ Partial Public Class Caja
                 If DataGridView1(5, x).Value.ToString = ("Efectivo") Then
                     ' The cell text is converted to Double using the regional number format. An
                     ' empty or non-numeric cell throws and stops the summary.
-                    Efect(1) += DataGridView1(6, x).Value.ToString
+                    TotEfec(1) += DataGridView1(6, x).Value.ToString
                     ' An egreso with the exact concept "Retiro Cierre Caja" counts as a
                     ' withdrawal, kept apart from ordinary cash egresos.
                     If DataGridView1(4, x).Value.ToString = "Retiro Cierre Caja" Then
-                        Efect(0) += DataGridView1(7, x).Value.ToString
+                        TotEfec(0) += DataGridView1(7, x).Value.ToString
                     Else
-                        Efect(2) += DataGridView1(7, x).Value.ToString
+                        TotEfec(2) += DataGridView1(7, x).Value.ToString
                     End If
                 End If
 
                 ' Card and MercadoPago rows have no withdrawal split, so every egreso counts
                 ' against them.
                 If DataGridView1(5, x).Value.ToString = ("Tarjeta") Then
-                    Tarj(1) += DataGridView1(6, x).Value.ToString
-                    Tarj(2) += DataGridView1(7, x).Value.ToString
+                    TotTarj(1) += DataGridView1(6, x).Value.ToString
+                    TotTarj(2) += DataGridView1(7, x).Value.ToString
 
                 End If
                 If DataGridView1(5, x).Value.ToString = ("MercadoPago") Then
-                    MP(1) += DataGridView1(6, x).Value.ToString
-                    MP(2) += DataGridView1(7, x).Value.ToString
+                    TotMP(1) += DataGridView1(6, x).Value.ToString
+                    TotMP(2) += DataGridView1(7, x).Value.ToString
 
                 End If
             Next
         End If
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Ingreso Efectivo")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Efect(1), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotEfec(1), 2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Egreso Efectivo")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Efect(2), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotEfec(2), 2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Retiro de Caja")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Efect(0), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotEfec(0), 2)
         ' Net cash is ingresos minus egresos minus withdrawals. Example: 10000 in, 2000 out and
         ' 5000 withdrawn leave 3000.
-        Efect(0) = Efect(1) - Efect(2) - Efect(0)
+        TotEfec(0) = TotEfec(1) - TotEfec(2) - TotEfec(0)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Efectivo Total")
         ' A digit count of -1 uses the regional default number of decimals, unlike the fixed 2 of
         ' the other rows.
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Efect(0), -1)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotEfec(0), -1)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Ingreso Tarjeta")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Tarj(1), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotTarj(1), 2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Egreso Tarjeta")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Tarj(2), 2)
-        Tarj(0) = Tarj(1) - Tarj(2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotTarj(2), 2)
+        TotTarj(0) = TotTarj(1) - TotTarj(2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Tarjeta Total")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(Tarj(0), -1)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotTarj(0), -1)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Ingreso MercadoPago")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(MP(1), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotMP(1), 2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Egreso MercadoPago")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(MP(2), 2)
-        MP(0) = MP(1) - MP(2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotMP(2), 2)
+        TotMP(0) = TotMP(1) - TotMP(2)
         DataGridView2.Rows.Add()
         DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("MercadoPago Total")
-        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(MP(0), 2)
+        DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotMP(0), 2)
 
         Dim Transfer As Double
         ' Rows 0 to 10 leave room for 11 distinct entities. Column 1 holds the entity name, column
-        ' 2 its running total as text, and column 0 is unused. Despite the names, FactFiscales
-        ' collects CREDITO and FactManuales collects DEBITO.
-        Dim FactFiscales(10, 2) As String
-        Dim FactManuales(10, 2) As String
+        ' 2 its running total as text, and column 0 is unused.
+        Dim TotCredito(10, 2) As String
+        Dim TotDebito(10, 2) As String
 
         Dim dta As New DataSet
         Dim dad As OleDbDataAdapter
@@ -237,52 +236,52 @@ Partial Public Class Caja
             For x As Integer = 0 To dta.Tables("Tabla").Rows.Count - 1
                 If dta.Tables("Tabla").Rows(x).Item("TipoFact").ToString = "Fiscal" Then
                     ' All three payment columns must hold numbers; an empty one throws.
-                    TotalFact001 += dta.Tables("Tabla").Rows(x).Item("PagoEfectivo").ToString
-                    TotalFact001 += dta.Tables("Tabla").Rows(x).Item("PagoMercadoPago").ToString
-                    TotalFact001 += dta.Tables("Tabla").Rows(x).Item("PagoTarjeta").ToString
+                    TotalFiscal += dta.Tables("Tabla").Rows(x).Item("PagoEfectivo").ToString
+                    TotalFiscal += dta.Tables("Tabla").Rows(x).Item("PagoMercadoPago").ToString
+                    TotalFiscal += dta.Tables("Tabla").Rows(x).Item("PagoTarjeta").ToString
                 End If
                 If dta.Tables("Tabla").Rows(x).Item("TipoFact").ToString = "Manual" Then
-                    TotalFact006 += dta.Tables("Tabla").Rows(x).Item("PagoEfectivo").ToString
-                    TotalFact006 += dta.Tables("Tabla").Rows(x).Item("PagoMercadoPago").ToString
-                    TotalFact006 += dta.Tables("Tabla").Rows(x).Item("PagoTarjeta").ToString
+                    TotalManual += dta.Tables("Tabla").Rows(x).Item("PagoEfectivo").ToString
+                    TotalManual += dta.Tables("Tabla").Rows(x).Item("PagoMercadoPago").ToString
+                    TotalManual += dta.Tables("Tabla").Rows(x).Item("PagoTarjeta").ToString
                 End If
 
                 Dim Cadena As String
-                Dim SepIVTasT() As String
-                Dim SepIVImpNetT() As String
-                Dim SepIVImpIvaT() As String
+                Dim Tipos() As String
+                Dim Entidades() As String
+                Dim Montos() As String
                 Cadena = dta.Tables("Tabla").Rows(x).Item("TipoTarjeta").ToString
                 ' TipoTarjeta, EntidadTarjeta and the amounts are "/"-separated lists that share
                 ' the same index. Example: types "CREDITO/DEBITO", entities "A/B" and
                 ' ComentariosMP "1500/800" add 1500 to A under credit and 800 to B under debit. If
                 ' the entity or amount list is shorter than the type list, this throws.
-                SepIVTasT = Cadena.Split("/")
+                Tipos = Cadena.Split("/")
 
                 Cadena = dta.Tables("Tabla").Rows(x).Item("EntidadTarjeta").ToString
-                SepIVImpNetT = Cadena.Split("/")
+                Entidades = Cadena.Split("/")
 
                 ' With a single type, the amount is the whole PagoTarjeta, whatever that type is.
                 ' Only split payments take their amounts from ComentariosMP.
-                If SepIVTasT.Length = 1 Then
+                If Tipos.Length = 1 Then
                     Cadena = dta.Tables("Tabla").Rows(x).Item("PagoTarjeta").ToString
                 Else
                     Cadena = dta.Tables("Tabla").Rows(x).Item("ComentariosMP").ToString
                 End If
 
-                SepIVImpIvaT = Cadena.Split("/")
+                Montos = Cadena.Split("/")
                 ' A type must match "CREDITO", "DEBITO" or "TRANSFERENCIA" exactly. Any other
                 ' entry is skipped.
-                For zz As Integer = 0 To SepIVTasT.Length - 1
+                For zz As Integer = 0 To Tipos.Length - 1
 
-                    'a partir de aca, sepivimpneto contiene entidad tarjeta, como una empresa de tarjeta de credito y sepivimpiva son los montos a cada una de estas empresas de tarjeta de credito. El mismo numero de pocision
-                    'de sepivimpiva pertenece a cada una de las empresas de credito de sepivimpneto.
-                    If SepIVTasT(zz) = "CREDITO" Then
+                    'a partir de aca, Entidades contiene entidad tarjeta, como una empresa de tarjeta de credito y Montos son los montos a cada una de estas empresas de tarjeta de credito. El mismo numero de pocision
+                    'de Montos pertenece a cada una de las empresas de credito de Entidades.
+                    If Tipos(zz) = "CREDITO" Then
                         Dim Bandpar1 As Boolean = False
                         For zzz As Integer = 0 To 10
-                            If FactFiscales(zzz, 1) = SepIVImpNetT(zz) Then
+                            If TotCredito(zzz, 1) = Entidades(zz) Then
                                 ' Adding a Double to the stored text converts it to a number, and
                                 ' the sum is stored back as text.
-                                FactFiscales(zzz, 2) += CDbl(SepIVImpIvaT(zz))
+                                TotCredito(zzz, 2) += CDbl(Montos(zz))
                                 Bandpar1 = True
                             End If
                         Next
@@ -291,55 +290,55 @@ Partial Public Class Caja
                         If Bandpar1 = False Then
                             For zzz As Integer = 0 To 10
                                 ' An unfilled slot is Nothing, which VB treats as equal to "".
-                                If FactFiscales(zzz, 1) = "" And Bandpar1 = False Then
-                                    FactFiscales(zzz, 1) = SepIVImpNetT(zz)
-                                    FactFiscales(zzz, 2) = CDbl(SepIVImpIvaT(zz))
+                                If TotCredito(zzz, 1) = "" And Bandpar1 = False Then
+                                    TotCredito(zzz, 1) = Entidades(zz)
+                                    TotCredito(zzz, 2) = CDbl(Montos(zz))
                                     Bandpar1 = True
                                 End If
                             Next
                         End If
                     End If
 
-                    If SepIVTasT(zz) = "DEBITO" Then
+                    If Tipos(zz) = "DEBITO" Then
                         Dim Bandpar1 As Boolean = False
                         For zzz As Integer = 0 To 10
-                            If FactManuales(zzz, 1) = SepIVImpNetT(zz) Then
-                                FactManuales(zzz, 2) += CDbl(SepIVImpIvaT(zz))
+                            If TotDebito(zzz, 1) = Entidades(zz) Then
+                                TotDebito(zzz, 2) += CDbl(Montos(zz))
                                 Bandpar1 = True
                             End If
                         Next
                         If Bandpar1 = False Then
                             For zzz As Integer = 0 To 10
-                                If FactManuales(zzz, 1) = "" And Bandpar1 = False Then
-                                    FactManuales(zzz, 1) = SepIVImpNetT(zz)
-                                    FactManuales(zzz, 2) = CDbl(SepIVImpIvaT(zz))
+                                If TotDebito(zzz, 1) = "" And Bandpar1 = False Then
+                                    TotDebito(zzz, 1) = Entidades(zz)
+                                    TotDebito(zzz, 2) = CDbl(Montos(zz))
                                     Bandpar1 = True
                                 End If
                             Next
                         End If
                     End If
-                    If SepIVTasT(zz) = "TRANSFERENCIA" Then
-                        Transfer += SepIVImpIvaT(zz)
+                    If Tipos(zz) = "TRANSFERENCIA" Then
+                        Transfer += Montos(zz)
                     End If
                 Next
             Next
 
             DataGridView2.Rows.Add()
             DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Total Factura Fiscal")
-            DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotalFact001, 2)
-            MP(0) = MP(1) - MP(2)
+            DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotalFiscal, 2)
+            TotMP(0) = TotMP(1) - TotMP(2)
             DataGridView2.Rows.Add()
             DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Total Factura Manual")
-            DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotalFact006, 2)
+            DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotalManual, 2)
 
             DataGridView2.Rows.Add()
             DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Tarj. de Crédito")
             DataGridView2(1, DataGridView2.Rows.Count - 1).Value = "--------------"
             For bx As Integer = 0 To 10
-                If FactFiscales(bx, 1) <> "" Then
+                If TotCredito(bx, 1) <> "" Then
                     DataGridView2.Rows.Add()
-                    DataGridView2(0, DataGridView2.Rows.Count - 1).Value = (FactFiscales(bx, 1))
-                    DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(FactFiscales(bx, 2), 2)
+                    DataGridView2(0, DataGridView2.Rows.Count - 1).Value = (TotCredito(bx, 1))
+                    DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotCredito(bx, 2), 2)
                 End If
 
             Next
@@ -347,10 +346,10 @@ Partial Public Class Caja
             DataGridView2(0, DataGridView2.Rows.Count - 1).Value = ("Tarj. de Débito")
             DataGridView2(1, DataGridView2.Rows.Count - 1).Value = "--------------"
             For bx As Integer = 0 To 10
-                If FactManuales(bx, 1) <> "" Then
+                If TotDebito(bx, 1) <> "" Then
                     DataGridView2.Rows.Add()
-                    DataGridView2(0, DataGridView2.Rows.Count - 1).Value = (FactManuales(bx, 1))
-                    DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(FactManuales(bx, 2), 2)
+                    DataGridView2(0, DataGridView2.Rows.Count - 1).Value = (TotDebito(bx, 1))
+                    DataGridView2(1, DataGridView2.Rows.Count - 1).Value = FormatNumber(TotDebito(bx, 2), 2)
                 End If
 
             Next
@@ -388,7 +387,7 @@ Partial Public Class Caja
         Funcionesbd.Conn.Close()
         ' Only the first payment row is shown. A sale with no PagoVentas row throws here, and
         ' nothing catches it.
-        Fecha.Text = Format(dt.Tables("Tabla").Rows(0).Item("Fecha").ToString(), "Short Date").ToString
+        Fecha.Text = Format(dt.Tables("Tabla").Rows(0).Item("Fecha").ToString(), "Short Date")
         Hora.Text = dt.Tables("Tabla").Rows(0).Item("Hora").ToString
         TotVta.Text = FormatNumber(dt.Tables("Tabla").Rows(0).Item("TotalVta").ToString, 2)
         Desc.Text = dt.Tables("Tabla").Rows(0).Item("TotalDescuento").ToString

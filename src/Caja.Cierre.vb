@@ -17,8 +17,7 @@ Partial Public Class Caja
         End If
 
         Dim OPC As String
-        ' MsgBox returns 6 for Yes and 7 for No; the tests below compare OPC against these
-        ' numbers.
+        ' OPC keeps the answer as text ("6" for Yes, "7" for No), compared with vbYes as a number.
         OPC = MsgBox("Esta seguro que desea realizar el cierre de caja?", MsgBoxStyle.YesNo, "Cierre de Caja")
         Dim TablaC As DataSet = New DataSet
         Dim DataC As OleDbDataAdapter = New OleDbDataAdapter("Select * from caja where Cierre = 'NO'", Conn)
@@ -27,9 +26,9 @@ Partial Public Class Caja
         Conn.Close()
         ' With no open movements, the answer is overridden to No, so nothing is numbered or closed
         ' even after a Yes.
-        If TablaC.Tables("tabla").Rows.Count < 1 Then OPC = 7
+        If TablaC.Tables("tabla").Rows.Count < 1 Then OPC = vbNo
 
-        If OPC = 6 Then
+        If OPC = vbYes Then
             Dim Tabla As DataSet = New DataSet
             Dim Data As OleDbDataAdapter = New OleDbDataAdapter("Select cierrecaja from Numeradores", Conn)
             Tabla.Tables.Add("Tabla")
@@ -182,28 +181,28 @@ Partial Public Class Caja
                     ' EntidadTarjeta "A/B" and ComentariosMP "1500/700" add 1500 to credit entity
                     ' A and 700 to debit entity B.
                     Dim Cadena As String = Datos.Tables("Tabla").Rows(i).Item("TipoTarjeta").ToString
-                    Dim Array() As String = Cadena.Split("/")
+                    Dim Tipos() As String = Cadena.Split("/")
                     Cadena = Datos.Tables("Tabla").Rows(i).Item("EntidadTarjeta").ToString
-                    Dim Array1() As String = Cadena.Split("/")
+                    Dim Entidades() As String = Cadena.Split("/")
 
                     ' With one payment type, the whole PagoTarjeta value is its amount. With
-                    ' several, the per-type amounts come from ComentariosMP. Array1 and Array2
-                    ' need at least as many items as Array, or indexing them fails.
-                    If Array.Length = 1 Then
+                    ' several, the per-type amounts come from ComentariosMP. Entidades and Montos
+                    ' need at least as many items as Tipos, or indexing them fails.
+                    If Tipos.Length = 1 Then
                         Cadena = Datos.Tables("Tabla").Rows(i).Item("PagoTarjeta").ToString
                     Else
                         Cadena = Datos.Tables("Tabla").Rows(i).Item("ComentariosMP").ToString
                     End If
-                    Dim Array2() As String = Cadena.Split("/")
+                    Dim Montos() As String = Cadena.Split("/")
 
                     Dim a, b, c As Integer, band As Boolean
-                    For a = 0 To Array.Length - 1
+                    For a = 0 To Tipos.Length - 1
                         'TOTAL TARJETA DE CREDITO
-                        If Array(a) = "CREDITO" Then
+                        If Tipos(a) = "CREDITO" Then
                             band = False
                             For b = 0 To 10
-                                If TotTC(b, 1) = Array1(a) Then
-                                    TotTC(b, 2) = CDbl(TotTC(b, 2)) + CDbl(Array2(a))
+                                If TotTC(b, 1) = Entidades(a) Then
+                                    TotTC(b, 2) = CDbl(TotTC(b, 2)) + CDbl(Montos(a))
                                     band = True
                                 End If
                             Next
@@ -215,35 +214,35 @@ Partial Public Class Caja
                                     ' When all 11 slots are used, a new name is not added and its
                                     ' amount is dropped.
                                     If TotTC(c, 1) = "" And band = False Then
-                                        TotTC(c, 1) = Array1(a)
-                                        TotTC(c, 2) = CDbl(Array2(a))
+                                        TotTC(c, 1) = Entidades(a)
+                                        TotTC(c, 2) = CDbl(Montos(a))
                                         band = True
                                     End If
                                 Next
                             End If
                         End If
                         'TOTAL TARJETA DE DEBITO
-                        If Array(a) = "DEBITO" Then
+                        If Tipos(a) = "DEBITO" Then
                             band = False
                             For b = 0 To 10
-                                If TotTD(b, 1) = Array1(a) Then
-                                    TotTD(b, 2) = CDbl(TotTD(b, 2)) + CDbl(Array2(a))
+                                If TotTD(b, 1) = Entidades(a) Then
+                                    TotTD(b, 2) = CDbl(TotTD(b, 2)) + CDbl(Montos(a))
                                     band = True
                                 End If
                             Next
                             If band = False Then
                                 For c = 0 To 10
                                     If TotTD(c, 1) = "" And band = False Then
-                                        TotTD(c, 1) = Array1(a)
-                                        TotTD(c, 2) = CDbl(Array2(a))
+                                        TotTD(c, 1) = Entidades(a)
+                                        TotTD(c, 2) = CDbl(Montos(a))
                                         band = True
                                     End If
                                 Next
                             End If
                         End If
                         ' Transfers are summed as one total with no per-entity breakdown.
-                        If Array(a) = "TRANSFERENCIA" Then
-                            TotTransf = TotTransf + Array2(a)
+                        If Tipos(a) = "TRANSFERENCIA" Then
+                            TotTransf = TotTransf + Montos(a)
                         End If
                     Next
                 Next
@@ -354,7 +353,7 @@ Partial Public Class Caja
 
             If strTipoImpresora = "AFIP ELECTRONICA" Then
                 OPC = MsgBox("Desea imprimir el reporte del día?", MsgBoxStyle.YesNo, "Cierre de Caja")
-                If OPC = 6 Then
+                If OPC = vbYes Then
                     Dim pd As New PrintDocument()
                     ' Print raises PrintPage for each page, so the handler is attached before
                     ' Print is called.
@@ -402,8 +401,8 @@ Partial Public Class Caja
                 ' message.
                 On Error Resume Next
 
-                Dim Con1 As XLWorkbook = New XLWorkbook()
-                Dim workSheet As IXLWorksheet = Con1.Worksheets.Add("Cierre de Caja")
+                Dim Libro As XLWorkbook = New XLWorkbook()
+                Dim workSheet As IXLWorksheet = Libro.Worksheets.Add("Cierre de Caja")
                 Dim Fila As Integer = 2
                 ' Row 1 holds the grid headers. Data starts at row 2, and Fila advances only for
                 ' rows actually written.
@@ -470,7 +469,7 @@ Partial Public Class Caja
 
                 'Guarda el archivo Excel
                 DES = ("C:\descargas\CierreCaja.xlsx")
-                Con1.SaveAs(DES)
+                Libro.SaveAs(DES)
 
                 ' The mail fields come from mailn, mailc and mailm of the first Parametros row.
                 ' The subject carries today's date and the Licencia value, and EnvioInfo is passed
@@ -480,7 +479,7 @@ Partial Public Class Caja
             Else
                 OPC = MsgBox("Desea exportar información a un archivo de Excel?", MsgBoxStyle.YesNo, "Cierre de Caja")
 
-                If OPC = 6 Then
+                If OPC = vbYes Then
 
                     ' As in the emailed branch, errors are skipped and execution continues; a
                     ' failure is shown instead of the success message.
@@ -505,8 +504,8 @@ Partial Public Class Caja
 
                         ' This uses the same layout as the emailed workbook; keep both in step
                         ' when changing either.
-                        Dim Con As XLWorkbook = New XLWorkbook()
-                        Dim workSheet As IXLWorksheet = Con.Worksheets.Add("Cierre de Caja")
+                        Dim Libro As XLWorkbook = New XLWorkbook()
+                        Dim workSheet As IXLWorksheet = Libro.Worksheets.Add("Cierre de Caja")
                         Dim Fila As Integer = 2
                         For j = 0 To DataGridView2.Columns.Count - 1
                             workSheet.Cell(1, j + 1).Value = DataGridView2.Columns(j).HeaderText
@@ -568,7 +567,7 @@ Partial Public Class Caja
                         workSheet.Column("D").Width = 17
 
                         'Guarda el archivo Excel
-                        Con.SaveAs(doc.FileName)
+                        Libro.SaveAs(doc.FileName)
                         If Err.Number = 0 Then MsgBox("Se exportó correctamente") Else MsgBox(Err.Description)
                     End If
                 End If
