@@ -26,7 +26,7 @@ CREATE TABLE IF NOT EXISTS productosmulti (
     precioprofesional VARCHAR(20)
 ) DEFAULT CHARSET=utf8mb4;
 
--- Web stock, emptied and rebuilt from Productos at each "Cierre de Caja" (Caja.3). Prices arrive as dot-decimal
+-- Web stock, emptied and rebuilt from Productos at each "Cierre de Caja" (Caja.Cierre.vb). Prices arrive as dot-decimal
 -- text, FechaActualizacion as the program's date text.
 CREATE TABLE IF NOT EXISTS Stock@WEB@ (
     IdProducto VARCHAR(50),
