@@ -87,16 +87,16 @@ Partial Public Class BuscarVentas
                             FF(2) = dsF2.Tables("Tabla").Rows(0).Item("NumDoc").ToString
                         End If
 
-                        ' Set before FactAfip is called; nothing in this method sets it back to
+                        ' Set before NotaCreditoAfip is called; nothing in this method sets it back to
                         ' False.
                         NotaCredito = True
 
-                        FactAfip(Puerto)
+                        NotaCreditoAfip(Puerto)
                         ' When Fcontrol is False the method ends here: no printout, no voucher
                         ' row, no restock and no local deletes.
                         If Fcontrol = False Then Exit Sub
                         Dim pp As New PrintDocument()
-                        AddHandler pp.PrintPage, AddressOf Me.PrintAfip
+                        AddHandler pp.PrintPage, AddressOf Me.TicketNotaCredito
 
                         pp.PrinterSettings.PrinterName = IP
 
@@ -133,7 +133,7 @@ Partial Public Class BuscarVentas
                     If ImpresoraAuto = "AFIP ELECTRONICA FACT" And TipoFact.Text = "Fiscal" Then
 
                         ' Same lookup as the AFIP ELECTRONICA branch. The two branches differ only
-                        ' in how the document is printed after FactAfip.
+                        ' in how the document is printed after NotaCreditoAfip.
                         Dim dsF2 As New DataSet
                         Dim da3 As New OleDb.OleDbDataAdapter("Select * from CompAfip where IdVenta = ?", Conn)
                         da3.SelectCommand.Parameters.AddWithValue("?", IdVenta.Text)
@@ -147,12 +147,12 @@ Partial Public Class BuscarVentas
 
 
                         NotaCredito = True
-                        FactAfip(Puerto)
+                        NotaCreditoAfip(Puerto)
                         ' Same stop as in the other electronic branch: a False Fcontrol leaves all
                         ' data untouched.
                         If Fcontrol = False Then Exit Sub
 
-                        PrintFactAfip(Puerto)
+                        PdfNotaCredito(Puerto)
                         Dim Neto As String
                         Dim Iva As String
                         Neto = FormatNumber((TotFinal.Text / 1.21), 2)

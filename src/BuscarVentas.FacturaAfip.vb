@@ -14,7 +14,7 @@ Partial Public Class BuscarVentas
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub FactAfip2(ByVal PVta As String)
+    Private Sub FacturaAfip(ByVal PVta As String)
         Dim dVencimiento As String = Funcionesbd.Vencimiento
         Dim tmp As DateTime = DateTime.Now
         tmp = tmp.AddMinutes(0)

@@ -10,7 +10,7 @@ Partial Public Class BuscarVentas
     ''' code to every page, then opens the file. Fdatos(3) holds the invoice number and Fdatos(4) is
     ''' overwritten with the QR link.
     ''' </summary>
-    Private Sub PrintFactAfip2(PVta As String)
+    Private Sub PdfFactura(PVta As String)
 
         Dim CantHojas As String
 

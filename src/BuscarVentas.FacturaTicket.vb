@@ -11,7 +11,7 @@ Partial Public Class BuscarVentas
     ''' Draws the whole invoice as one page. Each step adds to renglones, the running vertical
     ''' position, before drawing, so the order of the blocks is the order on paper.
     ''' </summary>
-    Private Sub PrintAfip2(ByVal sender As Object, ByVal e As Drawing.Printing.PrintPageEventArgs)
+    Private Sub TicketFactura(ByVal sender As Object, ByVal e As Drawing.Printing.PrintPageEventArgs)
         Try
             Dim renglones As Integer = 0
             Dim renglon As Integer = 12

@@ -7,7 +7,7 @@ Partial Public Class BuscarVentas
 
     Public Property authRequest As WSFE.FEAuthRequest
 
-    Private Sub FactAfip(PVta As String)
+    Private Sub NotaCreditoAfip(PVta As String)
         Dim dVencimiento As String = Funcionesbd.Vencimiento
         ' Vencimiento is compared as text with the sortable "s" format (for example
         ' 2024-05-01T10:30:00), so a stored expiry in any other format does not order correctly

@@ -1,7 +1,7 @@
 Partial Public Class BuscarVentas
     Inherits System.Windows.Forms.Form
 
-    Private Sub PrintFactAfip(PVta As String)
+    Private Sub PdfNotaCredito(PVta As String)
 
         Dim PagSuma, MontoAux As Double
         Dim FormatFact, AuxPagSuma As String
@@ -346,7 +346,7 @@ Partial Public Class BuscarVentas
                         FF(0) = Dts.Tables("Tabla").Rows(0).Item("Facturacion").ToString
                         FF(1) = Dts.Tables("Tabla").Rows(0).Item("DescCliente").ToString
                         FF(2) = Dts.Tables("Tabla").Rows(0).Item("Documento").ToString
-                        ' An empty document becomes the "1" marker that PrintFactAfip2 checks for.
+                        ' An empty document becomes the "1" marker that PdfFactura checks for.
                         If FF(2) = "" Then
                             FF(2) = "1"
                         End If
@@ -361,14 +361,14 @@ Partial Public Class BuscarVentas
                     FF(2) = "1"
                 End If
 
-                FactAfip2(Puerto)
+                FacturaAfip(Puerto)
 
-                ' Nothing is printed or stored unless Fcontrol is True after FactAfip2.
+                ' Nothing is printed or stored unless Fcontrol is True after FacturaAfip.
                 If Fcontrol = True Then
 
                     If TipoImp = "AFIP ELECTRONICA" Then
                         Dim pd As New System.Drawing.Printing.PrintDocument
-                        AddHandler pd.PrintPage, AddressOf PrintAfip2
+                        AddHandler pd.PrintPage, AddressOf TicketFactura
                         pd.PrinterSettings.PrinterName = IP
                         Dim ps As System.Drawing.Printing.PaperSize
                         ' PaperSize is in hundredths of an inch, so this is a 2.4 in wide, 10 in
@@ -377,7 +377,7 @@ Partial Public Class BuscarVentas
                         pd.PrinterSettings.DefaultPageSettings.PaperSize = ps
                         pd.Print()
                     ElseIf TipoImp = "AFIP ELECTRONICA FACT" Then
-                        PrintFactAfip2(Puerto)
+                        PdfFactura(Puerto)
                     End If
 
                     Dim ImpNeto As String

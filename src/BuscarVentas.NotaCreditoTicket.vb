@@ -23,7 +23,7 @@ Imports Gma.QrCodeNet.Encoding.Windows.Render
 Partial Public Class BuscarVentas
     Inherits System.Windows.Forms.Form
 
-    Private Sub PrintAfip(sender As Object, e As Printing.PrintPageEventArgs)
+    Private Sub TicketNotaCredito(sender As Object, e As Printing.PrintPageEventArgs)
 
         Try
             Dim LineasImpresas = 0                                   'Controla la cantidad de lineas impresas

@@ -10,7 +10,7 @@ Imports FiscalNET
 Partial Public Class BuscarVentas
     Inherits System.Windows.Forms.Form
 
-    Private Sub PrintAfipReimpresion(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
+    Private Sub TicketReimpresion(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
         Try
             Dim LineaImp As Integer = 0
             Dim Salto As Integer = 12
@@ -367,7 +367,7 @@ Partial Public Class BuscarVentas
         Dim pdImpresion As New PrintDocument
         ' The handler reads the form fields and the FF, Fdatos and DatosFiscales arrays when the
         ' page is printed, so they must be filled before Print.
-        AddHandler pdImpresion.PrintPage, AddressOf PrintAfipReimpresion
+        AddHandler pdImpresion.PrintPage, AddressOf TicketReimpresion
 
         ' IP is used as the printer name.
         pdImpresion.PrinterSettings.PrinterName = Me.IP

@@ -51,7 +51,7 @@ Public Class NotaDebito
 
     Public Property authRequest As WSFE.FEAuthRequest
 
-    Private Sub FactAfip(PVta As String)
+    Private Sub NotaDebitoAfip(PVta As String)
         Dim Cuit As String
         Dim TipoComprobante As String
         Dim TipoDocumento As String
@@ -251,9 +251,9 @@ Public Class NotaDebito
 
 
     Private Sub btnGenerar_Click(sender As Object, e As EventArgs) Handles btnGenerar.Click
-        FactAfip(Puerto)
+        NotaDebitoAfip(Puerto)
         If Fcontrol = True Then
-            PrintFactAfip(Puerto)
+            PdfNotaDebito(Puerto)
             Dim ImporteNeto As String = FormatNumber(CDbl(txtImporteTotal.Text) / 1.21, 2)
             Dim ImporteIva As String = FormatNumber(CDbl(txtImporteTotal.Text) - CDbl(ImporteNeto), 2)
             Fdatos(4) = Fdatos(4).Replace("*", "")
@@ -267,7 +267,7 @@ Public Class NotaDebito
 
         End If
     End Sub
-    Private Sub PrintFactAfip(PVta As String)
+    Private Sub PdfNotaDebito(PVta As String)
         Dim Ln As Integer
         Dim Totales As Double
         Dim tmpid As Integer
